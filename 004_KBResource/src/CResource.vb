@@ -48,6 +48,8 @@ Public Class CResource
 			' IDs are looked up by the key "str" plus the decimal ID, so 42 reads "str42".
 			GetResString = objResource.getString("str" & iStringId.ToString)
 		Catch ex As Exception
+			' Without a table SetResource has already said so, and there is no text to read here.
+			If objResource Is Nothing Then Exit Function
 			gstrMsg = objResource.getString("str" & mgGENERICID.ToString)
 			gstrMsg = gstrMsg & ": " & ex.Message
 			MsgBox(gstrMsg, MsgBoxStyle.Information, "KBResource - CResource::GetResString()")

@@ -29,7 +29,7 @@ Public Class clsFileCopy
             If vintMode = 2 Or vintMode = 3 Then
                 frmUserInput.DefInstance.txtLevel.Text = vintLevel
                 frmUserInput.DefInstance.ShowDialog()
-                vstrSourceFile = UCase(frmUserInput.DefInstance.txtSourceFile.Text)
+                vstrSourceFile = frmUserInput.DefInstance.txtSourceFile.Text
                 vstrDesPath = frmUserInput.DefInstance.txtDesFolder.Text
                 vintLevel = frmUserInput.DefInstance.txtLevel.Text
                 frmUserInput.DefInstance.Close()
@@ -95,11 +95,11 @@ Public Class clsFileCopy
                     MsgBox(LoadResString(107), MsgBoxStyle.Critical)
                     Exit Function
                 End If
-                vstrSourceFile = UCase(vstrSourceFile)
                 If Not mobjFso.FileExists(vstrSourceFile) Then
                     MsgBox(LoadResString(108), MsgBoxStyle.Critical)
                     Exit Function
                 End If
+                vstrSourceFile = UCase(vstrSourceFile)
                 ' ".HTM" also matches ".HTML", and the text is found anywhere in the path, not
                 ' only at its end.
                 If InStr(vstrSourceFile, ".HTM") = 0 And InStr(vstrSourceFile, ".HTML") = 0 And InStr(vstrSourceFile, ".XML") = 0 Then
@@ -204,9 +204,8 @@ Public Class clsFileCopy
                 For intCount = 0 To UBound(arrstrTempHolder) - 1
                     vstrSourceFile = vstrSourceFile & arrstrTempHolder(intCount) & "\"
                 Next
-                ' After the loop intCount equals UBound, so this is the file name, upper-cased for
-                ' comparison with mstrSource.
-                strSourceFile = UCase(arrstrTempHolder(intCount))
+                ' After the loop intCount equals UBound, so this is the file name.
+                strSourceFile = arrstrTempHolder(intCount)
 
                 'seperate the filename from the path in case a file name was specified
                 If InStr(vstrDesFile, ".") <> 0 Then

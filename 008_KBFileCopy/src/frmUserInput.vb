@@ -67,7 +67,7 @@ Friend Class frmUserInput
                 MsgBox(LoadResString(105), MsgBoxStyle.Critical)
                 Exit Sub
             Else
-                If objFSO.FileExists(strSourceFilePath) Then
+                If objFSO.FileExists(txtSourceFile.Text) Then
                     ' The path was upper-cased on input, so this extension check ignores case.
                     If InStr(strSourceFilePath, ".HTM") = 0 And _
                        InStr(strSourceFilePath, ".HTML") = 0 And InStr(strSourceFilePath, ".XML") = 0 Then

@@ -419,6 +419,8 @@ namespace Honeywell.KBProvider
                             // empty catch below skips that entry so the remaining recorded tools
                             // are still offered.
                             procApp = Process.GetProcessById(int.Parse(nmProcessInfo.GetKey(iCounter)));
+                            // Under Mono a .NET tool runs as "mono-sgen <tool>.exe": take its name from the command line.
+                            string strName = procApp.ProcessName.StartsWith("mono") ? Path.GetFileNameWithoutExtension(File.ReadAllText("/proc/" + procApp.Id + "/cmdline").Split('\0')[1].Replace('\\', '/')) : procApp.ProcessName;
                             if (procApp != null)
                             {
                                 // ProcessName has no ".exe" extension, so it is matched against
@@ -426,7 +428,7 @@ namespace Honeywell.KBProvider
                                 // not KBDeliveryEngine. Checking the name also means a recycled
                                 // process ID that now belongs to an unrelated program gets no
                                 // prompt.
-                                if (procApp.ProcessName.Equals(Provider.strSTARTAPP))
+                                if (strName.Equals(Provider.strSTARTAPP))
                                 {
                                     strYesNo = (MessageBox.Show(mobjStringResources.GetObject("KBDEClose").ToString(), mobjStringResources.GetObject("KBProvider").ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Question)).ToString();
 
@@ -438,7 +440,7 @@ namespace Honeywell.KBProvider
                                     }
                                 }
 
-                                else if (procApp.ProcessName.Equals(Provider.strKB_ADMINUTILITY))
+                                else if (strName.Equals(Provider.strKB_ADMINUTILITY))
                                 {
                                     strYesNo = (MessageBox.Show(mobjStringResources.GetObject("KBAUClose").ToString(), mobjStringResources.GetObject("KBProvider").ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Question)).ToString();
 
@@ -447,7 +449,7 @@ namespace Honeywell.KBProvider
                                         procApp.Kill();
                                     }
                                 }
-                                else if (procApp.ProcessName.Equals(Provider.strKBBACKUPRESTORE))
+                                else if (strName.Equals(Provider.strKBBACKUPRESTORE))
                                 {
                                     strYesNo = (MessageBox.Show(mobjStringResources.GetObject("KBBRClose").ToString(), mobjStringResources.GetObject("KBProvider").ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Question)).ToString();
 
@@ -456,7 +458,7 @@ namespace Honeywell.KBProvider
                                         procApp.Kill();
                                     }
                                 }
-                                else if (procApp.ProcessName.Equals(Provider.strKB_DEVELOPER))
+                                else if (strName.Equals(Provider.strKB_DEVELOPER))
                                 {
                                     strYesNo = (MessageBox.Show(mobjStringResources.GetObject("KBDClose").ToString(), mobjStringResources.GetObject("KBProvider").ToString(), MessageBoxButtons.YesNo, MessageBoxIcon.Question)).ToString();
 

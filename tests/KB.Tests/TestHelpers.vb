@@ -61,4 +61,23 @@ Public Module TestRegistry
             objKey.SetValue("User Server", "False")
         End Using
     End Sub
+
+    ' Sets My Documents (HKCU Shell Folders "Personal").
+    Public Sub SetMyDocuments(ByVal vPath As String)
+        Using objKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\Shell Folders")
+            objKey.SetValue("Personal", vPath)
+        End Using
+    End Sub
+
+    ' A fresh copy of the test server tests/Data/Server (Docs\KB_Selection.xml, KB_Delimiter.xml and
+    ' the bookset "Knowledge Builder Tools" with its Search_Words index) in a new temporary folder.
+    Public Function CopyTestServer() As String
+        Dim strSource As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(TestRegistry).Assembly.Location), "..", "..", "..", "Data", "Server"))
+        CopyTestServer = NewTempFolder()
+        For Each strFile As String In Directory.GetFiles(strSource, "*", SearchOption.AllDirectories)
+            Dim strTarget As String = CopyTestServer & strFile.Substring(strSource.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(strTarget))
+            File.Copy(strFile, strTarget)
+        Next
+    End Function
 End Module

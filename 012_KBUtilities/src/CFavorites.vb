@@ -1,0 +1,34 @@
+' The user's favourites folder and its preference (see CLoadConfig).
+Public Class CFavorites
+
+    Private Const SECTION As String = "Favorites"
+
+    ' <My Documents>\KB_Favorites\ (trailing separator) once the folder and its KB_TOC.XML
+    ' exist; "" before, so a caller first makes them (002 CKB_Fav.InitialLoad: AddNewUser).
+    Public ReadOnly Property Location() As String
+        Get
+            Dim strFolder As String
+            Location = ""
+            Try
+                strFolder = New CSystemInfo().MyDocsLocation & "\KB_Favorites\"
+                ' 002 spells the file "KB_TOC.XML", 007 "KB_TOC.xml".
+                If Directory.Exists(strFolder) AndAlso (File.Exists(strFolder & "KB_TOC.XML") OrElse File.Exists(strFolder & "KB_TOC.xml")) Then
+                    Location = strFolder
+                End If
+            Catch ex As Exception
+                Location = ""
+            End Try
+        End Get
+    End Property
+
+    ' True hides the favourites icons; default False.
+    Public Property HideIcons() As Boolean
+        Get
+            If Not Boolean.TryParse(CLoadConfig.GetValue(SECTION, "HideIcons", ""), HideIcons) Then HideIcons = False
+        End Get
+        Set(ByVal Value As Boolean)
+            CLoadConfig.SetValue(SECTION, "HideIcons", CStr(Value))
+        End Set
+    End Property
+
+End Class
