@@ -12,7 +12,7 @@ mkdir -p "$scratch/registry" "$scratch/home"
 passed=0; failed=0; status=0
 for dll in tests/KB.CSharpTests/bin/Debug/KB.CSharpTests.dll tests/KB.Tests/bin/Debug/KB.Tests.dll; do
   HOME=$scratch/home MONO_REGISTRY_PATH=$scratch/registry MONO_IOMAP=all \
-    xvfb-run -a mono "$runner" "$dll" -noappdomain -parallel none "$@" 2>&1 | tee "$scratch/out.txt"
+    xvfb-run -a timeout 1500 mono "$runner" "$dll" -noappdomain -parallel none "$@" 2>&1 | tee "$scratch/out.txt"
   [ "${PIPESTATUS[0]}" -eq 0 ] || status=1
   line=$(grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$scratch/out.txt" | tail -1)
   if [ -z "$line" ]; then grep -qE 'Total: 0$' "$scratch/out.txt" || status=1; continue; fi

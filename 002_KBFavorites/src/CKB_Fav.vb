@@ -536,7 +536,7 @@ Public Class CKB_Fav
                 End If
             End If
 
-            sPath &= "KB_TOC.XML"
+            sPath &= "KB_TOC.xml"
         Catch objExp As Exception
             sPath = Nothing
             GNShowErrorMessage(3100, "CKB_Fav::GetFavKBTOCPath", MsgBoxStyle.Critical)
@@ -1496,7 +1496,7 @@ Public Class CKB_Fav
     End Sub
 
     '*
-    'This function will promote all children of the given node.
+    'This function will promote the given first child, its siblings and all their children.
     '
     '@param   robjNode
     '*
@@ -1509,16 +1509,16 @@ Public Class CKB_Fav
                 Exit Sub
             End If
 
-            lngIndex = robjNode.FirstNode.Index
+            lngIndex = robjNode.Index
             Do
-                objNode = tvfav.Nodes(lngIndex)
+                objNode = robjNode.Parent.Nodes(lngIndex)
                 PromoteObjLevel(objNode)
 
                 If objNode.GetNodeCount(False) > 0 Then
                     PromoteNodeLevels(objNode.FirstNode)
                 End If
 
-                If lngIndex = robjNode.LastNode.Index Then
+                If lngIndex = robjNode.Parent.LastNode.Index Then
                     Exit Do
                 End If
                 lngIndex = objNode.NextNode.Index
@@ -1554,7 +1554,7 @@ Public Class CKB_Fav
                 tvfav.Nodes.Insert(GetLastSiblingIndex(tvfav.SelectedNode.Parent) + 1, objClone)
             End If
 
-            tvfav.Nodes.Remove(tvfav.SelectedNode)
+            tvfav.SelectedNode.Remove()
             tvfav.SelectedNode = objClone
             AssignImageToNode(tvfav.SelectedNode)
 
@@ -1564,7 +1564,7 @@ Public Class CKB_Fav
 
             PromoteObjLevel(tvfav.SelectedNode)
             With tvfav.SelectedNode
-                PromoteNodeLevels(.NextNode)
+                PromoteNodeLevels(.FirstNode)
                 AssignImageToNode(tvfav.SelectedNode)
             End With
 
@@ -1635,7 +1635,7 @@ Public Class CKB_Fav
             If objPrevNode.IsExpanded Or Not objPrevNode.FirstNode Is Nothing Then
                 lngCount = objPrevNode.GetNodeCount(False)
                 For lngLoop = 1 To lngCount
-                    tvfav.Nodes.Remove(objPrevNode.FirstNode)
+                    objPrevNode.FirstNode.Remove()
                 Next
                 LoadChildNodes(objPrevNode)
             Else
@@ -1653,14 +1653,14 @@ Public Class CKB_Fav
             'Select the demoted node
             If Not objPrevNode.FirstNode Is Nothing Then
                 With objPrevNode.FirstNode
-                    lngIndex = .FirstNode.Index
+                    lngIndex = .Index
                     Do
-                        objNode = tvfav.Nodes(lngIndex)
+                        objNode = objPrevNode.Nodes(lngIndex)
                         If StrComp(objNode.Text, sText) = 0 Then
                             tvfav.SelectedNode = objNode
                             Exit Do
                         End If
-                        If lngIndex = .LastNode.Index Then
+                        If lngIndex = objPrevNode.LastNode.Index Then
                             Exit Do
                         End If
                         If objNode.NextNode Is Nothing Then
@@ -1995,7 +1995,7 @@ Public Class CKB_Fav
                     If .SelectedNode.IsExpanded Then
                         objTag = GetNewHeadingAdded(sDocName, .SelectedNode)
                         If Not objTag Is Nothing Then
-                            objNewNode = .Nodes.Add(sDocName)
+                            objNewNode = .SelectedNode.Nodes.Add(sDocName)
                         End If
                     ' A collapsed node with no children only gets a loading placeholder. The new
                     ' child is then read from the book file the next time the node is expanded.
@@ -2007,7 +2007,7 @@ Public Class CKB_Fav
                     Else
                         objTag = GetNewHeadingAdded(sDocName, .SelectedNode)
                         If Not objTag Is Nothing Then
-                            objNewNode = .Nodes.Add(sDocName)
+                            objNewNode = .SelectedNode.Nodes.Add(sDocName)
                         End If
                     End If
                 End If
@@ -2173,7 +2173,7 @@ Public Class CKB_Fav
                 Exit Sub
             End If
 
-            If Not IsUnique(sNewName, tvfav.SelectedNode.FirstNode) Then
+            If Not IsUnique(sNewName, tvfav.SelectedNode) Then
                 Err.Description = GNGetResString(3037)
                 Err.Number = vbObjectError + 3037
                 ' Raising here sends control to the handler below, which shows message 3019.
@@ -2240,7 +2240,7 @@ Public Class CKB_Fav
                 objRepository = New KB_Utilities.CFavOCXRepository
                 If objRepository.DeleteNode(sAcro) Then
                     With tvfav
-                        .Nodes.Remove(.SelectedNode)
+                        .SelectedNode.Remove()
                     End With
 
                     ' After the node is removed the tree selects another node. The buttons and
@@ -2310,7 +2310,7 @@ Public Class CKB_Fav
             ' when it is removed. Reversing these two steps would remove a real child instead.
             If Not e.Node Is Nothing AndAlso Not e.Node.FirstNode Is Nothing AndAlso e.Node.FirstNode.Tag.ToString = msLOADING_NODE_TAG Then
                 LoadChildNodes(e.Node)
-                tvfav.Nodes.Remove(e.Node.FirstNode)
+                e.Node.FirstNode.Remove()
             End If
         Catch objExp As Exception
             GNShowErrorMessage(3022, "CKB_Fav::Expand", MsgBoxStyle.Exclamation)
@@ -2674,6 +2674,7 @@ Public Class CKB_Fav
 
             ' Recurse all nodes and select the required node
             bDisplayFlag = RecurseNodes(tvfav.Nodes, sCompleteLink)
+            tvfav.PathSeparator = "\"            ' Back to the separator the level checks split on
 
             ' If the target was not found, display message "This Topic does not appear in your favourites" and treenode is not selected
             If Not bDisplayFlag Then
@@ -2700,6 +2701,8 @@ Public Class CKB_Fav
         Static bFound As Boolean = False
 
         Try
+            ' The static flag carries a find up through the recursion; each search from the root starts clear.
+            If NodeCollection Is tvfav.Nodes Then bFound = False
             For Each xNode In NodeCollection
                 ' Each node is expanded and its placeholder replaced by real children before its
                 ' path is compared, so deeper links can be reached in the same pass.
@@ -2707,7 +2710,7 @@ Public Class CKB_Fav
                 If Not (xNode Is Nothing) AndAlso (Not xNode.FirstNode Is Nothing) Then
                     If StrComp(xNode.FirstNode.Tag.ToString, "0", CompareMethod.Text) = 0 Then
                         LoadChildNodes(xNode)
-                        tvfav.Nodes.Remove(xNode.FirstNode)
+                        xNode.FirstNode.Remove()
                     End If
                 End If
                 ' The match trims both sides and ignores case.
@@ -2999,7 +3002,7 @@ Public Class CKB_Fav
                         ' "page.html" gives "htm" and "notes.doc" gives "doc".
                         lngDotPos = InStrRev(sFile, ".")
                         sFileType = Mid(sFile, lngDotPos + 1, 3)
-                    ElseIf InStr(1, sFile, ":") = 0 And InStr(1, sFile, "\\") = 0 And InStr(1, sFile, "//") = 0 Then
+                    ElseIf InStr(1, sFile, ":") = 0 And InStr(1, sFile, "\\") = 0 And InStr(1, sFile, "//") = 0 And Strings.Left(sFile, 1) <> "/" Then
                         lngDotPos = InStrRev(sFile, ".")
                         sFileType = Mid(sFile, lngDotPos + 1, 3)
                         If LCase(sFileType) = "xml" Then

@@ -313,7 +313,7 @@ Module KBFav_General
 
 
     'Name of the kbtoc file
-    Public Const gsKB_TOCXML As String = "KB_TOC.XML"
+    Public Const gsKB_TOCXML As String = "KB_TOC.xml"
 
     Public Const gsBMARKSTART As String = "#"
 
@@ -382,6 +382,7 @@ Module KBFav_General
             objContent = New CContent()
             'Get the value from the file system for the requestsed setting
             'hard code the case here -- so the function can take any value
+            GNbReadRegistry = True
 
             Select Case sSetting
 

@@ -545,7 +545,9 @@ Partial Friend Class frmAddNode
                 If InStr(1, UCase(txtDocument.Text), msHTM) <> 0 Or InStr(1, UCase(txtDocument.Text), msXML) <> 0 Then
                     System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                     objFileCopy = New KB_FileCopy.clsFileCopy
-                    bFileCopied = objFileCopy.mbCopyFiles(0, 0, txtDocument.Text, strDest)
+                    ' The page goes into a folder of its own name, where GetDocumentPath and
+                    ' CKB_Fav.tvfav_AfterSelect find it: 008 takes a last segment with a dot as a file.
+                    bFileCopied = objFileCopy.mbCopyFiles(0, 0, txtDocument.Text, strDest & "\")
                     If bFileCopied = False Then
                         GNShowErrorMessage(3041, "frmAddNode::Validate", 64)
                     End If
@@ -583,6 +585,23 @@ Partial Friend Class frmAddNode
         End Try
         Return lRetVal
     End Function
+
+    Private Sub frmAddNode_KeyDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs)
+        '*************************************************
+        '*  Name:frmAddNode_KeyDown
+        '*  In:   frmAddNode (KeyPreview)
+        '*  Out:  Sub
+        '* Desc:  Escape cancels the dialog as cmdCancel does
+        '************************************************
+        Try
+            If eventArgs.KeyCode = System.Windows.Forms.Keys.Escape Then
+                cmdCancel_Click(cmdCancel, New System.EventArgs)
+            End If
+
+        Catch err As System.Exception
+            GNShowErrorMessage(gERR_FRMADDNODE_KEYDOWN, "frmAddNode::frmAddNode_KeyDown", 64)
+        End Try
+    End Sub
 
     Private Sub cmdBrowse_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBrowse.Click
         '*************************************************
@@ -632,9 +651,10 @@ Partial Friend Class frmAddNode
                 ' Cleared only after validation, and a copy when that option is chosen, has
                 ' succeeded.
                 mbCancelled = False
-                ' Hide rather than Close ends ShowDialog while keeping the controls readable.
+                ' DialogResult rather than Close ends ShowDialog while keeping the controls
+                ' readable (Hide would leave the other forms disabled under Mono).
                 ' GetDocumentPath, GetDocumentName and Addsearchwords read them afterwards.
-                Me.Hide()
+                Me.DialogResult = System.Windows.Forms.DialogResult.OK
             End If
 
         Catch err As System.Exception

@@ -181,9 +181,9 @@ ErrHandler:
 		
 		Dim objXMLWriter As New MSXML2.MXXMLWriter40Class
 		
-		' UCase applies to the whole path and every ".TXT" is replaced: "c:\kb\a\notes.txt"
-		' becomes "C:\KB\A\NOTES.xml".
-		vstrFilePath = Replace(UCase(vstrFilePath), ".TXT", ".xml")
+		' UCase applies to the file name and every ".TXT" in it is replaced: "c:\kb\a\notes.txt"
+		' becomes "c:\kb\a\NOTES.xml".
+		vstrFilePath = Left(vstrFilePath, Len(vstrFilePath) - Len(IO.Path.GetFileName(vstrFilePath))) & Replace(UCase(IO.Path.GetFileName(vstrFilePath)), ".TXT", ".xml")
 		
 		objXMLFile = objFSO.OpenTextFile(vstrFilePath, Scripting.IOMode.ForWriting, True, Scripting.Tristate.TristateTrue)
 		

@@ -349,17 +349,17 @@ Public Class clsWordRetriever
                 gbDynHelp = True
             End If
 
-            vstrSourceFile = vstrSourceFile
-            ' The path is upper-cased here, so every folder and file built from it is upper case.
-            vstrOutPutFile = UCase(vstrOutPutFile)
+            ' The source's folder is rebuilt from "\" segments, so "/" separators become "\" too.
+            vstrSourceFile = Replace(vstrSourceFile, "/", "\")
             vstrOutPutFile = Replace(vstrOutPutFile, "/", "\")
 
-            ' Example: "C:/Docs/Out/File.xml" becomes "C:\DOCS\OUT\FILE.XML" and splits to "C:",
-            ' "DOCS", "OUT", "FILE.XML". That builds "C:\DOCS\OUT\", which makes the output folder
-            ' "C:\DOCS\OUT\Search_Words\".
+            ' Example: "C:/Docs/Out/File.xml" becomes "C:\Docs\Out\File.xml" and splits to "C:",
+            ' "Docs", "Out", "File.xml". That builds "C:\Docs\Out\", which makes the output folder
+            ' "C:\Docs\Out\Search_Words\". A rooted path without a drive ("/srv/kb") is built the
+            ' same way from its empty first segment.
             strPathArray = Split(vstrOutPutFile, "\")
 
-            If InStr(vstrOutPutFile, ":") Then
+            If InStr(vstrOutPutFile, ":") Or Left(vstrOutPutFile, 2) <> "\\" Then
                 vstrOutPutFile = strPathArray(0) & "\"
                 intPath = 1
             Else
@@ -689,6 +689,8 @@ L1:
                     Call mGenerateWordsFromBook(vstrSourceFile)
                 Case 2, 3
                     ''Search from user defined file or files
+                    ' mConcatinateToFinalString writes the file name kept in mstrFileName.
+                    mstrFileName = Mid(vstrSourceFile, InStrRev(vstrSourceFile, "\") + 1)
                     Call mGenerateWords(vstrSourceFile)
             End Select
 
@@ -966,7 +968,9 @@ L0:
                                 '' book name,file path,folder incase of KB
                                 Call createtemporaryXmlFile(strTempXmlName, gArrFullLink(1))
                                 xmlRdr.parseURL(strTempXmlName)
-                                Dim arrsWords() As String
+                                ' Cleared for each book: a local keeps its value between loop
+                                ' passes, which gave the next book the keywords of this one.
+                                Dim arrsWords() As String = Nothing
                                 ' Keywords for the book come from KB_SearchKeywords.xml and are
                                 ' indexed against the current file as if they were words found in
                                 ' it.
@@ -1489,15 +1493,13 @@ L0:
 
         Try
 
-            vstrFileName = UCase(vstrFileName)
-
             ' Only single-file types 2 and 3 are reshaped. Text from KB_TOC and book sources
             ' passes through unchanged.
             If mintTypeOfFile = 2 Or mintTypeOfFile = 3 Then
 
                 If mintTypeOfFile = 3 Then
 
-                    If InStr(vstrFileName, ".XML") <> 0 Then
+                    If InStr(1, vstrFileName, ".XML", CompareMethod.Text) <> 0 Then
                         rstrparse = mstrGenerateHTML(rstrparse, vstrFileName)
                         ' Setting the name to "none" stops the bookmark step below from
                         ' transforming the XML a second time.
@@ -1511,7 +1513,7 @@ L0:
                 ' Both bookmarks must be given. With only one, the whole text is kept.
                 If (mstrStartBookMark <> Nothing And mstrEndBookMark <> Nothing) Then
 
-                    If InStr(vstrFileName, ".XML") <> 0 Then
+                    If InStr(1, vstrFileName, ".XML", CompareMethod.Text) <> 0 Then
                         rstrparse = mstrGenerateHTML(rstrparse, vstrFileName)
                     End If
 
@@ -2401,9 +2403,10 @@ L0:
 
             k = UBound(larrpath)
 
-            ' A path with a drive letter starts from "C:". Otherwise it must be UNC, where
-            ' elements 0 and 1 are empty and the first folder built is "\\server\share".
-            If InStr(vstrFilePath, ":") <> 0 Then
+            ' A path with a drive letter starts from "C:", a rooted path without one ("\srv\kb")
+            ' from "". Otherwise it must be UNC, where elements 0 and 1 are empty and the first
+            ' folder built is "\\server\share".
+            If InStr(vstrFilePath, ":") <> 0 Or Left(vstrFilePath, 2) <> "\\" Then
                 vstrFilePath = larrpath(0)
                 j = 1
             Else

@@ -54,7 +54,7 @@ sTypeErr:
         On Error GoTo callPrintErr:
         Dim strRTF, strHTML, strPrintPgm As String
 		
-        strPrintPgm = gstrKBClient & "Bin\SurfPrint.exe "
+        strPrintPgm = gstrKBClient & "Bin\SurfPrint.exe"
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
 		

@@ -420,9 +420,9 @@ Module KB_TreeFuncs
                 nodChild = nodChild.NextNode
                 'due to a bug in the winforms Treeview control - (Work Around)
                 If nod.GetNodeCount(False) = 1 Then
-                    vtvOne.Nodes.Remove(nod.FirstNode)
+                    nod.FirstNode.Remove()
                 End If
-                vtvOne.Nodes.Remove(nodChild.PrevNode)
+                nodChild.PrevNode.Remove()
             End While
         Catch ex As Exception
         End Try

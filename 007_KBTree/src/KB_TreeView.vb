@@ -2323,7 +2323,8 @@ GoFurthertoNext:
 
                 If (Not clsWebInfo.CheckFolderExists(strFilepath)) Then
                     MsgBox(objGeneralTasks.TACHelpInformation, MsgBoxStyle.Information, "KB_TreeView::BeforeExpand()")
-                    tvwKB.Nodes.Remove(e.Node.FirstNode)
+                    e.Node.FirstNode.Remove()
+                    Exit Sub
                 End If
 
                 gstrLinkType = "<KB>"
@@ -2360,7 +2361,7 @@ GoFurthertoNext:
 
                 ' The headings were appended after the placeholder, so the first child is still
                 ' the placeholder, and removing it leaves only the outline.
-                tvwKB.Nodes.Remove(e.Node.FirstNode)
+                e.Node.FirstNode.Remove()
 
             End If
 
@@ -3127,9 +3128,9 @@ GoFurthertoNext:
                 objParentNode = objSelectedNode.Parent
                 objPreviousNode = objSelectedNode
 
-                ' Walks up to the root. objPreviousNode ends as the node one level below the root,
-                ' or as the root itself when the root is selected.
-                While Not objParentNode Is Nothing
+                ' Walks up while the node is a book or heading (its Tag holds "@kb@"), so
+                ' objPreviousNode ends as the book, below its category or bookset node.
+                While Not objParentNode Is Nothing And InStr(1, objSelectedNode.Tag, "@kb@") > 0
 
                     objPreviousNode = objSelectedNode
                     objSelectedNode = objParentNode

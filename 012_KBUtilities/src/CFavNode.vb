@@ -20,10 +20,9 @@ Friend Class CFavNode
         If Folder = "" Then Folder = New CSystemInfo().MyDocsLocation & "\KB_Favorites\"
     End Function
 
-    ' The contents file; 002 spells it "KB_TOC.XML", 007 "KB_TOC.xml".
+    ' The contents file.
     Public Shared Function TocFile() As String
-        TocFile = Folder() & "KB_TOC.XML"
-        If Not File.Exists(TocFile) Then TocFile = Folder() & "KB_TOC.xml"
+        TocFile = Folder() & "KB_TOC.xml"
     End Function
 
     ' The XML file read through a stream (no URL resolution); Nothing when it is missing.

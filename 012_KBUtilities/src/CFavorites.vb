@@ -3,7 +3,7 @@ Public Class CFavorites
 
     Private Const SECTION As String = "Favorites"
 
-    ' <My Documents>\KB_Favorites\ (trailing separator) once the folder and its KB_TOC.XML
+    ' <My Documents>\KB_Favorites\ (trailing separator) once the folder and its KB_TOC.xml
     ' exist; "" before, so a caller first makes them (002 CKB_Fav.InitialLoad: AddNewUser).
     Public ReadOnly Property Location() As String
         Get
@@ -11,8 +11,7 @@ Public Class CFavorites
             Location = ""
             Try
                 strFolder = New CSystemInfo().MyDocsLocation & "\KB_Favorites\"
-                ' 002 spells the file "KB_TOC.XML", 007 "KB_TOC.xml".
-                If Directory.Exists(strFolder) AndAlso (File.Exists(strFolder & "KB_TOC.XML") OrElse File.Exists(strFolder & "KB_TOC.xml")) Then
+                If Directory.Exists(strFolder) AndAlso File.Exists(strFolder & "KB_TOC.xml") Then
                     Location = strFolder
                 End If
             Catch ex As Exception

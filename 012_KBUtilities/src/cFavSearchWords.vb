@@ -104,10 +104,10 @@ Public Class cFavSearchWords
     End Sub
 
     ' "<folder>\<NAME>.xml" of a word, by clsWordRetriever's rules for English: folder = the
-    ' upper-cased first letter, "_Num" for a digit, "_Spec" otherwise; NAME = "Misc" for a first
+    ' upper-cased first letter, "_Num" for a digit, "_Spec" otherwise; NAME = "MISC" for a first
     ' character among the server's delimiters (Docs\KB_Delimiter.xml) or "<" ">", the first letter
     ' for a one-character word, the first two letters, or the digit and "(X)".
-    Private Function WordFile(ByVal vstrWord As String) As String
+    Public Function WordFile(ByVal vstrWord As String) As String
         Dim strFirst As String = UCase(Left(vstrWord, 1))
         Dim strSecond As String = UCase(Mid(vstrWord, 2, 1))
         Dim strFolder As String
@@ -121,7 +121,7 @@ Public Class cFavSearchWords
             strFolder = "_Spec"
         End If
         If IsDelimiter(strFirst) Then
-            strName = "Misc"
+            strName = "MISC"
         ElseIf Len(vstrWord) = 1 Then
             strName = strFirst
         ElseIf Not strFirst Like "#" Then

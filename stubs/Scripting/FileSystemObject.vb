@@ -191,8 +191,10 @@ Public Class TextStream
         mobjReader = vobjReader
     End Sub
 
+    ' Each write reaches the file at once, so a stream that the caller never closes loses nothing.
     Friend Sub New(ByVal vobjWriter As StreamWriter)
         mobjWriter = vobjWriter
+        mobjWriter.AutoFlush = True
     End Sub
 
     Public ReadOnly Property AtEndOfStream() As Boolean

@@ -68,7 +68,10 @@ Public Class CTasksTests
     Public Sub ZipFiles_PacksTheFolder()
         Dim strFolder As String = NewTempFolder()
         File.WriteAllText(Path.Combine(strFolder, "a.htm"), "<p>a</p>")
-        mobjTasks.ZipFiles(strFolder, "pack.zip")
+        Using objAnswer As New DialogAnswerer
+            mobjTasks.ZipFiles(strFolder, "pack.zip")
+            Assert.Empty(objAnswer.Messages)
+        End Using
         ' A zip archive starts with the local file header "PK".
         Assert.Equal("PK", File.ReadAllText(Path.Combine(strFolder, "pack.zip")).Substring(0, 2))
     End Sub
@@ -87,15 +90,10 @@ Public Class CTasksTests
         Dim strDest As String = Path.Combine(NewTempFolder(), "out")
         File.WriteAllText(Path.Combine(strSource, "page.htm"), "<img src=""pic.gif"">")
         File.WriteAllText(Path.Combine(strSource, "pic.gif"), "GIF89a")
-        Assert.True(mobjTasks.CopyFiles(0, 1, Path.Combine(strSource, "page.htm"), strDest))
-        Assert.True(File.Exists(Path.Combine(strDest, "pic.gif")))
-    End Sub
-
-    <Fact>
-    Public Sub CopyFiles_MissingSourceReturnsFalse()
         Using objAnswer As New DialogAnswerer
-            Assert.False(mobjTasks.CopyFiles(0, 1, Path.Combine(NewTempFolder(), "none.htm"), NewTempFolder()))
+            Assert.True(mobjTasks.CopyFiles(0, 1, Path.Combine(strSource, "page.htm"), strDest))
         End Using
+        Assert.True(File.Exists(Path.Combine(strDest, "pic.gif")))
     End Sub
 
     <Fact>
@@ -115,16 +113,16 @@ Public Class CTasksTests
             Assert.False(mobjTasks.checkKBSelectionExists(True))
             Assert.Single(objAnswer.Messages)
             Assert.Contains("The failed server connection location is: " & strServer, objAnswer.Messages(0))
+            Directory.CreateDirectory(Path.Combine(strServer, "Docs"))
+            WriteSelection(Path.Combine(strServer, "Docs", "KB_Selection.xml"), "Set", "")
+            Assert.True(mobjTasks.checkKBSelectionExists())
         End Using
-        Directory.CreateDirectory(Path.Combine(strServer, "Docs"))
-        WriteSelection(Path.Combine(strServer, "Docs", "KB_Selection.xml"), "Set", "")
-        Assert.True(mobjTasks.checkKBSelectionExists())
     End Sub
 
     <Fact>
     Public Sub CheckXMLCharacters_RefusesEachBadCharacterKind()
-        Assert.Equal("Pump Manual", mobjTasks.checkXMLCharacters("Pump Manual"))
         Using objAnswer As New DialogAnswerer
+            Assert.Equal("Pump Manual", mobjTasks.checkXMLCharacters("Pump Manual"))
             Assert.Null(mobjTasks.checkXMLCharacters("a&b?c@kb@"))
             Assert.Equal({"Invalid Character (&) ", "Invalid Character (?) ", "Invalid Character (@kb@) "}, objAnswer.Messages.ToArray())
         End Using

@@ -29,7 +29,10 @@ Public Class FileCopyTests
     Public Sub Mode0_CopiesLinkedFilesToTheDepthAndLogsMissingOnes()
         Dim strSource As String = WriteSite()
         Dim strDest As String = Path.Combine(NewTempFolder(), "out")
-        Assert.False(New clsFileCopy().mbCopyFiles(0, 2, Path.Combine(strSource, "page.htm"), strDest))
+        Using objAnswer As New DialogAnswerer
+            Assert.False(New clsFileCopy().mbCopyFiles(0, 2, Path.Combine(strSource, "page.htm"), strDest))
+            Assert.Empty(objAnswer.Messages)
+        End Using
         Assert.Equal({"FileCopy_Log.txt", "css/s.css", "img/a.gif", "img/b.gif", "page.htm", "sub/p2.htm", "sub/p3.htm"}, Copied(strDest))
         Assert.Contains(Path.Combine(strSource, "img", "none.gif"), File.ReadAllText(Path.Combine(strDest, "FileCopy_Log.txt")))
     End Sub
@@ -42,7 +45,9 @@ Public Class FileCopyTests
         File.WriteAllText(Path.Combine(strSource, "doc.xsl"), "<xsl:stylesheet version=""1.0"" xmlns:xsl=""http://www.w3.org/1999/XSL/Transform""><xsl:template match=""/""><img src=""{doc/pic}.gif""/></xsl:template></xsl:stylesheet>")
         File.WriteAllText(Path.Combine(strSource, "a.gif"), "GIF89a")
         Dim strDest As String = NewTempFolder()
-        Assert.True(New clsFileCopy().mbCopyFiles(0, 1, Path.Combine(strSource, "doc.xml"), strDest))
+        Using objAnswer As New DialogAnswerer
+            Assert.True(New clsFileCopy().mbCopyFiles(0, 1, Path.Combine(strSource, "doc.xml"), strDest))
+        End Using
         Assert.Equal({"FileCopy_Log.txt", "a.gif", "doc.xml", "doc.xsd", "doc.xsl"}, Copied(strDest))
     End Sub
 
@@ -50,7 +55,7 @@ Public Class FileCopyTests
     Public Sub Mode0_MissingSourceIsRefused()
         Using objAnswer As New DialogAnswerer
             Assert.False(New clsFileCopy().mbCopyFiles(0, 1, Path.Combine(NewTempFolder(), "none.htm"), NewTempFolder()))
-            Assert.Single(objAnswer.Messages)
+            Assert.Equal("The source file does not exist.", objAnswer.Messages.Last())
         End Using
     End Sub
 
@@ -63,14 +68,17 @@ Public Class FileCopyTests
         Using objKey As RegistryKey = Registry.LocalMachine.CreateSubKey(KB_KEY & "\Compiler\KBFileCopy")
             objKey.SetValue("Path", strBase)
         End Using
-        ' Each button is clicked once, after the dialog it waits for has closed.
+        ' Each button is clicked once, after the dialog it waits for has closed; a dialog still
+        ' open after 20 s is closed, so that a failing step fails the test instead of hanging it.
         Dim colClicked As New HashSet(Of String)
+        Dim objWatch As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
         Dim objIsOpen = Function(ByVal vstrName As String) Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Name = vstrName)
         Dim objClick = Sub(ByVal vobjForm As Form, ByVal vstrButton As String)
                            Dim objButton As Button = CType(vobjForm.Controls.Find(vstrButton, True)(0), Button)
                            If colClicked.Add(vobjForm.Name & "." & vstrButton) Then vobjForm.BeginInvoke(New MethodInvoker(Sub() objButton.PerformClick()))
                        End Sub
         Dim objHandler = Function(ByVal vobjForm As Form) As Boolean
+                             If objWatch.Elapsed.TotalSeconds > 20 Then vobjForm.Close()
                              Select Case vobjForm.Name
                                  Case "frmUserInput"
                                      If Not colClicked.Contains("frmUserInput.cmdSelectFolder") Then
@@ -97,7 +105,7 @@ Public Class FileCopyTests
         Dim strDest As String = Path.Combine(strBase, "out")
         Assert.Equal({"FileCopy_Log.txt", "css/s.css", "img/a.gif", "page.htm", "sub/p2.htm"}, Copied(strDest))
         Using objKey As RegistryKey = Registry.LocalMachine.OpenSubKey(KB_KEY & "\Compiler\KBFileCopy")
-            Assert.Equal(strDest, CStr(objKey.GetValue("Path")).TrimEnd("\"c, "/"c))
+            Assert.Equal(strDest & "/", CStr(objKey.GetValue("Path")).Replace("\", "/"))
         End Using
         Dim objProgress As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Name = "frmFileCopy")
         Assert.True(objProgress.Visible)

@@ -98,7 +98,7 @@ Public Class KBUtilitiesTests
         End Try
     End Sub
 
-    ' The favourites folder counts only once it holds its KB_TOC.XML.
+    ' The favourites folder counts only once it holds its KB_TOC.xml.
     <Fact>
     Public Sub FavoritesLocationNeedsItsTOC()
         Dim strDocs As String = NewTempFolder()
@@ -108,7 +108,7 @@ Public Class KBUtilitiesTests
         Try
             Directory.CreateDirectory(Path.Combine(strDocs, "KB_Favorites"))
             Assert.Equal("", New CFavorites().Location)
-            File.WriteAllText(Path.Combine(strDocs, "KB_Favorites", "KB_TOC.XML"), "<KB_Master/>")
+            File.WriteAllText(Path.Combine(strDocs, "KB_Favorites", "KB_TOC.xml"), "<KB_Master/>")
             Assert.Equal(strDocs & "\KB_Favorites\", New CFavorites().Location)
         Finally
             Directory.Delete(strDocs, True)

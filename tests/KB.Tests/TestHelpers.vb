@@ -80,4 +80,9 @@ Public Module TestRegistry
             File.Copy(strFile, strTarget)
         Next
     End Function
+
+    ' The client folder the build lays out (Client/: Bin and the string tables in RC/DotNet).
+    Public Function BuiltClient() As String
+        BuiltClient = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(TestRegistry).Assembly.Location), "..", "..", "..", "..", "Client"))
+    End Function
 End Module

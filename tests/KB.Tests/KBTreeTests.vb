@@ -1,0 +1,301 @@
+Imports System.Reflection
+Imports System.Xml
+Imports KB_Tree
+Imports KB_Utilities
+
+' 007 KB_Tree: the Contents tab (KB_TreeView, shown on a form) on a copy of the test server
+' tests/Data/Server (bookset "Knowledge Builder Tools", acronym KBT), with the built client
+' Client/ (its string table, and Bin/SurfPrint.exe, the print program's stand-in, which logs
+' each request to Bin/SurfPrint.log) and a temporary My Documents.
+Public Class KBTreeTests
+    Implements IDisposable
+
+    Private Const SET_NAME As String = "Knowledge Builder Tools"
+    Private Shared ReadOnly mstrClient As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(KBTreeTests).Assembly.Location), "..", "..", "..", "..", "Client"))
+    Private Shared ReadOnly mstrPrintLog As String = Path.Combine(mstrClient, "Bin", "SurfPrint.log")
+    Private ReadOnly mstrServer As String = CopyTestServer()
+    Private ReadOnly mstrDocs As String = NewTempFolder()
+    Private ReadOnly mobjForm As New Form
+    Private ReadOnly mobjTree As KB_TreeView
+    ' Each navigatepage as "path|bookmark"
+    Private ReadOnly mlstPages As New List(Of String)
+
+    Public Sub New()
+        SetInstall(mstrClient, mstrServer)
+        SetMyDocuments(mstrDocs)
+        File.Delete(CLoadConfig.FileName)
+        File.Delete(mstrPrintLog)
+        ' A user's favourites folder, as the Favorites tab makes it at its first load.
+        Assert.True(New CFavOCXRepository().AddNewUser())
+        mobjTree = New KB_TreeView
+        AddHandler mobjTree.navigatepage, Sub(p, b) mlstPages.Add(p & "|" & b)
+        mobjForm.Controls.Add(mobjTree)
+        mobjForm.Show()
+        mobjTree.InitialLoad()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjForm.Close()
+        File.Delete(CLoadConfig.FileName)
+        Directory.Delete(mstrServer, True)
+        Directory.Delete(mstrDocs, True)
+    End Sub
+
+    Private ReadOnly Property Tree() As TreeView
+        Get
+            Return CType(mobjTree.Controls("tvwKB"), TreeView)
+        End Get
+    End Property
+
+    ' The first node (depth first) with this text.
+    Private Function Node(ByVal vstrText As String, Optional ByVal vobjNodes As TreeNodeCollection = Nothing) As TreeNode
+        For Each objNode As TreeNode In If(vobjNodes, Tree.Nodes)
+            If objNode.Text = vstrText Then Return objNode
+            Dim objFound As TreeNode = Node(vstrText, objNode.Nodes)
+            If objFound IsNot Nothing Then Return objFound
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function Texts(ByVal vobjNodes As TreeNodeCollection) As String()
+        Return vobjNodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
+    End Function
+
+    ' The server file of a page of the help book, as the tree names it.
+    Private Function Page(ByVal vstrFile As String) As String
+        Return mstrServer & "\Docs\" & SET_NAME & "\KB_Help\" & vstrFile
+    End Function
+
+    Private Sub SelectNode(ByVal vstrText As String)
+        Node("Knowledge Builder Help").Expand()
+        Tree.SelectedNode = Node(vstrText)
+    End Sub
+
+    ' A menu item of the right-click menu.
+    Private Sub Click(ByVal vstrMenu As String)
+        CType(GetType(KB_TreeView).GetProperty(vstrMenu, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mobjTree), MenuItem).PerformClick()
+    End Sub
+
+    ' The print requests logged by the SurfPrint stand-in, once there are vintCount of them.
+    Private Shared Function Prints(ByVal vintCount As Integer) As String()
+        Dim dtEnd As Date = Now.AddSeconds(30)
+        Do
+            Application.DoEvents()
+            If File.Exists(mstrPrintLog) Then
+                Dim astrLines() As String = File.ReadAllLines(mstrPrintLog)
+                If astrLines.Length >= vintCount OrElse Now > dtEnd Then Return astrLines
+            ElseIf Now > dtEnd Then
+                Return New String() {}
+            End If
+            Threading.Thread.Sleep(100)
+        Loop
+    End Function
+
+    ' My Favorites first, then each bookset with "All", its categories and "Other Category"; a
+    ' book with an outline gets a placeholder child. A bookset hidden in the preferences is left out.
+    <Fact>
+    Public Sub InitialLoadListsFavoritesThenBooksetsByCategory()
+        Assert.Equal({"My Favorites", SET_NAME}, Texts(Tree.Nodes))
+        Assert.Equal({"All"}, Texts(Tree.Nodes(0).Nodes))
+        Assert.Equal({"All", "Getting Started", "Reference", "Other Category"}, Texts(Tree.Nodes(1).Nodes))
+        Assert.Equal({"Knowledge Builder Help", "Quick Reference", "Release Notes"}, Texts(Tree.Nodes(1).Nodes(0).Nodes))
+        Assert.Equal({"Quick Reference"}, Texts(Tree.Nodes(1).Nodes(2).Nodes))
+        Assert.Equal({"Release Notes"}, Texts(Tree.Nodes(1).Nodes(3).Nodes))
+        Assert.Equal("<KB>" & SET_NAME & "@kb@QREF<-KB->" & SET_NAME & "\Manuals\quickref.pdf</KB/>pdf", Tree.Nodes(1).Nodes(2).Nodes(0).Tag)
+        Assert.Equal({"Loading..."}, Texts(Tree.Nodes(1).Nodes(1).Nodes(0).Nodes))
+
+        Dim colHidden As New Collection
+        colHidden.Add(SET_NAME)
+        Dim objContent As New CContent
+        objContent.HideKB = colHidden
+        mobjTree.InitialLoad()
+        Assert.Equal({"My Favorites"}, Texts(Tree.Nodes))
+    End Sub
+
+    ' Expanding a book reads its outline (H1 to H3, bookmarks, a heading without a file).
+    <Fact>
+    Public Sub ExpandingABookLoadsItsOutline()
+        Dim objBook As TreeNode = Node("Knowledge Builder Help")
+        objBook.Expand()
+
+        Assert.Equal({"Navigating Content", "Using Favorites Tab", "Glossary", "Read Me", "Troubleshooting"}, Texts(objBook.Nodes))
+        Assert.Equal({"Search Options"}, Texts(Node("Searching").Nodes))
+        Assert.Equal("<KB>" & SET_NAME & "@kb@KB_Help@kb@Navigating Content@kb@Searching@kb@Search Options<-KB->" & SET_NAME & "\KB_Help\searching.htm#options</KB/>htm", Node("Search Options").Tag)
+        Assert.Equal("<KB>" & SET_NAME & "@kb@KB_Help@kb@Troubleshooting", Node("Troubleshooting").Tag)
+        Assert.Equal({"Bookset Content Cannot be Found", "Favorites Link Not Found"}, Texts(Node("Troubleshooting").Nodes))
+    End Sub
+
+    ' With the server's Docs folder gone, expanding says so once and leaves the book empty.
+    <Fact>
+    Public Sub ExpandingWithoutDocsFolderShowsTheServerHelp()
+        Directory.Move(mstrServer & "/Docs", mstrServer & "/Moved")
+        Using objAnswerer As New DialogAnswerer()
+            Node("Knowledge Builder Help").Expand()
+            Assert.Equal(1, objAnswerer.Messages.Count)
+            Assert.StartsWith("The Knowledge Builder was unable to access the defined server.", objAnswerer.Messages(0))
+        End Using
+        Assert.Empty(Node("Knowledge Builder Help").Nodes)
+        Directory.Move(mstrServer & "/Moved", mstrServer & "/Docs")
+    End Sub
+
+    ' A topic opens its page on the server with its bookmark; a heading without a file opens none.
+    <Fact>
+    Public Sub SelectingATopicNavigatesToItsPage()
+        SelectNode("Search Options")
+        SelectNode("Troubleshooting")
+        Tree.SelectedNode = Node("Quick Reference")
+
+        Assert.Equal({Page("searching.htm") & "|#options", mstrServer & "\Docs\" & SET_NAME & "\Manuals\quickref.pdf|"}, mlstPages)
+    End Sub
+
+    ' Print > Current Node sends the page without its bookmark; an XML page is first converted
+    ' to HTML in KB_Favorites\ConvertedXML; a Word document is not printed.
+    <Fact>
+    Public Sub PrintCurrentNodeSendsThePage()
+        SelectNode("Search Options")
+        Click("mnuPrint_CurrentNode")
+        Assert.Equal({"/S|" & Page("searching.htm")}, Prints(1))
+
+        SelectNode("Glossary")
+        Click("mnuPrint_CurrentNode")
+        Dim strHtml As String = mstrDocs & "\KB_Favorites\ConvertedXML\glossary.html"
+        Assert.Equal("/S|" & strHtml, Prints(2)(1))
+        Assert.Contains("Topic", File.ReadAllText(strHtml.Replace("\", "/")))
+
+        Using objAnswerer As New DialogAnswerer()
+            SelectNode("Release Notes")
+            Click("mnuPrint_CurrentNode")
+            Assert.Equal({"Word documents are not printed from here. Open the document in Word to print it."}, objAnswerer.Messages)
+        End Using
+        Assert.Equal(2, Prints(2).Length)
+    End Sub
+
+    ' Print > Complete Section sends the node and its subtree, each page once.
+    <Fact>
+    Public Sub PrintCompleteSectionSendsTheSubtree()
+        SelectNode("Navigating Content")
+        Click("mnuPrint_CompleteSection")
+
+        Assert.Equal({"/F|" & Page("navigating.htm") & "|" & Page("searching.htm")}, Prints(1))
+    End Sub
+
+    ' Print > Entire Book (on its own thread) sends a cover page, a contents page of the H1
+    ' headings and every page of the book the selected topic is in.
+    <Fact>
+    Public Sub PrintEntireBookSendsCoverContentsAndBook()
+        SelectNode("Searching")
+        Click("mnuPrint_EntireBook")
+
+        Dim astrPrints() As String = Prints(3)
+        Dim strFavorites As String = mstrDocs & "\KB_Favorites\"
+        Assert.Equal(3, astrPrints.Length)
+        Assert.Contains("/1/2/3/4|" & strFavorites & "KBPrint_Cover.htm", astrPrints)
+        Assert.Contains("/1/2/3/4|" & strFavorites & "KBPrint_TOC.htm", astrPrints)
+        Assert.Contains("/1/2/3/4/F|" & String.Join("|", {"kb_help.htm", "navigating.htm", "searching.htm", "favorites.htm"}.Select(AddressOf Page)) &
+                        "|" & strFavorites & "ConvertedXML\glossary.html|" & Page("notfound.htm") & "|" & Page("favnotfound.htm"), astrPrints)
+        Assert.Contains("<h1 Align=Right>Knowledge Builder Help</h1>", File.ReadAllText(mstrDocs & "/KB_Favorites/KBPrint_Cover.htm"))
+        Assert.Contains("<h2>Troubleshooting</h2>", File.ReadAllText(mstrDocs & "/KB_Favorites/KBPrint_TOC.htm"))
+    End Sub
+
+    ' Add to Favorites stores the node's link as a new favourite, says so and reloads My
+    ' Favorites, where it opens the linked page; ReloadFavorites shows later changes.
+    <Fact>
+    Public Sub AddToFavoritesAddsTheLinkToMyFavorites()
+        Dim intAdded As Integer
+        AddHandler mobjTree.evtNewKBLinkAddedToFavorites, Sub(s, e) intAdded += 1
+        SelectNode("Searching")
+        Click("mnuFavorites")
+        SelectNode("Glossary")
+        Click("mnuFavorites")
+
+        Assert.Equal(2, intAdded)
+        Dim objToc As New XmlDocument
+        objToc.Load(mstrDocs & "/KB_Favorites/KB_TOC.xml")
+        Assert.Equal(SET_NAME & "@kb@KB_Help@kb@Navigating Content@kb@Searching", objToc.SelectSingleNode("//Book[Book_Name='Searching']/Book_File[@type='FullLink']").InnerText)
+        Assert.Equal({"Searching", "Glossary"}, Texts(Tree.Nodes(0).Nodes(0).Nodes))
+
+        mlstPages.Clear()
+        Tree.SelectedNode = Tree.Nodes(0).Nodes(0).Nodes(0)
+        Assert.Equal({Page("searching.htm") & "|"}, mlstPages)
+
+        ' A change made on the Favorites tab: KB_Master has the tree reload My Favorites.
+        Assert.True(New CFavOCXRepository().DeleteNode("Fav1"))
+        mobjTree.ReloadFavorites()
+        Assert.Equal({"Glossary"}, Texts(Tree.Nodes(0).Nodes(0).Nodes))
+    End Sub
+
+    ' Copy Reference Link puts the node's link, with the bookset's acronym, on the clipboard.
+    <Fact>
+    Public Sub CopyReferenceLinkCopiesTheAcronymLink()
+        SelectNode("Search Options")
+        Click("mnuCopy")
+
+        Assert.Equal("KBT@kb@KB_Help@kb@Navigating Content@kb@Searching@kb@Search Options", Clipboard.GetText())
+    End Sub
+
+    ' Help opens "Navigating Content" of the help book, or "Bookset Content Cannot be Found"
+    ' when that page is missing.
+    <Fact>
+    Public Sub HelpOpensTheHelpPage()
+        Click("mnuHelp")
+        File.Delete(Page("navigating.htm").Replace("\", "/"))
+        Click("mnuHelp")
+
+        Assert.Equal({Page("navigating.htm") & "|", Page("notfound.htm") & "|"}, mlstPages)
+    End Sub
+
+    <Fact>
+    Public Sub CloseAllCollapsesTheTree()
+        SelectNode("Searching")
+        Click("mnuCloseAll")
+
+        Assert.False(Tree.Nodes.Cast(Of TreeNode)().Any(Function(n) n.IsExpanded))
+    End Sub
+
+    ' ExpandTree opens the tree down to a link (acronym form), selects its node and opens its page.
+    <Fact>
+    Public Sub ExpandTreeLocatesTheLink()
+        Assert.True(mobjTree.ExpandTree("KBT@kb@KB_Help@kb@Troubleshooting@kb@Favorites Link Not Found", False))
+
+        Assert.Equal("Favorites Link Not Found", Tree.SelectedNode.Text)
+        Assert.True(Node("Troubleshooting").IsExpanded)
+        Assert.Equal(Page("favnotfound.htm") & "|", mlstPages.Last())
+    End Sub
+
+    ' Next / Previous as KB_Master.MoveNextOrPrevious calls them, on the link of the page shown,
+    ' which the host gets from GetFullLinkFromPhysicalPath (the page's URL) after each navigation.
+    <Fact>
+    Public Sub NextAndPreviousStepThroughTheContents()
+        Dim strLinks As New List(Of String)
+        SelectNode("Navigating Content")
+
+        For Each strStep As String In {"NextNode", "NextNode", "PreviousNode"}
+            Dim astrShown() As String = mlstPages.Last().Split("|"c)
+            strLinks.Add(mobjTree.GetFullLinkFromPhysicalPath("file://" & astrShown(0).Replace("\", "/").Replace(" ", "%20") & astrShown(1)))
+            mobjTree.changenodebackcolor()
+            mobjTree.setglobalnode()
+            mobjTree.callShowInContents(strLinks.Last(), strStep)
+        Next
+
+        Assert.Equal({"KBT@kb@KB_Help@kb@Navigating Content", "KBT@kb@KB_Help@kb@Navigating Content@kb@Searching", "KBT@kb@KB_Help@kb@Navigating Content@kb@Searching#options"}, strLinks)
+        Assert.Equal({Page("navigating.htm") & "|", Page("searching.htm") & "|", Page("searching.htm") & "|#options", Page("searching.htm") & "|"}, mlstPages)
+        Assert.Equal("Searching", Tree.SelectedNode.Text)
+    End Sub
+
+    ' The preferences the KB_Master pane passes on: font, background colour, icons.
+    <Fact>
+    Public Sub FontColorAndImagesChangeTheTree()
+        mobjTree.ChangeFont(12, "Arial", True, False)
+        mobjTree.ChangeColor(255)
+        mobjTree.AssignImages(False)
+
+        Assert.Equal(12, Tree.Font.Size)
+        Assert.True(Tree.Font.Bold)
+        Assert.Equal(Drawing.Color.Red.ToArgb(), mobjTree.BackColor.ToArgb())
+        Assert.Null(Tree.ImageList)
+
+        mobjTree.AssignImages(True)
+        Assert.NotNull(Tree.ImageList)
+        Assert.Equal(2, Tree.Nodes(1).ImageIndex)
+    End Sub
+End Class
