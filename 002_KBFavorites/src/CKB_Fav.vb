@@ -2665,8 +2665,9 @@ Public Class CKB_Fav
 
             ' The tree's path separator is set to "@kb@" so that a node's FullPath has the same
             ' form as the link. Example: book "User Guide" and rest "Intro@kb@Setup" give "User
-            ' Guide@kb@Intro@kb@Setup".
+            ' Guide@kb@Intro@kb@Setup". A link to a book alone is the book's name.
             sCompleteLink = sleftFullLink & "@kb@" & vsFullLink
+            If vsFullLink = "" Then sCompleteLink = sleftFullLink
 
             With tvfav
                 .PathSeparator = "@kb@"         ' Set path separator as soft link

@@ -369,6 +369,8 @@ Public Class KBFavoritesTests
             Assert.Equal("Install", Tree().SelectedNode.Text)
             Assert.Equal(Page(Fav("g1\setup.htm\setup.htm"), "#step"), mcolPages.Last())
             Assert.Equal("H2", mobjFav.GetNodeLevel())
+            mobjFav.ExpandTree("Fav2")
+            Assert.Equal("Spec", Tree().SelectedNode.Text)
             mobjFav.ExpandTree("Fav1@kb@Nothing")
             Assert.Equal({"This topic does not appear in your favorites."}, objAnswer.Messages)
         End Using

@@ -81,13 +81,8 @@ Public Class KBMasterTests
     End Function
 
     ' The first node (depth first) with this text.
-    Private Function Node(ByVal vstrText As String, Optional ByVal vobjNodes As TreeNodeCollection = Nothing) As TreeNode
-        For Each objNode As TreeNode In If(vobjNodes, Tree.Nodes)
-            If objNode.Text = vstrText Then Return objNode
-            Dim objFound As TreeNode = Node(vstrText, objNode.Nodes)
-            If objFound IsNot Nothing Then Return objFound
-        Next
-        Return Nothing
+    Private Function Node(ByVal vstrText As String) As TreeNode
+        Return FindNode(Tree.Nodes, vstrText)
     End Function
 
     Private Function Page(ByVal vstrFile As String) As String

@@ -48,13 +48,8 @@ Public Class KBTreeTests
     End Property
 
     ' The first node (depth first) with this text.
-    Private Function Node(ByVal vstrText As String, Optional ByVal vobjNodes As TreeNodeCollection = Nothing) As TreeNode
-        For Each objNode As TreeNode In If(vobjNodes, Tree.Nodes)
-            If objNode.Text = vstrText Then Return objNode
-            Dim objFound As TreeNode = Node(vstrText, objNode.Nodes)
-            If objFound IsNot Nothing Then Return objFound
-        Next
-        Return Nothing
+    Private Function Node(ByVal vstrText As String) As TreeNode
+        Return FindNode(Tree.Nodes, vstrText)
     End Function
 
     Private Shared Function Texts(ByVal vobjNodes As TreeNodeCollection) As String()

@@ -85,4 +85,14 @@ Public Module TestRegistry
     Public Function BuiltClient() As String
         BuiltClient = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(TestRegistry).Assembly.Location), "..", "..", "..", "..", "Client"))
     End Function
+
+    ' The first node (depth first) of a tree with this text; Nothing when there is none.
+    Public Function FindNode(ByVal vobjNodes As TreeNodeCollection, ByVal vstrText As String) As TreeNode
+        For Each objNode As TreeNode In vobjNodes
+            If objNode.Text = vstrText Then Return objNode
+            FindNode = FindNode(objNode.Nodes, vstrText)
+            If FindNode IsNot Nothing Then Exit Function
+        Next
+        Return Nothing
+    End Function
 End Module
