@@ -22,7 +22,7 @@ namespace Honeywell.KBProvider
         internal const	string		strREGISTRYKEY				= @"SOFTWARE\Honeywell\PST\Knowledge Builder";
         internal const	string		strCLIENT					= "Client";
         internal const	string		strBIN						= "Bin";
-        internal const	string		strBACKSLASH				= @"\";
+        internal static readonly string strBACKSLASH = Path.DirectorySeparatorChar.ToString();   // "\" on Windows
         internal const	string		strKBDEVELOPER				= "KBDeveloper";
         internal const	string		strKB_DEVELOPER				= "KB_Developer";
         internal const	string		strKBBACKUPRESTORE			= "KBBackupRestore";

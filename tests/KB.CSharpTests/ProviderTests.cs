@@ -38,13 +38,14 @@ namespace KB.CSharpTests
 			Directory.Delete(Path.GetDirectoryName(mstrBin), true);
 		}
 
-		// A tiny tool in Client\Bin: it writes its process id to "<name>.exe.ran" and waits.
+		// A tiny tool in Client\Bin: it writes its process id to "<name>.exe.ran" in the folder it
+		// loads its assemblies from (its application base) and waits.
 		private void PutTool(string strName)
 		{
 			CompilerParameters objParams = new CompilerParameters { GenerateExecutable = true, OutputAssembly = Path.Combine(mstrBin, strName + ".exe") };
 			objParams.ReferencedAssemblies.Add("System.dll");
 			CompilerResults objResults = new CSharpCodeProvider().CompileAssemblyFromSource(objParams,
-				"class P { static void Main() { System.IO.File.WriteAllText(System.Reflection.Assembly.GetEntryAssembly().Location + \".ran\", System.Diagnostics.Process.GetCurrentProcess().Id.ToString()); System.Threading.Thread.Sleep(60000); } }");
+				"class P { static void Main() { System.IO.File.WriteAllText(System.AppDomain.CurrentDomain.BaseDirectory + System.IO.Path.GetFileName(System.Reflection.Assembly.GetEntryAssembly().Location.Replace('\\\\', '/')) + \".ran\", System.Diagnostics.Process.GetCurrentProcess().Id.ToString()); System.Threading.Thread.Sleep(60000); } }");
 			Assert.False(objResults.Errors.HasErrors);
 		}
 
