@@ -12,6 +12,8 @@ Module SurfPrint
         Dim strLine As String
         Dim objMatch As Match
         Dim intPos As Integer
+        Dim strLog As String
+        Dim objLock As FileStream = Nothing
 
         strArgs = Join(Environment.GetCommandLineArgs().Skip(1).ToArray(), " ")
         ' A switch is "/S", "/F" or "/1" to "/4" at the start or after a space.
@@ -29,7 +31,18 @@ Module SurfPrint
             strFiles = "|" & Trim(Mid(strArgs, InStrRev(strArgs, "/4") + 2))
         End If
         ' Started as "...\Bin\SurfPrint.exe", its own path may hold backslashes, which are no separator here.
-        File.AppendAllText(Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location.Replace("\"c, "/"c)), "SurfPrint.log"), strSwitches & strFiles & Environment.NewLine)
+        strLog = Path.Combine(Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location.Replace("\"c, "/"c)), "SurfPrint.log")
+        ' Requests come at once (Print Entire Book starts three) and an append is a seek to the end
+        ' and a write: the lock file lets one request append at a time.
+        Do While objLock Is Nothing
+            Try
+                objLock = New FileStream(strLog & ".lock", FileMode.CreateNew, FileAccess.Write, FileShare.None, 1, FileOptions.DeleteOnClose)
+            Catch ex As IOException
+                Threading.Thread.Sleep(20)
+            End Try
+        Loop
+        File.AppendAllText(strLog, strSwitches & strFiles & Environment.NewLine)
+        objLock.Close()
     End Sub
 
 End Module
