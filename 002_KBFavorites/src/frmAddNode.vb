@@ -473,13 +473,13 @@ Partial Friend Class frmAddNode
                 If Not objTreeNode Is Nothing Then
                     If Not objTreeNode Is Nothing Then
                         intDocIndex = objTreeNode.Index
-                        ' Steps by index through mobjTreeNodes, taking each next index from
-                        ' NextNode. The loop ends at the last sibling or at a missing node, and a
-                        ' name match raises 3037. The comparison is exact and case-sensitive
+                        ' Steps by index through the start node's siblings, taking each next index
+                        ' from NextNode. The loop ends at the last sibling or at a missing node, and
+                        ' a name match raises 3037. The comparison is exact and case-sensitive
                         ' against the trimmed name.
                         Do While True
-                            ' Get a reference to the tree node
-                            objTreeNode = mobjTreeNodes.Item(intDocIndex)
+                            ' Get a reference to the tree node (a child's siblings for case 1)
+                            objTreeNode = If(objTreeNode.Parent Is Nothing, mobjTreeNodes, objTreeNode.Parent.Nodes).Item(intDocIndex)
 
                             ' This is how we skip over a node
                             ' if for some reason it is blank.

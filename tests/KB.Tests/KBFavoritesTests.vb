@@ -246,27 +246,29 @@ Public Class KBFavoritesTests
     End Sub
 
     ' Refused with their messages, the dialog staying open: a name with ".", a name that a
-    ' sibling has, a missing document, a book XML browsed; Escape then cancels.
+    ' sibling or, within the selection, a child has, a missing document, a book XML browsed; Escape then cancels.
     <Fact>
     Public Sub AddRefusesBadNamesAndDuplicates()
         LoadFavorites()
         Dim strDoc As String = Path.Combine(NewTempFolder(), "a.txt")
         File.WriteAllText(strDoc, "a")
         File.WriteAllText(Path.Combine(Path.GetDirectoryName(strDoc), "BOOK_x.xml"), "<a/>")
-        [Select]("Spec")
+        [Select]("Guide")
         Using objAnswer As New DialogAnswerer(DialogResult.OK, Steps(
                 Fill(strDoc, True, "a.b", "optRootOfFav"),
                 Fill(strDoc, True, "Searching", "optAtSameLevel"),
+                Fill(strDoc, True, "Sheet", "optWithinCurSel"),
                 Fill(strDoc & "x", True, "New", "optRootOfFav"),
                 [Step]("frmAddNode", Sub(f) Find(Of Button)(f, "cmdBrowse").PerformClick()),
                 [Step]("DialogForm", Sub(f) AnswerFileDialog(f, Path.Combine(Path.GetDirectoryName(strDoc), "BOOK_x.xml"))),
                 [Step]("frmAddNode", Sub(f) Raise(f, "OnKeyDown", New KeyEventArgs(Keys.Escape)))))
             Click("cmdAdd")
-            Assert.Equal(4, objAnswer.Messages.Count)
+            Assert.Equal(5, objAnswer.Messages.Count)
             Assert.Contains("The name cannot contain the character "".""", objAnswer.Messages(0))
             Assert.Contains("A favorite with this name already exists", objAnswer.Messages(1))
-            Assert.Contains("does not exist", objAnswer.Messages(2))
-            Assert.Contains("Book files (BOOK_*.xml) cannot be added", objAnswer.Messages(3))
+            Assert.Contains("A favorite with this name already exists", objAnswer.Messages(2))
+            Assert.Contains("does not exist", objAnswer.Messages(3))
+            Assert.Contains("Book files (BOOK_*.xml) cannot be added", objAnswer.Messages(4))
         End Using
         Assert.Equal({"Guide", "Spec", "Searching"}, Texts(Tree().Nodes))
         Assert.Equal(3, Xml("KB_TOC.xml", "//Book").Length)
