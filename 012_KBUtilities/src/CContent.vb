@@ -7,7 +7,7 @@ Public Class CContent
     ' 007 KB_TreeView), so the default, True, shows them.
     Public Property HideIcons() As Boolean
         Get
-            HideIcons = ReadBoolean("HideIcons", True)
+            HideIcons = CLoadConfig.GetBoolean(SECTION, "HideIcons", True)
         End Get
         Set(ByVal Value As Boolean)
             CLoadConfig.SetValue(SECTION, "HideIcons", CStr(Value))
@@ -17,7 +17,7 @@ Public Class CContent
     ' Stored as given; default False.
     Public Property HideFavorites() As Boolean
         Get
-            HideFavorites = ReadBoolean("HideFavorites", False)
+            HideFavorites = CLoadConfig.GetBoolean(SECTION, "HideFavorites", False)
         End Get
         Set(ByVal Value As Boolean)
             CLoadConfig.SetValue(SECTION, "HideFavorites", CStr(Value))
@@ -60,10 +60,6 @@ Public Class CContent
         Catch ex As Exception
             strFormatDate = vstrDate
         End Try
-    End Function
-
-    Private Function ReadBoolean(ByVal vstrName As String, ByVal vblnDefault As Boolean) As Boolean
-        If Not Boolean.TryParse(CLoadConfig.GetValue(SECTION, vstrName, ""), ReadBoolean) Then ReadBoolean = vblnDefault
     End Function
 
 End Class

@@ -23,7 +23,7 @@ Public Class CFavorites
     ' True hides the favourites icons; default False.
     Public Property HideIcons() As Boolean
         Get
-            If Not Boolean.TryParse(CLoadConfig.GetValue(SECTION, "HideIcons", ""), HideIcons) Then HideIcons = False
+            HideIcons = CLoadConfig.GetBoolean(SECTION, "HideIcons", False)
         End Get
         Set(ByVal Value As Boolean)
             CLoadConfig.SetValue(SECTION, "HideIcons", CStr(Value))

@@ -36,6 +36,16 @@ Public Class CLoadConfig
         End Try
     End Function
 
+    ' The stored Boolean of vstrSection/vstrName, or vblnDefault when it is absent or not one.
+    Public Shared Function GetBoolean(ByVal vstrSection As String, ByVal vstrName As String, ByVal vblnDefault As Boolean) As Boolean
+        If Not Boolean.TryParse(GetValue(vstrSection, vstrName, ""), GetBoolean) Then GetBoolean = vblnDefault
+    End Function
+
+    ' The stored Integer of vstrSection/vstrName, or vintDefault when it is absent or not one.
+    Public Shared Function GetInteger(ByVal vstrSection As String, ByVal vstrName As String, ByVal vintDefault As Integer) As Integer
+        If Not Integer.TryParse(GetValue(vstrSection, vstrName, ""), GetInteger) Then GetInteger = vintDefault
+    End Function
+
     ' Stores vstrValue as vstrSection/vstrName and saves the file.
     Public Shared Sub SetValue(ByVal vstrSection As String, ByVal vstrName As String, ByVal vstrValue As String)
         Dim objDoc As XmlDocument

@@ -20,7 +20,7 @@ Public Class COptions
     ' Never 0: a missing, unreadable or non-positive size gives the default.
     Public Property FontSize() As Integer
         Get
-            FontSize = ReadInteger("FontSize", DEFAULT_SIZE)
+            FontSize = CLoadConfig.GetInteger(SECTION, "FontSize", DEFAULT_SIZE)
             If FontSize <= 0 Then FontSize = DEFAULT_SIZE
         End Get
         Set(ByVal Value As Integer)
@@ -31,7 +31,7 @@ Public Class COptions
     ' 0 Regular, 1 Bold, 2 Italic, 3 Bold and Italic.
     Public Property FontStyle() As Integer
         Get
-            FontStyle = ReadInteger("FontStyle", 0)
+            FontStyle = CLoadConfig.GetInteger(SECTION, "FontStyle", 0)
         End Get
         Set(ByVal Value As Integer)
             CLoadConfig.SetValue(SECTION, "FontStyle", CStr(Value))
@@ -41,15 +41,11 @@ Public Class COptions
     ' An OLE colour.
     Public Property BackgroundColor() As Integer
         Get
-            BackgroundColor = ReadInteger("BackgroundColor", DEFAULT_COLOR)
+            BackgroundColor = CLoadConfig.GetInteger(SECTION, "BackgroundColor", DEFAULT_COLOR)
         End Get
         Set(ByVal Value As Integer)
             CLoadConfig.SetValue(SECTION, "BackgroundColor", CStr(Value))
         End Set
     End Property
-
-    Private Function ReadInteger(ByVal vstrName As String, ByVal vintDefault As Integer) As Integer
-        If Not Integer.TryParse(CLoadConfig.GetValue(SECTION, vstrName, ""), ReadInteger) Then ReadInteger = vintDefault
-    End Function
 
 End Class

@@ -18,7 +18,7 @@ Public Class CSearch
     ' Default False.
     Public Property MatchCase() As Boolean
         Get
-            MatchCase = ReadBoolean("MatchCase", False)
+            MatchCase = CLoadConfig.GetBoolean(SECTION, "MatchCase", False)
         End Get
         Set(ByVal Value As Boolean)
             CLoadConfig.SetValue(SECTION, "MatchCase", CStr(Value))
@@ -28,7 +28,7 @@ Public Class CSearch
     ' Default False.
     Public Property ExactPhrase() As Boolean
         Get
-            ExactPhrase = ReadBoolean("ExactPhrase", False)
+            ExactPhrase = CLoadConfig.GetBoolean(SECTION, "ExactPhrase", False)
         End Get
         Set(ByVal Value As Boolean)
             CLoadConfig.SetValue(SECTION, "ExactPhrase", CStr(Value))
@@ -38,7 +38,7 @@ Public Class CSearch
     ' KB_SearchOCX.enumMultiWordSearchOption as a number; default 0.
     Public Property MultiWordSearch() As Integer
         Get
-            If Not Integer.TryParse(CLoadConfig.GetValue(SECTION, "MultiWordSearch", ""), MultiWordSearch) Then MultiWordSearch = 0
+            MultiWordSearch = CLoadConfig.GetInteger(SECTION, "MultiWordSearch", 0)
         End Get
         Set(ByVal Value As Integer)
             CLoadConfig.SetValue(SECTION, "MultiWordSearch", CStr(Value))
@@ -48,7 +48,7 @@ Public Class CSearch
     ' Default True.
     Public Property ShowResultGrid() As Boolean
         Get
-            ShowResultGrid = ReadBoolean("ShowResultGrid", True)
+            ShowResultGrid = CLoadConfig.GetBoolean(SECTION, "ShowResultGrid", True)
         End Get
         Set(ByVal Value As Boolean)
             CLoadConfig.SetValue(SECTION, "ShowResultGrid", CStr(Value))
@@ -58,7 +58,7 @@ Public Class CSearch
     ' Default False.
     Public Property ShowHitResultByRelease() As Boolean
         Get
-            ShowHitResultByRelease = ReadBoolean("ShowHitResultByRelease", False)
+            ShowHitResultByRelease = CLoadConfig.GetBoolean(SECTION, "ShowHitResultByRelease", False)
         End Get
         Set(ByVal Value As Boolean)
             CLoadConfig.SetValue(SECTION, "ShowHitResultByRelease", CStr(Value))
@@ -68,7 +68,7 @@ Public Class CSearch
     ' Default True.
     Public Property ShowKeywordIndexGrid() As Boolean
         Get
-            ShowKeywordIndexGrid = ReadBoolean("ShowKeywordIndexGrid", True)
+            ShowKeywordIndexGrid = CLoadConfig.GetBoolean(SECTION, "ShowKeywordIndexGrid", True)
         End Get
         Set(ByVal Value As Boolean)
             CLoadConfig.SetValue(SECTION, "ShowKeywordIndexGrid", CStr(Value))
@@ -78,15 +78,11 @@ Public Class CSearch
     ' An OLE colour; default 255 (red).
     Public Property HitHighlightColor() As Integer
         Get
-            If Not Integer.TryParse(CLoadConfig.GetValue(SECTION, "HitHighlightColor", ""), HitHighlightColor) Then HitHighlightColor = &HFF
+            HitHighlightColor = CLoadConfig.GetInteger(SECTION, "HitHighlightColor", &HFF)
         End Get
         Set(ByVal Value As Integer)
             CLoadConfig.SetValue(SECTION, "HitHighlightColor", CStr(Value))
         End Set
     End Property
-
-    Private Function ReadBoolean(ByVal vstrName As String, ByVal vblnDefault As Boolean) As Boolean
-        If Not Boolean.TryParse(CLoadConfig.GetValue(SECTION, vstrName, ""), ReadBoolean) Then ReadBoolean = vblnDefault
-    End Function
 
 End Class
