@@ -740,6 +740,12 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 
         KB_TreeView.changenodebackcolor()
     End Sub
+    ' used by the delivery engine after a navigation: the full link of the page shown (its
+    ' address as the browser reports it), which the tree records as the current page.
+    Public Function GetFullLinkFromPhysicalPath(ByVal strpath As String) As String
+
+        GetFullLinkFromPhysicalPath = KB_TreeView.GetFullLinkFromPhysicalPath(strpath)
+    End Function
     Private Sub KB_Favorites_evtUpdateFavorites(ByVal Sender As Object, ByVal e As System.EventArgs) Handles KB_Favorites.evtUpdateFavorites
         Try
             KB_TreeView.ReloadFavorites()

@@ -2567,9 +2567,13 @@ GoFurthertoNext:
             ' function returns Nothing.
             If InStr(1, strpath, "KB_Favorites", CompareMethod.Text) = 0 And intSearchBookContents = 0 And intSearchContacts = 0 And intSearchNotices = 0 Then
 
-                strpath = Strings.Right(strpath, (Len(strpath) - 8))
+                ' Drops "file:///"; a path with no drive letter ("file:///srv/kb/...") keeps its
+                ' root "/".
+                strpath = Strings.Right(strpath, (Len(strpath) - IIf(Mid(strpath, 10, 1) = ":", 8, 7)))
                 strpath = strpath.Replace("%20", " ")
                 strpath = strpath.Replace("/", "\")
+                ' The server's part as the tree writes it (gstrKBServer may hold "/").
+                strpath = Replace(strpath, Replace(gstrKBServer, "/", "\"), gstrKBServer, 1, 1, CompareMethod.Text)
                 ' Stored with the bookmark so that AfterSelect can compare it with the file and
                 ' bookmark of a selected node.
                 gstrcurrentfilelocation = strpath

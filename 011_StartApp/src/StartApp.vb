@@ -23,5 +23,8 @@ Module StartApp
 
     Private Sub mobjMaster_navigatepage(ByVal spath As String, ByVal sbookmark As String) Handles mobjMaster.navigatepage
         mobjBrowser.Navigate(spath & sbookmark)
+        ' As a browser host does after a navigation: the page's address ("file:///...") tells
+        ' the Contents tab which page is shown, for the previous and next topic.
+        mobjMaster.GetFullLinkFromPhysicalPath(New Uri(spath).AbsoluteUri & sbookmark)
     End Sub
 End Module

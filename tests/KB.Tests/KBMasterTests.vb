@@ -263,10 +263,6 @@ Public Class KBMasterTests
 
         Assert.True(mobjMaster.ExpandTree("KBT@kb@KB_Help@kb@Navigating Content"))
         Assert.Equal(Page("navigating.htm") & "|", mlstPages.Last())
-        Dim objTreeView As KB_Tree.KB_TreeView = Part(Of KB_Tree.KB_TreeView)("KB_TreeView")
-        mobjMaster.MoveNextOrPrevious(objTreeView.GetFullLinkFromPhysicalPath("file://" & Page("navigating.htm").Replace("\", "/").Replace(" ", "%20")), "NextNode")
-        Assert.Equal(Page("searching.htm") & "|", mlstPages.Last())
-        Assert.Equal("Searching", Tree.SelectedNode.Text)
         mobjMaster.changenodebackcolor()
         Assert.Equal(Color.White, Tree.SelectedNode.BackColor)
 
@@ -284,6 +280,33 @@ Public Class KBMasterTests
         mobjMaster.WebBrowserControl = objBrowser
         Assert.Same(objBrowser, GetType(KB_Search.KB_SearchOCX).GetField("mobjWebBrowser", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Part(Of Object)("KB_SearchOCX")))
         mobjMaster.stopSearch()
+        Assert.Empty(mobjAnswerer.Messages)
+    End Sub
+
+    ' Previous and next topic as the delivery engine joins the pane: its navigatepage handler
+    ' hands each page opened back as the browser's address, whose link the host then uses. A
+    ' topic opened in the Favorites tab and shown in the Contents tab is opened once by
+    ' ExpandTree, not again by the selection of its node.
+    <Fact>
+    Public Sub NextAndPreviousStepFromThePageShown()
+        Dim objStartApp As Type = Assembly.Load("StartApp").GetType("StartApp.StartApp")
+        Dim objShownLink As Func(Of String) = Function() mobjMaster.GetFullLinkFromPhysicalPath(New Uri(mlstPages.Last().Split("|"c)(0)).AbsoluteUri & mlstPages.Last().Split("|"c)(1))
+        objStartApp.GetField("mobjBrowser", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, New WebBrowser)
+        objStartApp.GetProperty("mobjMaster", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, mobjMaster)
+        Try
+            Shown(FavTree)
+            mlstPages.Clear()
+            FavTree.SelectedNode = FavTree.Nodes(1)
+            Assert.True(mobjMaster.ExpandTree("KBT@kb@KB_Help@kb@Glossary"))
+            Assert.Equal("KBT@kb@KB_Help@kb@Glossary", objShownLink())
+            mobjMaster.MoveNextOrPrevious(objShownLink(), "NextNode")
+            mobjMaster.MoveNextOrPrevious(objShownLink(), "NextNode")
+            mobjMaster.MoveNextOrPrevious(objShownLink(), "PreviousNode")
+        Finally
+            objStartApp.GetProperty("mobjMaster", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
+        End Try
+        Assert.Equal({Page("glossary.xml") & "|", Page("glossary.xml") & "|", Page("readme.txt") & "|", Page("notfound.htm") & "|", Page("readme.txt") & "|"}, mlstPages)
+        Assert.Equal("Read Me", Tree.SelectedNode.Text)
         Assert.Empty(mobjAnswerer.Messages)
     End Sub
 
