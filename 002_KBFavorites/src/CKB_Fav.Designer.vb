@@ -64,7 +64,7 @@ Partial Class CKB_Fav
         '
         'cmdRename
         '
-        Me.cmdRename.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.cmdRename.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.cmdRename.BackColor = System.Drawing.SystemColors.Control
         Me.cmdRename.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmdRename.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -79,7 +79,7 @@ Partial Class CKB_Fav
         '
         'cmdDelete
         '
-        Me.cmdDelete.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.cmdDelete.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.cmdDelete.BackColor = System.Drawing.SystemColors.Control
         Me.cmdDelete.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmdDelete.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -94,7 +94,7 @@ Partial Class CKB_Fav
         '
         'cmdAdd
         '
-        Me.cmdAdd.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.cmdAdd.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.cmdAdd.BackColor = System.Drawing.SystemColors.Control
         Me.cmdAdd.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmdAdd.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -109,7 +109,7 @@ Partial Class CKB_Fav
         '
         'cmdPromote
         '
-        Me.cmdPromote.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdPromote.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmdPromote.BackColor = System.Drawing.SystemColors.Control
         Me.cmdPromote.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmdPromote.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -124,7 +124,7 @@ Partial Class CKB_Fav
         '
         'cmdDemote
         '
-        Me.cmdDemote.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdDemote.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmdDemote.BackColor = System.Drawing.SystemColors.Control
         Me.cmdDemote.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmdDemote.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -139,7 +139,7 @@ Partial Class CKB_Fav
         '
         'cmdMoveUp
         '
-        Me.cmdMoveUp.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdMoveUp.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmdMoveUp.BackColor = System.Drawing.SystemColors.Control
         Me.cmdMoveUp.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmdMoveUp.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -154,7 +154,7 @@ Partial Class CKB_Fav
         '
         'cmdMoveDown
         '
-        Me.cmdMoveDown.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cmdMoveDown.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.cmdMoveDown.BackColor = System.Drawing.SystemColors.Control
         Me.cmdMoveDown.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmdMoveDown.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -187,7 +187,7 @@ Partial Class CKB_Fav
         '
         'frmNavigate
         '
-        Me.frmNavigate.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.frmNavigate.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.frmNavigate.Controls.Add(Me.cmdPromote)
         Me.frmNavigate.Controls.Add(Me.cmdDemote)
         Me.frmNavigate.Controls.Add(Me.cmdMoveUp)

@@ -1321,7 +1321,7 @@ Public Class CKB_Fav
     '@param   robjSrcNode
     '@param   robjDstNode
     '*
-    Private Sub SwapChilds(ByRef robjSrcNode As TreeNode, ByRef robjDstNode As TreeNode)
+    Private Sub SwapChilds(ByVal robjSrcNode As TreeNode, ByVal robjDstNode As TreeNode)
         ' Swaps two sibling nodes by inserting a clone of each at the other's index and removing
         ' the original. The TOC XML is not touched, so callers change the repository first and
         ' call this only if that succeeds. After the swap, the source clone is selected.

@@ -330,6 +330,27 @@ Public Class KBFavoritesTests
         Assert.Equal(2, mintUpdates)
     End Sub
 
+    ' The moved node stays selected, so a second move needs no new click on it.
+    <Fact>
+    Public Sub MoveUpTwiceKeepsTheSelection()
+        LoadFavorites()
+        [Select]("Searching")
+        Click("cmdMoveUp")
+        Click("cmdMoveUp")
+        Assert.Equal({"Searching", "Guide", "Spec"}, Xml("KB_TOC.xml", "//Book_Name"))
+        Assert.Same(Tree().Nodes(0), Tree().SelectedNode)
+    End Sub
+
+    ' At KB_Master's size and after its font change, the organize buttons keep their designed
+    ' places in their frames, below the captions.
+    <Fact>
+    Public Sub OrganizeButtonsKeepTheirPlacesInTheFrames()
+        NewControl()
+        mobjFav.Size = New Drawing.Size(302, 608)
+        mobjFav.ChangeFont(8, "Arial", False, False)
+        Assert.Equal({40, 64, 88, 16, 36, 36, 68, 68}, {"cmdAdd", "cmdDelete", "cmdRename", "frmNavigate", "cmdPromote", "cmdDemote", "cmdMoveUp", "cmdMoveDown"}.Select(Function(s) mobjFav.Controls.Find(s, True)(0).Top))
+    End Sub
+
     ' Promote moves a heading with its children one level up, after its parent's siblings;
     ' demote puts it back under its previous sibling, selected.
     <Fact>
