@@ -566,6 +566,9 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 	''' </summary>
 	Private Sub changecolor(ByVal lngcolor As Integer)
 		Try
+            ' Mono's FromOle does not map the OLE system colours (&H80000000 plus an index): the
+            ' default, the button face colour, is passed on as that system colour's RGB value.
+            If lngcolor = &H8000000F Then lngcolor = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)
 			Me.grbKnowledgeInfo.BackColor = System.Drawing.ColorTranslator.FromOle(lngcolor)
 			Me.lblbackgroundColor.BackColor = System.Drawing.ColorTranslator.FromOle(lngcolor)
 			Me.TabControl.BackColor = System.Drawing.ColorTranslator.FromOle(lngcolor)

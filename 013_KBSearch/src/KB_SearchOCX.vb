@@ -67,7 +67,7 @@ Public Class KB_SearchOCX
     End Sub
 
 #Region "Properties..."
-    ' The search text is one index entry, not a list of words.
+    ' The topics hold the words of the search text as that phrase (in their page's text).
     Public Property ExactPhrase() As Boolean
         Get
             ExactPhrase = chkExactPhrase.Checked
@@ -217,13 +217,9 @@ Public Class KB_SearchOCX
                 Exit Sub
             End If
 
-            ' ExactPhrase keeps the text whole; else each word is looked up.
-            If ExactPhrase Then
-                astrWords = New String() {Trim(vstrSearchWord)}
-            Else
-                astrWords = Split(Trim(vstrSearchWord), " ")
-                astrWords = Array.FindAll(astrWords, Function(s) s <> "")
-            End If
+            ' Each word is looked up (the index holds single words).
+            astrWords = Split(Trim(vstrSearchWord), " ")
+            astrWords = Array.FindAll(astrWords, Function(s) s <> "")
 
             mblnStopSearch = False
             mlngPrevIndex = -1
@@ -287,9 +283,12 @@ Public Class KB_SearchOCX
 #End Region
 
 #Region "Search..."
-    ' Adds the topics of one bookset that hold the words (all of them, or any with mwsAnyWord).
+    ' Adds the topics of one bookset that hold the words (all of them, or any with mwsAnyWord;
+    ' with ExactPhrase all of them, as that phrase in the page).
     Private Sub SearchKB(ByVal vstrKB As String, ByVal vastrWords() As String)
         Dim strFolder As String
+        Dim strPath As String
+        Dim strBookmark As String
         Dim dicHits As New Dictionary(Of String, Integer)
         Dim dicWords As New Dictionary(Of String, Integer)
         Dim dicTitles As Dictionary(Of String, String())
@@ -313,7 +312,7 @@ Public Class KB_SearchOCX
 
         dicTitles = gdicTitles(strFolder)
         For Each strFile As String In dicHits.Keys
-            If MultiWordSearch = enumMultiWordSearchOption.mwsAllWords And dicWords(strFile) < vastrWords.Length Then Continue For
+            If (MultiWordSearch = enumMultiWordSearchOption.mwsAllWords Or ExactPhrase) And dicWords(strFile) < vastrWords.Length Then Continue For
             objResult = New CSearchResult
             objResult.KB = vstrKB
             objResult.DocPath = strFile
@@ -324,6 +323,10 @@ Public Class KB_SearchOCX
             Else
                 objResult.Title = Mid(strFile, InStrRev(strFile, "\") + 1)
                 objResult.Link = ""
+            End If
+            If ExactPhrase Then
+                GetDocument(objResult, strPath, strBookmark)
+                If Not gblnHoldsPhrase(strPath, Join(vastrWords, " "), MatchCase) Then Continue For
             End If
             mcolResults.Add(objResult)
         Next

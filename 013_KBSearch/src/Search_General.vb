@@ -191,6 +191,19 @@ Module Search_General
         Next
     End Function
 
+    ' True when the document's text (tags dropped, entities decoded, white space folded) holds
+    ' the phrase between word boundaries; vblnMatchCase compares its case too.
+    Public Function gblnHoldsPhrase(ByVal vstrFile As String, ByVal vstrPhrase As String, ByVal vblnMatchCase As Boolean) As Boolean
+        Dim strText As String
+        Dim intOptions As RegexOptions = RegexOptions.None
+
+        If Not File.Exists(vstrFile) Then Return False
+        strText = WebUtility.HtmlDecode(Regex.Replace(File.ReadAllText(vstrFile), "<[^>]*>", " "))
+        strText = Regex.Replace(strText, "\s+", " ")
+        If Not vblnMatchCase Then intOptions = RegexOptions.IgnoreCase
+        gblnHoldsPhrase = Regex.IsMatch(strText, "(?<!\w)" & Regex.Escape(vstrPhrase) & "(?!\w)", intOptions)
+    End Function
+
     ' The word file of vstrWord under a bookset's Search_Words folder, as the indexer names it.
     Private Function mstrWordFile(ByVal vstrFolder As String, ByVal vstrWord As String) As String
         mstrWordFile = vstrFolder & New KB_Utilities.cFavSearchWords().WordFile(vstrWord)

@@ -202,7 +202,7 @@ Public Class KBMasterTests
     End Sub
 
     ' Show icons is saved and given to the Contents and Favorites tabs; Restore Defaults saves
-    ' the default font and colour.
+    ' the default font and colour and shows that colour, the system's control colour.
     <Fact>
     Public Sub ShowIconsAndRestoreDefaults()
         Dim objOptions As New COptions
@@ -225,6 +225,8 @@ Public Class KBMasterTests
         Assert.Equal(3, mobjAnswerer.Messages.Count)
         Assert.Equal(8, objOptions.FontSize)
         Assert.Equal(&H8000000F, objOptions.BackgroundColor)
+        Assert.Equal(SystemColors.Control.ToArgb(), Part(Of TabPage)("tabContents").BackColor.ToArgb())
+        Assert.Equal(SystemColors.Control.ToArgb(), Tree.Parent.BackColor.ToArgb())
         Assert.Equal(8, Tree.Font.Size)
     End Sub
 

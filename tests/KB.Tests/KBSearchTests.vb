@@ -72,7 +72,7 @@ Public Class KBSearchTests
     End Sub
 
     ' MatchCase compares the case; several words must all be in a topic, or any with
-    ' mwsAnyWord; ExactPhrase looks the text up whole.
+    ' mwsAnyWord; ExactPhrase keeps the topics whose page holds them as that phrase.
     <Fact>
     Public Sub OptionsShapeTheMatch()
         Assert.Equal({"Favorites Link Not Found|" & SET_NAME & "|2", "Using Favorites Tab|" & SET_NAME & "|1"}, Topics("favorites"))
@@ -83,7 +83,10 @@ Public Class KBSearchTests
         mobjSearch.MultiWordSearch = KB_SearchOCX.enumMultiWordSearchOption.mwsAnyWord
         Assert.Equal(2, Topics("Check server").Length)
         mobjSearch.ExactPhrase = True
-        Assert.Empty(Topics("Check server"))
+        Assert.Equal({"Bookset Content Cannot be Found|" & SET_NAME & "|3"}, Topics("Check  the server"))
+        Assert.Empty(Topics("the Check server"))
+        mobjSearch.MatchCase = False
+        Assert.Equal(1, Topics("check THE Server").Length)
     End Sub
 
     ' Choosing a topic navigates to its document once; it can be added to the favourites by its link.
