@@ -1104,6 +1104,8 @@ L0:
                     strFilePath1 = strPath & strBookFile
                     ''retrieve the word form the book
                     Call FileProcessed(strBookFile)
+                    ' A TOC run has set the folder from Book_Folder; a lone book takes it from Book_Path.
+                    If mintTypeOfFile = 1 Then gstrBookFolder = Split(strBookPath, "\")(1)
                     ' The book's own file is indexed before any of its headings.
                     Call mGenerateWords(strFilePath1)
                     ''''KB Specific
@@ -1112,8 +1114,8 @@ L0:
                     strPathData = Split(strBookPath, "\")
                     ' Book_Path must hold at least two segments separated by "\". Example:
                     ' "PROJ\Intro" gives the folder "Intro". With no backslash, the index error is
-                    ' caught below and logged after the words of the book file have already been
-                    ' written.
+                    ' caught below and logged; in a TOC run, after the words of the book file have
+                    ' already been written.
                     strFolder = strPathData(1)
                     global_variables.gstrBookName = strBookName
                     ''where 2 parameters are Book Name and Book_Files(KB_Files, language)

@@ -34,7 +34,7 @@ Public Class CKBPrint
             On Error GoTo 0
             Exit Property
 sTypeErr:
-            Err.Raise(Number:="CKBPrint - Get sType ", Source:=Err.Description)
+            Err.Raise(Err.Number, "CKBPrint - Get sType ", Err.Description)
         End Get
         Set(ByVal Value As String)
             On Error GoTo sTypeErr:
@@ -42,7 +42,7 @@ sTypeErr:
             On Error GoTo 0
             Exit Property
 sTypeErr:
-            Err.Raise(Number:="CKBPrint - Set sType ", Source:=Err.Description)
+            Err.Raise(Err.Number, "CKBPrint - Set sType ", Err.Description)
         End Set
     End Property
 	
@@ -127,7 +127,7 @@ callPrintErr:
 
         Exit Sub
 callPrintPageErr:
-        Err.Raise(Number:="CKBPrint - callPrintPage ", Source:=Err.Description)
+        Err.Raise(Err.Number, "CKBPrint - callPrintPage ", Err.Description)
     End Sub
 
     ''' <summary>
@@ -205,7 +205,7 @@ callPrintPageErr:
 
         Exit Sub
 callPrintSectionErr:
-        Err.Raise(Number:="CKBPrint - callPrintSection ", Source:=Err.Description)
+        Err.Raise(Err.Number, "CKBPrint - callPrintSection ", Err.Description)
     End Sub
 	
     Private Sub CreatePrintPages(ByVal vstrProductName As String, ByVal vstrBookAcro As String)
@@ -316,7 +316,7 @@ callPrintSectionErr:
                 End If
             End If
         Catch ex As Exception
-            Err.Raise(Number:="CKBPrint - CreatePrintPages ", Source:=ex.Message)
+            Err.Raise(Err.Number, "CKBPrint - CreatePrintPages ", ex.Message)
         End Try
     End Sub
 
@@ -361,7 +361,7 @@ callPrintSectionErr:
         Next XMLNode
         Exit Sub
 CreateTableOfContentsErr:
-        Err.Raise(Number:="CKBPrint - CreateTableOfContents ", Source:=Err.Description)
+        Err.Raise(Err.Number, "CKBPrint - CreateTableOfContents ", Err.Description)
     End Sub
 
     Private Sub CreateHTMFileForTOC()
@@ -409,7 +409,7 @@ CreateTableOfContentsErr:
 		
 CreateHompageErr: 
         mvarsSingleFile = vbNullString
-        Err.Raise(Number:="CKBPrint - CreateHTMFileForTOC ", Source:=Err.Description)
+        Err.Raise(Err.Number, "CKBPrint - CreateHTMFileForTOC ", Err.Description)
 
     End Sub
 
@@ -457,7 +457,7 @@ CreateHompageErr:
 
 CreateHTMCoverPageErr:
         mvarsSingleFile = vbNullString
-        Err.Raise(Number:="CKBPrint - CreateHTMCoverPage ", Source:=Err.Description)
+        Err.Raise(Err.Number, "CKBPrint - CreateHTMCoverPage ", Err.Description)
 
     End Sub
 	
@@ -530,7 +530,7 @@ NodesToPrintErr1:
         objFSO.Close()
         Exit Function
 ASErr:
-        Err.Raise(Number:="CKBPrint - modCreateKBPrintSectionFile ", Source:=Err.Description)
+        Err.Raise(Err.Number, "CKBPrint - modCreateKBPrintSectionFile ", Err.Description)
     End Function
 	
 	Private Sub PrepareForPrint(ByRef strFileToPrint As String)
@@ -598,7 +598,7 @@ ASErr:
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
-            Err.Raise(Number:="CKBPrint - PrepareForPrint", Source:=ex.Message)
+            Err.Raise(Err.Number, "CKBPrint - PrepareForPrint", ex.Message)
 		End Try
 	End Sub
 	
@@ -630,7 +630,7 @@ ASErr:
                 MsgBox(objResource.getString("str" & (7038).ToString), vbOKOnly + vbInformation, "Knowledge Builder")
             End If
         Catch ex As Exception
-            Err.Raise(Number:="KB_Tree - CKBPrint::IsDefaulPrinter", Source:=ex.Message)
+            Err.Raise(Err.Number, "KB_Tree - CKBPrint::IsDefaulPrinter", ex.Message)
 		End Try
 	End Function
 End Class

@@ -24,8 +24,6 @@ Public Class clsFileCopy
         Dim fld As Scripting.Folder
 
         Try
-            ' Runs on the path passed in, before the dialog in modes 2 and 3 can replace it.
-            Call mConvertFileToUTF16(vstrSourceFile, "")
             If vintMode = 2 Or vintMode = 3 Then
                 frmUserInput.DefInstance.txtLevel.Text = vintLevel
                 frmUserInput.DefInstance.ShowDialog()
@@ -35,6 +33,8 @@ Public Class clsFileCopy
                 frmUserInput.DefInstance.Close()
             End If
             If Not mbcheckForvalidInput(vintMode, vintLevel, vstrSourceFile, vstrDesPath) Then Return False
+            ' Runs on the source that is copied, once it has been validated.
+            Call mConvertFileToUTF16(vstrSourceFile, "")
             arrstrTempHolder = Split(vstrSourceFile, "\")
             'set module scoped variables
             mstrSource = UCase(vstrSourceFile)

@@ -59,6 +59,18 @@ Public Class FileCopyTests
         End Using
     End Sub
 
+    ' A source that is not HTML or XML is refused and left as it was.
+    <Fact>
+    Public Sub Mode0_NonHtmlSourceIsRefusedAndLeftAsItWas()
+        Dim strSource As String = Path.Combine(NewTempFolder(), "a.gif")
+        File.WriteAllText(strSource, "GIF89a")
+        Using objAnswer As New DialogAnswerer
+            Assert.False(New clsFileCopy().mbCopyFiles(0, 1, strSource, NewTempFolder()))
+            Assert.Equal({"The source file must be an HTML or XML file."}, objAnswer.Messages)
+        End Using
+        Assert.Equal("GIF89a", File.ReadAllText(strSource))
+    End Sub
+
     ' Mode 3 asks for the source in frmUserInput, and for the destination in frmBrowseFolder,
     ' where a new folder is made in frmCreateFolder; then it shows the progress form.
     <Fact>

@@ -165,6 +165,17 @@ Public Class KBTreeTests
         Assert.Equal(2, Prints(2).Length)
     End Sub
 
+    ' A print that fails (My Documents a relative folder that is not there) shows its cause.
+    <Fact>
+    Public Sub PrintErrorShowsItsCause()
+        SetMyDocuments("kbtest_missing")
+        Using objAnswerer As New DialogAnswerer()
+            SelectNode("Search Options")
+            Click("mnuPrint_CurrentNode")
+            Assert.Equal("Error printing the current node : Path not found: kbtest_missing\KB_Favorites\ConvertedXML\", objAnswerer.Messages.Last())
+        End Using
+    End Sub
+
     ' Print > Complete Section sends the node and its subtree, each page once.
     <Fact>
     Public Sub PrintCompleteSectionSendsTheSubtree()

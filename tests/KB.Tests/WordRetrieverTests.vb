@@ -113,7 +113,9 @@ Public Class WordRetrieverTests
         Finally
             objForm.Close()
         End Try
-        Assert.Matches(">[^<>]*\\searching\.htm</ItemNode>", IndexText(Path.Combine(strOut, "Search_Words", "B", "BA.xml")))
+        ' The entries name the book's folder, for its headings' pages and for the book's own file.
+        Assert.Contains(">KB_Help\searching.htm</ItemNode>", IndexText(Path.Combine(strOut, "Search_Words", "B", "BA.xml")))
+        Assert.Contains(">KB_Help\kb_help.htm</ItemNode>", IndexText(Path.Combine(strOut, "Search_Words", "B", "BR.xml")))
         ' Only a bookset run writes the titles.
         Assert.False(File.Exists(Path.Combine(strOut, "Search_Words", "KB_Titles.xml")))
     End Sub
