@@ -46,7 +46,7 @@ namespace KB_ZipComponentRCW
 			System.Threading.Monitor.Enter(this);
 			try
 			{
-				int iCount = m_aEventSinkHelpers.Count;
+				int iCount = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
 				for(int i = 0; i < iCount; i++)
 				{
 					__CGZipFiles_SinkHelper eventSinkHelper = (__CGZipFiles_SinkHelper)m_aEventSinkHelpers[i];

@@ -33,5 +33,15 @@ namespace KB.CSharpTests
 			string strFolder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString());
 			Assert.Throws<DirectoryNotFoundException>(() => new CKBPakager().ZipFiles(strFolder, "pack.zip"));
 		}
+
+		// The event provider (internal to the part) before any handler was added: removing one does nothing.
+		[Fact]
+		public void EventProvider_RemovingAHandlerBeforeAnyWasAddedDoesNothing()
+		{
+			Type typProvider = typeof(CKBPakager).Assembly.GetType("KB_ZipComponentRCW.__CGZipFiles_EventProvider");
+			object objProvider = Activator.CreateInstance(typProvider, new object[] { null });
+			__CGZipFiles_evtBuildStatusEventHandler objHandler = delegate(ref string strStatus) { };
+			typProvider.GetMethod("remove_evtBuildStatus").Invoke(objProvider, new object[] { objHandler });
+		}
 	}
 }
