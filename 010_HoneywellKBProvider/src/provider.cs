@@ -221,6 +221,7 @@ namespace Honeywell.KBProvider
                         // Records the new process so that shutdown can offer to close it. Tools
                         // launched by other means are never recorded.
                         addToHashTable(procTask.Id);
+                        procTask.Dispose();
                     }
                     else
                     {
@@ -238,6 +239,7 @@ namespace Honeywell.KBProvider
                         procTask.StartInfo.FileName = getFullPath(strKBBACKUPRESTORE);
                         procTask.Start();
                         addToHashTable(procTask.Id);
+                        procTask.Dispose();
                     }
                     else
                     {
@@ -256,6 +258,7 @@ namespace Honeywell.KBProvider
                         procTask.StartInfo.FileName = getFullPath(strKBDELIVERYENGINE);
                         procTask.Start();
                         addToHashTable(procTask.Id);
+                        procTask.Dispose();
                     }
                     else
                     {
@@ -273,6 +276,7 @@ namespace Honeywell.KBProvider
                         procTask.StartInfo.FileName = getFullPath(strKBADMINTASK);
                         procTask.Start();
                         addToHashTable(procTask.Id);
+                        procTask.Dispose();
                     }
                     else
                     {
@@ -298,6 +302,7 @@ namespace Honeywell.KBProvider
                 // throws; the message is shown and null is returned.
                 regClientPath = Registry.LocalMachine.OpenSubKey(Provider.strREGISTRYKEY, false);
                 strPath = (string)regClientPath.GetValue(Provider.strCLIENT);
+                regClientPath.Close();
                 // The registry "Client" value is joined to "Bin" with no separator, so it must end
                 // with a backslash. For example, "C:\KB\" gives "C:\KB\Bin", and the tool paths
                 // then become "C:\KB\Bin\KB_Developer.exe".
