@@ -78,7 +78,7 @@ namespace KB_BookAdditionRCW
             try
             {
                 int index = 0;
-                int count = m_aEventSinkHelpers.Count;
+                int count = m_aEventSinkHelpers == null ? 0 : m_aEventSinkHelpers.Count;
                 if ((0 < count))
                 {
                     do
