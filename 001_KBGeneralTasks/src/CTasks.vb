@@ -65,13 +65,10 @@ L0:
         '****************************************************************************************
         On Error GoTo L0
         ' The double-escaped form is handled first, so '&amp;amp;' collapses to a single '&'.
-        ' Because '&amp;' is then decoded before the other entities, '&amp;lt;' also ends as
-        ' '<'.
+        ' '&amp;' is decoded after the other entities, so '&amp;lt;' ends as the text '&lt;'
+        ' that was escaped, not as '<'.
         If InStr(vstrCurWord, "&amp;amp;") Then
             vstrCurWord = Replace(vstrCurWord, "&amp;amp;", "&")
-        End If
-        If InStr(vstrCurWord, "&amp;") Then
-            vstrCurWord = Replace(vstrCurWord, "&amp;", "&")
         End If
         If InStr(vstrCurWord, "&lt;") Then
             vstrCurWord = Replace(vstrCurWord, "&lt;", "<")
@@ -88,6 +85,9 @@ L0:
         End If
         If InStr(vstrCurWord, "&apos;") Then
             vstrCurWord = Replace(vstrCurWord, "&apos;", Chr(39))
+        End If
+        If InStr(vstrCurWord, "&amp;") Then
+            vstrCurWord = Replace(vstrCurWord, "&amp;", "&")
         End If
         ' Numeric references are decoded last, after '&amp;' has been undone. So '&amp;#233;'
         ' from ReplaceSpecCharToXMLChar becomes '&#233;' and then the character.
@@ -153,10 +153,10 @@ L0:
                 End If
                 On Error GoTo l0
             End If
-            ' Searching again from two characters past the old position skips text that was
-            ' just produced. '&#38;#65;' becomes '&#65;', and that new reference is not
-            ' decoded a second time.
-            vlposHTMAmp = InStr(vlposHTMAmp + 2, vstrCurWord, "&#")
+            ' Searching again from the next character finds a reference written straight
+            ' after the decoded one, but skips text that was just produced. '&#38;#65;' becomes
+            ' '&#65;', and that new reference is not decoded a second time.
+            vlposHTMAmp = InStr(vlposHTMAmp + 1, vstrCurWord, "&#")
         Loop
         ReplaceHTMCharToValidChar = vstrCurWord
         Exit Function
@@ -213,7 +213,7 @@ l0:
         Dim lngLen As Integer
         Dim lngPos As Integer
         Dim strChar As String
-        ' Every character whose Asc value lies outside 30 to 126 becomes a decimal reference.
+        ' Every character whose code point lies outside 30 to 126 becomes a decimal reference.
         ' Replace rewrites all copies at once, and the inserted text is plain ASCII, so the
         ' scan passes over it unchanged. The length is re-read each pass because the string
         ' grows.
@@ -223,7 +223,7 @@ l0:
             ' An empty string leaves the loop at once and goes on to the replacements.
             If Len(vstrCurWord) <> 0 Then
                 strChar = Mid$(vstrCurWord, lngCounter, 1)
-                asciiValue = Asc(strChar)
+                asciiValue = AscW(strChar)
                 If Not (asciiValue > 29 And asciiValue < 127) Then
                     ' A tab (Asc 9) becomes '&#9;'. The later '&' step turns this into
                     ' '&amp;#9;'.
@@ -676,9 +676,11 @@ L0:
             ' so the output is written as ANSI text.
             objOutputFile = fso.OpenTextFile(strDestXMLPath, Scripting.IOMode.ForWriting, True)
             objOutputFile.Write(oXMLDestiny.xml)
-            objOutputFile.Close()
         Catch ex As Exception
             Err.Raise(Err.Number, "KB_GeneralTasks - CTasks::TranslateXMLDoc", Err.Description)
+        Finally
+            ' Closed also when Write raises, so the output file is not left open.
+            If Not objOutputFile Is Nothing Then objOutputFile.Close()
         End Try
     End Sub
     '****************************************************************************************
@@ -835,6 +837,11 @@ L0:
         End If
         If InStr(vstrCurWord, "&gt;") Then
             MsgBox("&gt; can not be used for " & vstrConstName, MsgBoxStyle.Critical)
+            CheckReplacedXMLCharacters = False
+            Exit Function
+        End If
+        If InStr(vstrCurWord, "&quot;") Then
+            MsgBox("&quot; can not be used for " & vstrConstName, MsgBoxStyle.Critical)
             CheckReplacedXMLCharacters = False
             Exit Function
         End If

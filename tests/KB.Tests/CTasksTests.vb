@@ -13,6 +13,14 @@ Public Class CTasksTests
         Assert.Equal("a&b<c", mobjTasks.mstrReplaceSpecialCharecters("a&amp;b&lt;c"))
     End Sub
 
+    ' Two characters written one after the other, and the euro sign, whose ANSI code (128)
+    ' is not its code point (8364), come back as written.
+    <Fact>
+    Public Sub XMLEscaping_RoundTripsAdjacentCharactersAndTheEuroSign()
+        Assert.Equal("ÄÖ", mobjTasks.ReplaceXMLCharToSpecChar(mobjTasks.ReplaceSpecCharToXMLChar("ÄÖ")))
+        Assert.Equal("5 € each", mobjTasks.ReplaceXMLCharToSpecChar(mobjTasks.ReplaceSpecCharToXMLChar("5 € each")))
+    End Sub
+
     <Fact>
     Public Sub XMLToHTML_WritesTheStylesheetOutput()
         Dim strFolder As String = NewTempFolder()
