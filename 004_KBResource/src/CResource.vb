@@ -75,6 +75,7 @@ Public Class CResource
             ' A missing key gives Nothing from OpenSubKey, so this line throws and the catch
             ' reports it, leaving objResource as Nothing.
             strClientRegLoc = CType(ClientRegKey.GetValue(gstrCLIENT), String)
+            ClientRegKey.Close()
 
             ' The Client value is joined to RC\DotNet with no separator, so it must end with a
             ' backslash; for example, C:\KB\ gives C:\KB\RC\DotNet.
