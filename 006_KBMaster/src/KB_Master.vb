@@ -62,8 +62,8 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
             Else
                 dHeight = (dHeight * Me.KB_TreeView.Size.Width) + (mintDPIValue - 96)
 
-                intHeight = ((dHeight * Me.KB_TreeView.Size.Width) * 2)
-                intWidth = (dHeight * Me.KB_TreeView.Size.Width) - (mintDPIValue - 96)
+                intHeight = (dHeight * 2)
+                intWidth = (dHeight) - (mintDPIValue - 96)
                 Me.KB_TreeView.Size = New System.Drawing.Size(intWidth, intHeight)
             End If
 
@@ -162,7 +162,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 
             ' The result goes through a String; anything not convertible to Boolean throws, and
             ' the function then returns False.
-            strResult = CType(KB_TreeView.ExpandTree(vstrFullLink, vbHelp, False), String)
+            strResult = CType(KB_TreeView.ExpandTree(vstrFullLink, vbHelp, bFavIncontents), String)
             Return CType(strResult, Boolean)
 
         Catch ex As Exception
