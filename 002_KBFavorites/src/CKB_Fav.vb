@@ -2197,6 +2197,9 @@ Public Class CKB_Fav
                         objTag.Name = sNewName
                         tvfav.SelectedNode.Text = sNewName
                     End If
+                Else
+                    ' Not renamed: the search titles keep the old name.
+                    Exit Sub
                 End If
             End If
 
@@ -2456,7 +2459,7 @@ Public Class CKB_Fav
         Set(ByVal Value As Boolean)
             Try
                 ' The registry is written only when the value changes. The image list is attached
-                ' when icons are on and left as it is when they are turned off.
+                ' when icons are on and detached when they are turned off.
                 If mbShowIcons <> Value Then
                     GNSaveRegistry("ShowIcons", Value)
                     mbShowIcons = Value
@@ -2464,6 +2467,8 @@ Public Class CKB_Fav
 
                 If mbShowIcons Then
                     tvfav.ImageList = ilsImages
+                Else
+                    tvfav.ImageList = Nothing
                 End If
             Catch objExp As Exception
                 GNShowErrorMessage(3026, "CKB_Fav::ShowIcons", MsgBoxStyle.Exclamation)
@@ -2843,7 +2848,7 @@ Public Class CKB_Fav
 
             'get coordinates of the cursor. return 1 is successful.
             If GetCursorPos(CursorPos) = 1 Then
-                objPoint = Me.tvfav.PointToClient(New Point(e.X, e.Y))
+                objPoint = Me.tvfav.PointToClient(New Point(CursorPos.X, CursorPos.Y))
 
                 'Get the node from the position and assign it as a 
                 'tooltip text

@@ -175,7 +175,7 @@ Friend Class CResizeControls
                         End If
                         'These is multiple monitor bug. Circumvent by starting with ours and we'll figure out
                         'what works. Code make sit easier to read.
-                        If (intInfo And enumResizeConstants.ANCHORE_HORCEN) <> 0 AndAlso Not ctlWork.FindForm Is Nothing Then lngCtlLeft = ((PixelsToTwipsX(CType(ctlWork.FindForm, Windows.Forms.Control).Width) - lngCtlWidth1) / 2)
+                        If (intInfo And enumResizeConstants.ANCHORE_HORCEN) <> 0 AndAlso Not ctlWork.FindForm Is Nothing Then lngCtlLeft = ((PixelsToTwipsX(CType(ctlWork.FindForm, Windows.Forms.Control).ClientSize.Width) - lngCtlWidth1) / 2)
                         ctlWork.Left = TwipsToPixelsX(lngCtlLeft)
                         ctlWork.Width = TwipsToPixelsX(lngCtlWidth1)
                         ctlWork.Top = TwipsToPixelsY(lngCtlTop)

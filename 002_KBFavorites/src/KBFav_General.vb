@@ -365,9 +365,9 @@ Module KBFav_General
     End Function
 
     ''' <summary>
-    ''' Values come from CFavorites and CContent properties. ShowIcons is stored inverted as
-    ''' HideIcons, so it is negated on read. Names other than the two gsPROP_ keys leave rvRetValue
-    ''' untouched.
+    ''' Values come from CFavorites and CContent properties. ShowIcons and ShowFavInContentsView are
+    ''' stored inverted as HideIcons and HideFavorites, so they are negated on read. Names other
+    ''' than the two gsPROP_ keys leave rvRetValue untouched.
     ''' </summary>
     Public Function GNbReadRegistry(ByVal sSetting As String, ByRef rvRetValue As Object) As Boolean
 
@@ -392,7 +392,7 @@ Module KBFav_General
 
                 Case gsPROP_SHOWFAVINCONTVIEW
 
-                    rvRetValue = objContent.HideFavorites
+                    rvRetValue = CBool(Not objContent.HideFavorites)
                 Case Else
 
                     GNbReadRegistry = False
@@ -410,8 +410,8 @@ Module KBFav_General
     End Function
 
     ''' <summary>
-    ''' ShowIcons is negated before being stored as HideIcons, so vValue should be a Boolean.
-    ''' Unknown setting names are ignored silently.
+    ''' ShowIcons and ShowFavInContentsView are negated before being stored as HideIcons and
+    ''' HideFavorites, so vValue should be a Boolean. Unknown setting names are ignored silently.
     ''' </summary>
     Public Sub GNSaveRegistry(ByVal sSetting As String, ByVal vValue As Object)
         Dim objContent As CContent
@@ -431,7 +431,7 @@ Module KBFav_General
                     objFavorite.HideIcons = CBool(Not vValue)
 
                 Case gsPROP_SHOWFAVINCONTVIEW
-                    objContent.HideFavorites = vValue
+                    objContent.HideFavorites = CBool(Not vValue)
 
             End Select
 
@@ -452,9 +452,10 @@ Module KBFav_General
         Dim tSA As Object
 
         Try
-            CopyMemory(tSA, lPtr, 4)
-            GetObjectFromPtr = tSA.GetType()
-            CopyMemory(tSA, 0, 4)
+            ' lPtr is the IntPtr value of a GCHandle to the object (GCHandle.ToIntPtr).
+            tSA = System.Runtime.InteropServices.GCHandle.FromIntPtr(New IntPtr(lPtr)).Target
+            GetObjectFromPtr = tSA
+            tSA = Nothing
 
         Catch excep As Exception
             MsgBox(Err.Description, MsgBoxStyle.ApplicationModal + MsgBoxStyle.Information, "KBFav_General::GetObjectFromPtr")
@@ -542,7 +543,7 @@ Module KBFav_General
 
             If iResID = 0 Then
 
-                gsMsg = CStr(Err.Number)
+                gsMsg = vbNullString
             End If
             'Display the constructed error string
             If Err.Number <> 0 Then

@@ -8,9 +8,9 @@ Public Class KB_FAV_Properties
         Dim clsContent As New KB_Utilities.CContent
         Try
             If chkShowFav.CheckState = Windows.Forms.CheckState.Checked Then
-                clsContent.HideFavorites = True
-            Else
                 clsContent.HideFavorites = False
+            Else
+                clsContent.HideFavorites = True
             End If
         Catch
             GNShowErrorMessage(3002, "KB_Favorites Property Page - chkShowFav_Click", 64)

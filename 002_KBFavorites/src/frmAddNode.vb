@@ -265,7 +265,10 @@ Partial Friend Class frmAddNode
                 '** must use the Error Handler Trap to avoid message.
                 .CancelError = True
                 .CancelError = False
+                '*Cancel leaves the cleared file name empty, and the typed source path stays.
+                .FileName = vbNullString
                 .ShowOpen()
+                If .FileName = vbNullString Then Exit Sub
 
                 strFileName = GetFileName(.FileName)
                 '*Added in WX020955 to remove ambiguity as to where the book TOC is located.
@@ -458,13 +461,13 @@ Partial Friend Class frmAddNode
                 Exit Function
             End If
             ' Checks for a duplicate name only among the target's siblings. The start node depends
-            ' on GetAddDocumentTo: 3 starts at item 0, 2 starts at the selected index, and 1
-            ' starts at the selected node's first child. An empty collection skips the check.
+            ' on GetAddDocumentTo: 3 starts at the first root node, 2 starts at the selected index,
+            ' and 1 starts at the selected node's first child. An empty collection skips the check.
             If mobjTreeNodes.Count <> 0 Then
                 ' get the first item in the collection of tree nodes.
                 Select Case GetAddDocumentTo()
                     Case 3
-                        objTreeNode = mobjTreeNodes.Item(0)
+                        objTreeNode = mobjTreeNodes.Item(0).TreeView.Nodes.Item(0)
                     Case 2
                         objTreeNode = mobjTreeNodes.Item(mlngSelNodeIndex)
                     Case 1
@@ -479,7 +482,7 @@ Partial Friend Class frmAddNode
                         ' against the trimmed name.
                         Do While True
                             ' Get a reference to the tree node (a child's siblings for case 1)
-                            objTreeNode = If(objTreeNode.Parent Is Nothing, mobjTreeNodes, objTreeNode.Parent.Nodes).Item(intDocIndex)
+                            objTreeNode = If(objTreeNode.Parent Is Nothing, objTreeNode.TreeView.Nodes, objTreeNode.Parent.Nodes).Item(intDocIndex)
 
                             ' This is how we skip over a node
                             ' if for some reason it is blank.

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Runtime.InteropServices
 Imports System.Xml
 Imports KB_Favorites
 Imports KB_Utilities
@@ -247,6 +248,7 @@ Public Class KBFavoritesTests
 
     ' Refused with their messages, the dialog staying open: a name with ".", a name that a
     ' sibling or, within the selection, a child has, a missing document, a book XML browsed; Escape then cancels.
+    ' At the root from a heading, a book's name is refused as well.
     <Fact>
     Public Sub AddRefusesBadNamesAndDuplicates()
         LoadFavorites()
@@ -269,6 +271,13 @@ Public Class KBFavoritesTests
             Assert.Contains("A favorite with this name already exists", objAnswer.Messages(2))
             Assert.Contains("does not exist", objAnswer.Messages(3))
             Assert.Contains("Book files (BOOK_*.xml) cannot be added", objAnswer.Messages(4))
+        End Using
+        [Select]("Guide", "Sheet")
+        Using objAnswer As New DialogAnswerer(DialogResult.OK, Steps(
+                Fill(strDoc, True, "Spec", "optRootOfFav"),
+                [Step]("frmAddNode", Sub(f) Raise(f, "OnKeyDown", New KeyEventArgs(Keys.Escape)))))
+            Click("cmdAdd")
+            Assert.Contains("A favorite with this name already exists", objAnswer.Messages.Single())
         End Using
         Assert.Equal({"Guide", "Spec", "Searching"}, Texts(Tree().Nodes))
         Assert.Equal(3, Xml("KB_TOC.xml", "//Book").Length)
@@ -436,21 +445,36 @@ Public Class KBFavoritesTests
         End Using
     End Sub
 
-    ' The properties page stores its two settings through KB_Utilities and reads them back.
+    ' The properties page stores its two settings through KB_Utilities and reads them back;
+    ' favourites not shown in Contents are hidden there, and ticking the box shows them.
     <Fact>
     Public Sub PropertiesPageSettingsRoundTrip()
         NewControl()    ' the tab first, as in its host: it loads the string table the page reads
         Dim objPage As New KB_FAV_Properties
         objPage.ShowIcons = False
-        objPage.ShowInContentView = True
+        objPage.ShowInContentView = False
         objPage.SaveProperties()
         Assert.True(New CFavorites().HideIcons)
         Assert.True(New CContent().HideFavorites)
         objPage = New KB_FAV_Properties
         objPage.InitialLoad()
         Assert.False(objPage.ShowIcons)
-        Assert.True(objPage.ShowInContentView)
+        Assert.False(objPage.ShowInContentView)
+        objPage.ShowInContentView = True
+        GetType(KB_FAV_Properties).GetMethod("chkShowFav_CheckStateChanged", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(objPage, {Nothing, EventArgs.Empty})
+        Assert.False(New CContent().HideFavorites)
         Assert.Equal("Show &icons", objPage.Controls.Find("chkShowIcons", True)(0).Text)
+    End Sub
+
+    ' An object passed on as the pointer value of its GCHandle comes back as itself.
+    <Fact>
+    Public Sub GetObjectFromPtrGivesTheObject()
+        Dim objBook As New CBook
+        Dim objHandle As GCHandle = GCHandle.Alloc(objBook)
+        Using objAnswer As New DialogAnswerer
+            Assert.Same(objBook, GetType(CBook).Assembly.GetType("KB_Favorites.KBFav_General").GetMethod("GetObjectFromPtr").Invoke(Nothing, {GCHandle.ToIntPtr(objHandle).ToInt32()}))
+        End Using
+        objHandle.Free()
     End Sub
 
     ' Answers the open-file dialog with vstrFile, as typed into its name box.
