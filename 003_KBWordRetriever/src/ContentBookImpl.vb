@@ -176,7 +176,8 @@ ErrHandler:
 
         ' check whether startelement is HFILE
         If bStartPopulate Then
-            strText = text
+            ' The file name may arrive in several calls as well.
+            strText += text
         End If
 
     End Sub
@@ -226,8 +227,9 @@ ErrHandler:
 
         '*** Handle Errors ***
         On Error Resume Next
-        ' Reset on every start tag so each HName collects only its own text.
+        ' Reset on every start tag so each HName and HFile collects only its own text.
         strTempFullname = ""
+        strText = ""
         'Depending upon the element type call the corresponding process
         Select Case strQName
             Case HEADDING

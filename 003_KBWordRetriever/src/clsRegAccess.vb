@@ -16,7 +16,7 @@ Friend Class clsRegAccess
     '
     '--------------------------------------------------------------------------------
     Private Declare Function RegCreateKeyEx Lib "advapi32.dll" Alias "RegCreateKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal Reserved As Integer, ByVal lpClass As String, ByVal dwOptions As Integer, ByVal samDesired As Integer, ByRef lpSecurityAttributes As TSECURITY_ATTRIBUTE, ByRef phkResult As Integer, ByRef lpdwDisposition As Integer) As Integer
-    Private Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, <MarshalAs(UnmanagedType.AnsiBStr)> ByRef lpData As String, ByVal cbData As Integer) As Integer
+    Private Declare Function RegSetValueEx Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByVal lpData As String, ByVal cbData As Integer) As Integer
     Private Declare Function RegCloseKey Lib "advapi32.dll" (ByVal hKey As Integer) As Integer
     Private Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef lHKeyHandle As Integer) As Integer
     Private Declare Function RegQueryValueExString Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As String, ByRef lpcbData As Integer) As Integer
@@ -64,9 +64,9 @@ Friend Class clsRegAccess
         strKey = "Path"
         lResult = RegQueryValueExString(alnghKey, strKey, 0, alngKeyType, sBuffer, alngLength)
         If lResult = mcERROR_SUCCESS Then
-            ' Keeps the text before the first null. If no null is found, InStr gives 0, Left$
-            ' raises on length -1, and L0 returns vbNullString.
-            strDestPath = Left$(sBuffer, InStr(1, sBuffer, vbNullChar) - 1)
+            ' Keeps the text before the first null; a value stored without its null is kept
+            ' whole.
+            strDestPath = Left$(sBuffer, InStr(1, sBuffer & vbNullChar, vbNullChar) - 1)
         Else
             strDestPath = vbNullString
         End If
@@ -102,8 +102,8 @@ L0:
 
         strKeyValue = vstrKeyValue
         strKey = "Path"
-        ' cbData is the character count with no terminating null counted.
-        lResult = RegSetValueEx(alnghKey, strKey, 0, mcReg_SZ, strKeyValue, Len(strKeyValue))
+        ' cbData counts the terminating null, which a REG_SZ value holds.
+        lResult = RegSetValueEx(alnghKey, strKey, 0, mcReg_SZ, strKeyValue, Len(strKeyValue) + 1)
         lResult = RegCloseKey(alnghKey)
         Exit Sub
 L0:

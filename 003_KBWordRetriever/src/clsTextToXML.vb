@@ -67,7 +67,7 @@ Friend Class clsTextToXML
 		
 		For	Each  strFolder In  strDirectories
 			' From here on, On Error Resume Next stays in force, so a failing statement is skipped
-			' instead of reaching ErrHandler. Err is checked only after GetFolder.
+			' instead of reaching ErrHandler. Err is checked after GetFolder and after each read.
 			On Error Resume Next
 			Err.Clear()
 			objInsideFolder = objFSO.GetFolder(strFolder)
@@ -84,13 +84,14 @@ Friend Class clsTextToXML
 					If InStr(UCase(objFile.Type), "TEXT") <> 0 Or InStr(UCase(objFile.Type), "TXT") <> 0 Then
 						Dim objSource As Scripting.TextStream
 						
+						Err.Clear()
 						objSource = objFSO.OpenTextFile(objFile.Path, Scripting.IOMode.ForReading, True, Scripting.Tristate.TristateUseDefault)
 						strFileContent = strFileContent & objSource.ReadAll
 						objSource.Close()
 						
-						mgenerateXML(strFileContent, objFile.Path)
-						
-						If gbDynHelp = False Then
+						' A source that could not be read is not converted, and one whose XML was
+						' not written is kept.
+						If Err.Number = 0 AndAlso mgenerateXML(strFileContent, objFile.Path) AndAlso gbDynHelp = False Then
 							' The source is deleted unless gbDynHelp is set, so a rerun no longer
 							' finds converted files.
 							objFSO.DeleteFile(objFile.Path, False)
@@ -121,7 +122,8 @@ Friend Class clsTextToXML
 			objTSMaster.WriteLine("<KeyWords " & "t_words=" & Chr(34) & mlWordCount & Chr(34) & ">")
 			Dim objTSMasterRead As Scripting.TextStream
 			
-			mobjTSMasterWrite = objFSO.OpenTextFile(vstrPath & "\KB_Master_Temp.XML", Scripting.IOMode.ForReading, True, Scripting.Tristate.TristateUseDefault)
+			' Read back in the encoding it was written in.
+			mobjTSMasterWrite = objFSO.OpenTextFile(vstrPath & "\KB_Master_Temp.XML", Scripting.IOMode.ForReading, True, If(gstrLangID = "ENU" Or Trim(gstrLangID) = vbNullString, Scripting.Tristate.TristateUseDefault, Scripting.Tristate.TristateTrue))
 			Do While mobjTSMasterWrite.AtEndOfStream <> True
 				Dim strThisWord As String
 				strThisWord = mobjTSMasterWrite.ReadLine
@@ -147,6 +149,10 @@ Friend Class clsTextToXML
 			objTSMaster.Close()
 			mobjTSMasterWrite.Close()
 			objFSO.DeleteFile(vstrPath & "\KB_Master_Temp.XML", False)
+		Else
+			mobjTSMasterWrite.Close()
+			objTSMaster.Close()
+			objFSO.DeleteFile(vstrPath & "\KB_Master_Temp.XML", False)
 		End If
 		objFSO = Nothing
 		mobjXMLContent = Nothing
@@ -158,7 +164,7 @@ ErrHandler:
 		MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "Function:clsTextToXML::mConvTextToXML", MsgBoxStyle.Critical)
 	End Sub
 	
-	Private Sub mgenerateXML(ByRef rstrText As String, ByVal vstrFilePath As String)
+	Private Function mgenerateXML(ByRef rstrText As String, ByVal vstrFilePath As String) As Boolean
 		On Error GoTo ErrHandler
 		
 		Dim objFSO As New Scripting.FileSystemObject
@@ -181,9 +187,9 @@ ErrHandler:
 		
 		Dim objXMLWriter As New MSXML2.MXXMLWriter40Class
 		
-		' UCase applies to the file name and every ".TXT" in it is replaced: "c:\kb\a\notes.txt"
-		' becomes "c:\kb\a\NOTES.xml".
-		vstrFilePath = Left(vstrFilePath, Len(vstrFilePath) - Len(IO.Path.GetFileName(vstrFilePath))) & Replace(UCase(IO.Path.GetFileName(vstrFilePath)), ".TXT", ".xml")
+		' UCase applies to the file name and its extension becomes ".xml": "c:\kb\a\notes.txt"
+		' becomes "c:\kb\a\NOTES.xml", so the XML never replaces its source.
+		vstrFilePath = Left(vstrFilePath, Len(vstrFilePath) - Len(IO.Path.GetFileName(vstrFilePath))) & IO.Path.ChangeExtension(UCase(IO.Path.GetFileName(vstrFilePath)), ".xml")
 		
 		objXMLFile = objFSO.OpenTextFile(vstrFilePath, Scripting.IOMode.ForWriting, True, Scripting.Tristate.TristateTrue)
 		
@@ -266,10 +272,13 @@ ErrHandler:
 		
 		objXMLFile.Close()
 		
-		Exit Sub
+		' False (after the message) when the XML could not be written.
+		mgenerateXML = True
+		Exit Function
 ErrHandler: 
+		If Not objXMLFile Is Nothing Then objXMLFile.Close()
 		MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "Function:clsTextToXML::mGenerateXML", MsgBoxStyle.Critical)
-	End Sub
+	End Function
 	
 	''' <summary>
 	''' Counts the run of entries equal to the whole entry at vlCount, including the title, so each

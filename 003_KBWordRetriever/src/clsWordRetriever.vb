@@ -244,6 +244,8 @@ Public Class clsWordRetriever
                 marrobjTextsWrite(lCtVariable).Close()
                 marrobjTextsWrite(lCtVariable) = Nothing
             Next lCtVariable
+            ' The paths go with their streams, so a later run opens its word files again.
+            Erase marrsFileName
         Catch exIndex As IndexOutOfRangeException
             ''Subscript out of range error is expected ...
         Catch ex As Exception
@@ -327,6 +329,10 @@ Public Class clsWordRetriever
             gFPath = Nothing
             ' Reset so that a Stop from an earlier run does not cancel this one.
             gbSearchStop = False
+            ' Counts and the files indexed are those of this run.
+            mintErrorCount = 0
+            mlnoofWords = 0
+            Erase marrsFilesParsed
             mblShowPDFMessage = False
             ' This stays True unless a TOC has no Book entries or cannot be read. False skips
             ' stream closing, text-to-XML conversion and the titles write.
@@ -419,11 +425,13 @@ Public Class clsWordRetriever
                 mobjErrorStreamWrite = mobjfileSystem.CreateTextFile(mstrOutPutFile & "SearchWords_Log.txt", True, True)
                 Call mGenerateSearchWords(vstrSourceFile, vstrOutPutFile, vintMode)
             Catch ex As Exception
-
+                ' A log that cannot be created stops the run before any word is written.
+                If mobjErrorStreamWrite Is Nothing Then MsgBox(LoadResString(118), MsgBoxStyle.Critical)
             End Try
 
             ' The null-conditional call covers the case where the log could not be created.
             mobjErrorStreamWrite?.Close()
+            mobjErrorStreamWrite = Nothing
         Catch objException As Exception
             MsgBox(objException.Message & vbCr & "Function:clsWordRetriever::mGet_Words", MsgBoxStyle.Critical)
         End Try
@@ -709,6 +717,8 @@ L1:
                     marrobjTextsWrite(mlCounter).Close()
                     marrobjTextsWrite(mlCounter) = Nothing
                 Next mlCounter
+                ' The paths go with their streams, so a later run opens its word files again.
+                Erase marrsFileName
 
                 If mblShowWordList Then
                     wordlistfrm.DefInstance.Refresh()
@@ -1141,7 +1151,7 @@ L0:
                         mobjXMLNodeList = objXMLDOM.GetElementsByTagName("HFile")
                     End If
 
-                    If mobjXMLNodeList.Count <> 0 Then
+                    If mobjXMLNodeList.Count <> 0 OrElse (mobjDynXMLNode IsNot Nothing AndAlso mobjDynXMLNode.SelectNodes("HFile").Count <> 0) Then
                         Call mParseBookContent(mobjXMLNodeList, strPath)
 
                         If (mintMode = 4 And mstrDynQuery <> Nothing) Then
@@ -1227,8 +1237,7 @@ L0:
             intCount = -1
             intCount = UBound(marrsFilesParsed)
             ' The match is exact and case-sensitive. A file listed under several headings or books
-            ' is indexed once for the life of this object, since mGet_Words does not clear the
-            ' list.
+            ' is indexed once in a run; mGet_Words clears the list.
             Do While intCount >= 0
                 If mobjXMLNode.InnerText = marrsFilesParsed(intCount) Then
                     Exit Do
@@ -2859,7 +2868,7 @@ L0:
                     lwApp.Quit(False)
 
                 Catch ex As Exception
-                    lwDoc.Close()
+                    If Not lwDoc Is Nothing Then lwDoc.Close()
                     lwApp.Quit(False)
                     MsgBox(ex.Message & " : " & "GetWords :: KB_WordRetriever")
                 End Try

@@ -41,6 +41,7 @@ Module global_variables
     'WORD is not Installed
     Public Const gIDS_WORD_NOT_INSTALLED As Integer = 134
     Public Declare Function WinRegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
+    Public Declare Function WinRegCloseKey Lib "advapi32.dll" Alias "RegCloseKey" (ByVal hKey As Integer) As Integer
     Public Const gKEY_READ As Boolean = True
 
     Public Const gsADOBE_READER_PATH As String = "SOFTWARE\Adobe\Acrobat Reader"
@@ -87,10 +88,11 @@ Module global_variables
     Public Function checkWhetherKeyExist(ByVal vlngKey As Integer, ByVal vsKeyPath As String) As Boolean
         Dim lngResult, LngSubKeyHandle As Integer
         Try
-            ' Only whether the open succeeds matters; no value is read.
+            ' Only whether the open succeeds matters; no value is read, and the key is closed.
             lngResult = WinRegOpenKeyEx(vlngKey, vsKeyPath, 0, gSTANDARD_RIGHTS_READ Or gKEY_QUERY_VALUE Or gSYNCHRONIZE, LngSubKeyHandle)
             If (lngResult = gERROR_NONE) Then
                 checkWhetherKeyExist = True
+                WinRegCloseKey(LngSubKeyHandle)
             Else
                 checkWhetherKeyExist = False
             End If
@@ -116,11 +118,13 @@ Module global_variables
                 strUNC = objReg.GetValue("UNC")
                 strServer = objReg.GetValue("Server")
             Else
+                objReg.Close()
                 objReg = Nothing
                 objReg = Registry.LocalMachine.OpenSubKey("Software\Honeywell\PST\Knowledge Builder")
                 strUNC = objReg.GetValue("UNC")
                 strServer = objReg.GetValue("Server")
             End If
+            objReg.Close()
             strServer = Trim(strServer)
             ' UNC is prepended with no separator added, e.g. UNC "\\host\" and Server "kb" give
             ' "\\host\kb".

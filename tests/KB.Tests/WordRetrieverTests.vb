@@ -86,6 +86,16 @@ Public Class WordRetrieverTests
     End Sub
 
     <Fact>
+    Public Sub TitlesNameAFileGivenInPieces()
+        Dim strBook As String = Path.Combine(mstrSet, "KB_Help", "Book_KB_Help.xml")
+        File.WriteAllText(strBook, File.ReadAllText(strBook).Replace("<HFile>favorites.htm</HFile>", "<HFile>favorites<![CDATA[.htm]]></HFile>"))
+
+        Run(New clsWordRetriever, 0, 0, Path.Combine(mstrSet, "KB_TOC.xml"), mstrSet)
+
+        Assert.Contains("<FT F=""KB_Help\favorites.htm"" T=""Using Favorites Tab""", IndexText(Path.Combine(mstrSet, "Search_Words", "KB_Titles.xml")))
+    End Sub
+
+    <Fact>
     Public Sub MissingBookFileIsLoggedAndReported()
         File.Delete(Path.Combine(mstrSet, "KB_Help", "favorites.htm"))
 
@@ -121,6 +131,21 @@ Public Class WordRetrieverTests
     End Sub
 
     <Fact>
+    Public Sub SecondRunOfOneRetrieverIndexesTheBookAgain()
+        Dim objRetriever As New clsWordRetriever
+        Dim strOut As String = NewTempFolder()
+        Dim strMaster As String = Path.Combine(strOut, "Search_Words", "KB_Master.XML")
+
+        Assert.Empty(Run(objRetriever, 0, 1, Path.Combine(mstrSet, "KB_Help", "Book_KB_Help.xml"), strOut))
+        Dim strFirst As String = IndexText(strMaster)
+        Directory.Delete(Path.Combine(strOut, "Search_Words"), True)
+        Assert.Empty(Run(objRetriever, 0, 1, Path.Combine(mstrSet, "KB_Help", "Book_KB_Help.xml"), strOut))
+
+        Assert.Contains("word=""Finds""", strFirst)
+        Assert.Equal(strFirst, IndexText(strMaster))
+    End Sub
+
+    <Fact>
     Public Sub IndexesOneFileBetweenBookmarks()
         Dim strOut As String = NewTempFolder()
 
@@ -145,6 +170,22 @@ Public Class WordRetrieverTests
         Assert.DoesNotContain("word=""PAGE""", strMaster)
     End Sub
 
+    ' A word file whose XML cannot be written is kept; one of another text extension gets its own XML.
+    <Fact>
+    Public Sub ConversionLosesNoWordFile()
+        Dim strOut As String = NewTempFolder()
+        Dim strWords As String = Path.Combine(strOut, "Search_Words")
+        Directory.CreateDirectory(Path.Combine(strWords, "F", "FI.xml"))
+        Directory.CreateDirectory(Path.Combine(strWords, "N"))
+        File.WriteAllText(Path.Combine(strWords, "N", "NOTES.TEXT"), "$##$notes%%File:KB_Help\notes.htm$##$")
+
+        Dim lstMessages As List(Of String) = Run(New clsWordRetriever, 2, 2, Path.Combine(mstrSet, "KB_Help", "searching.htm"), strOut)
+
+        Assert.Contains(lstMessages, Function(s) s.Contains("clsTextToXML::mGenerateXML"))
+        Assert.Contains("$##$Finds%%", File.ReadAllText(Path.Combine(strWords, "F", "FI.txt")))
+        Assert.Contains("<SrchItem word=""notes"" t_hits=""1"">", IndexText(Path.Combine(strWords, "N", "NOTES.xml")))
+    End Sub
+
     <Fact>
     Public Sub MissingSingleFileIsReported()
         Dim strOut As String = NewTempFolder()
@@ -163,6 +204,15 @@ Public Class WordRetrieverTests
         Assert.Contains("word=""server""", strMaster)
         Assert.DoesNotContain("word=""Basic""", strMaster)
         Assert.DoesNotContain("word=""Version""", strMaster)
+    End Sub
+
+    <Fact>
+    Public Sub DynamicHelpIndexesTheFilesDirectlyUnderTheQueriedHeading()
+        Dim strOut As String = NewTempFolder()
+
+        Assert.Empty(Run(New clsWordRetriever, 4, 0, Path.Combine(mstrSet, "KB_TOC.xml"), strOut, "Book_Master/Book_Headings/Heading[HName='Using Favorites Tab']"))
+
+        Assert.Contains("word=""Add""", IndexText(Path.Combine(strOut, "Search_Words", "KB_Master.XML")))
     End Sub
 
     <Fact>
