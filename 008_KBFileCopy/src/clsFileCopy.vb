@@ -6,6 +6,7 @@ Public Class clsFileCopy
     Private mobjErrorStream As Scripting.TextStream
     Private mlErrors As Integer
     Private mstrSource As String
+    Private mstrDesPath As String
     Private mobjFso As Scripting.FileSystemObject
     Private marrsFilesParsed() As String
     ''' <summary>
@@ -38,6 +39,8 @@ Public Class clsFileCopy
             arrstrTempHolder = Split(vstrSourceFile, "\")
             'set module scoped variables
             mstrSource = UCase(vstrSourceFile)
+            mstrDesPath = vstrDesPath
+            mlErrors = 0
             ' Slot 0 is unused; the seen list is searched from index 1.
             ReDim marrsFilesParsed(1)
             marrsFilesParsed(1) = vstrSourceFile
@@ -100,9 +103,8 @@ Public Class clsFileCopy
                     Exit Function
                 End If
                 vstrSourceFile = UCase(vstrSourceFile)
-                ' ".HTM" also matches ".HTML", and the text is found anywhere in the path, not
-                ' only at its end.
-                If InStr(vstrSourceFile, ".HTM") = 0 And InStr(vstrSourceFile, ".HTML") = 0 And InStr(vstrSourceFile, ".XML") = 0 Then
+                ' The path must end in one of the extensions.
+                If Right(vstrSourceFile, 4) <> ".HTM" And Right(vstrSourceFile, 5) <> ".HTML" And Right(vstrSourceFile, 4) <> ".XML" Then
                     MsgBox(LoadResString(109), MsgBoxStyle.Critical)
                     Exit Function
                 End If
@@ -147,7 +149,7 @@ Public Class clsFileCopy
                 If Not CheckForValidFileName(arrHolder(UBound(arrHolder))) Then
                     rstrDesPath = rstrDesPath & arrHolder(UBound(arrHolder)) & "\"
                 End If
-            Else
+            ElseIf UBound(arrHolder) > 0 And arrHolder(UBound(arrHolder)) <> vbNullString Then
                 rstrDesPath = rstrDesPath & arrHolder(UBound(arrHolder)) & "\"
             End If
             If mbcreateFolders(rstrDesPath) Then
@@ -223,6 +225,7 @@ Public Class clsFileCopy
                     ' responsive during long reads.
                     strParseString = strParseString & " " & objStreamObject.ReadLine
                 Loop
+                objStreamObject.Close()
                 objStreamObject = Nothing
                 'if this is an xml file then look for the style sheet and parse that out
                 If InStr(UCase(strSourceFile), ".XML") <> 0 Then
@@ -314,10 +317,10 @@ Public Class clsFileCopy
 
     ''' <summary>
     ''' Reads the characters after the dot at vlPos. When they form a known extension of 2 to 4
-    ''' letters, the name part found by mgetFileName is put in front of it. A digit, space or second
-    ''' dot inside the extension cancels the match. rstrHolder is appended to, so the caller must
-    ''' clear it before each call. A non-empty result without a dot means no file name was found,
-    ''' and the caller relies on that dot to tell the cases apart.
+    ''' letters, the name part found by mgetFileName is put in front of it. A digit or second dot
+    ''' inside the extension cancels the match, while a space ends it. rstrHolder is appended to,
+    ''' so the caller must clear it before each call. A non-empty result without a dot means no file
+    ''' name was found, and the caller relies on that dot to tell the cases apart.
     ''' </summary>
     Private Sub mgetExtensionFileName(ByVal vlPos As Integer, ByVal vstrParseString As String, ByRef rstrHolder As String)
         Dim intCount As Integer
@@ -333,8 +336,8 @@ Public Class clsFileCopy
             strNumeric = "[0123456789]"
             For intCount = vlPos + 1 To Len(vstrParseString)
                 strParsedHolder = Mid(vstrParseString, intCount, 1)
-                If strParsedHolder Like strannumericpool Or strParsedHolder = " " Or InStr(strParsedHolder, "_") <> 0 Or InStr(strParsedHolder, "-") <> 0 Or InStr(strParsedHolder, "_") <> 0 Or strParsedHolder = "." Then
-                    If strParsedHolder Like strNumeric Or strParsedHolder = " " Or strParsedHolder = "." Or strParsedHolder = "@" Then
+                If strParsedHolder Like strannumericpool Or InStr(strParsedHolder, "_") <> 0 Or InStr(strParsedHolder, "-") <> 0 Or InStr(strParsedHolder, "_") <> 0 Or strParsedHolder = "." Then
+                    If strParsedHolder Like strNumeric Or strParsedHolder = "." Or strParsedHolder = "@" Then
                         rstrHolder = vbNullString
                         Exit For
                     End If
@@ -426,6 +429,7 @@ Public Class clsFileCopy
                 Do While intPos < intposXSD
                     intStartPos = intPos
                     intPos = InStr(intPos, rstrXML, """")
+                    If intPos = 0 Then Exit Do
                     intPos = intPos + 1
                 Loop
                 Dim strFile, strSource, strDes As String
@@ -532,9 +536,9 @@ Public Class clsFileCopy
     End Function
 
     ''' <summary>
-    ''' Rejects a link whose folder part climbs above the destination root. Every folder segment
-    ''' containing a dot counts as one level up. Example: vstrDesPath "C:\out\site\" splits into
-    ''' four parts, so two levels are allowed; "../../a.gif" passes, while "../../../a.gif" is
+    ''' Rejects a link whose folder part climbs above the destination root. Every ".." folder
+    ''' segment counts as one level up. Example: with the root "C:\out\", a page copied to
+    ''' vstrDesPath "C:\out\site\" may climb one level; "../a.gif" passes, while "../../a.gif" is
     ''' logged and refused. An exception refuses the link without logging.
     ''' </summary>
     Private Function mbCheckBackUp(ByVal vstrHolder As String, ByVal vstrDesPath As String, ByVal vstrCurFile As String) As Boolean
@@ -548,12 +552,12 @@ Public Class clsFileCopy
             arrtempdir = Split(vstrDesPath, "\")
             For intCount = 0 To UBound(arrHolder) - 1
                 ' count the folder parts that back up a level
-                If InStr(arrHolder(intCount), ".") <> 0 Then
+                If arrHolder(intCount) = ".." Then
                     intDirlevel = intDirlevel + 1
                 End If
             Next
-            'if the back up was greater than the amount of Sub dirs then abort the file
-            If UBound(arrtempdir) - 1 < intDirlevel Then
+            'if the back up was greater than the amount of Sub dirs below the root then abort the file
+            If UBound(arrtempdir) - UBound(Split(mstrDesPath, "\")) < intDirlevel Then
                 mobjErrorStream.WriteLine("#####################################")
                 mobjErrorStream.WriteLine(LoadResString(118) & vstrCurFile)
                 mobjErrorStream.WriteLine(LoadResString(119) & vstrHolder)

@@ -45,11 +45,11 @@ Friend Class frmUserInput
     Private Sub cmdBrowse_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdBrowse.Click
         On Error Resume Next
         ' With CancelError set, pressing Cancel raises an error, which On Error Resume Next
-        ' swallows.
+        ' swallows; the text box then keeps its path.
         dlgSourceFilePath.CancelError = True
         dlgSourceFilePath.Filter = "XML or HTML files(*.XML;*.HTML;*.HTM)|*.XML;*.HTML;*.HTM"
         dlgSourceFilePath.ShowOpen()
-        txtSourceFile.Text = dlgSourceFilePath.FileName
+        If Err.Number = 0 Then txtSourceFile.Text = dlgSourceFilePath.FileName
 
     End Sub
 
@@ -69,14 +69,14 @@ Friend Class frmUserInput
             Else
                 If objFSO.FileExists(txtSourceFile.Text) Then
                     ' The path was upper-cased on input, so this extension check ignores case.
-                    If InStr(strSourceFilePath, ".HTM") = 0 And _
-                       InStr(strSourceFilePath, ".HTML") = 0 And InStr(strSourceFilePath, ".XML") = 0 Then
+                    If VB.Right(strSourceFilePath, 4) <> ".HTM" And _
+                       VB.Right(strSourceFilePath, 5) <> ".HTML" And VB.Right(strSourceFilePath, 4) <> ".XML" Then
                         MsgBox(LoadResString(109), MsgBoxStyle.Critical)
                         Exit Sub
                     End If
-                    strDestinationFolderPath = txtDesFolder.Text
+                    strDestinationFolderPath = Trim(txtDesFolder.Text)
                     ' The saved path always ends with "\", e.g. "C:\Out" is stored as "C:\Out\".
-                    If VB.Right(Trim(strDestinationFolderPath), 1) <> "\" Then
+                    If VB.Right(strDestinationFolderPath, 1) <> "\" And VB.Right(strDestinationFolderPath, 1) <> "/" Then
                         strDestinationFolderPath = strDestinationFolderPath & "\"
                     End If
                     ' Forward slashes become backslashes so the split below finds the drive part.

@@ -51,6 +51,40 @@ Public Class FileCopyTests
         Assert.Equal({"FileCopy_Log.txt", "a.gif", "doc.xml", "doc.xsd", "doc.xsl"}, Copied(strDest))
     End Sub
 
+    ' A schema named with no double quote after it: the copy ends, and the page's scan finds the
+    ' schema. It runs on a thread of its own, so that a hang fails the test.
+    <Fact>
+    Public Sub Mode0_XmlWithNoDoubleQuoteAfterItsSchemaEnds()
+        Dim strSource As String = NewTempFolder()
+        File.WriteAllText(Path.Combine(strSource, "doc.xml"), "<?xml version=""1.0""?>" & vbLf & "<doc schemaLocation='doc.xsd'/>")
+        File.WriteAllText(Path.Combine(strSource, "doc.xsd"), "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema""/>")
+        Dim strDest As String = NewTempFolder()
+        Dim bResult As Boolean
+        Dim objThread As New Threading.Thread(Sub() bResult = New clsFileCopy().mbCopyFiles(0, 1, Path.Combine(strSource, "doc.xml"), strDest)) With {.IsBackground = True}
+        objThread.Start()
+        Assert.True(objThread.Join(30000))
+        Assert.True(bResult)
+        Assert.Equal({"FileCopy_Log.txt", "doc.xml", "doc.xsd"}, Copied(strDest))
+    End Sub
+
+    ' A link two folders up from a page copied to the destination's root would land outside it:
+    ' it is logged and refused.
+    <Fact>
+    Public Sub Mode0_LinkAboveTheDestinationIsRefused()
+        Dim strBase As String = NewTempFolder()
+        Dim strPage As String = Path.Combine(strBase, "s", "a", "b", "page.htm")
+        Directory.CreateDirectory(Path.GetDirectoryName(strPage))
+        File.WriteAllText(strPage, "<img src=""../../top.gif"">")
+        File.WriteAllText(Path.Combine(strBase, "s", "top.gif"), "GIF89a")
+        Dim strDest As String = Path.Combine(strBase, "d", "out")
+        Using objAnswer As New DialogAnswerer
+            Assert.False(New clsFileCopy().mbCopyFiles(0, 1, strPage, strDest))
+            Assert.Empty(objAnswer.Messages)
+        End Using
+        Assert.False(File.Exists(Path.Combine(strBase, "top.gif")))
+        Assert.Equal({"FileCopy_Log.txt", "page.htm"}, Copied(strDest))
+    End Sub
+
     <Fact>
     Public Sub Mode0_MissingSourceIsRefused()
         Using objAnswer As New DialogAnswerer
@@ -72,7 +106,8 @@ Public Class FileCopyTests
     End Sub
 
     ' Mode 3 asks for the source in frmUserInput, and for the destination in frmBrowseFolder,
-    ' where a new folder is made in frmCreateFolder; then it shows the progress form.
+    ' where a new folder is made in frmCreateFolder; then it converts the chosen source to UTF-16
+    ' and shows the progress form.
     <Fact>
     Public Sub Mode3_AsksThroughTheFormsAndShowsProgress()
         Dim strSource As String = WriteSite()
@@ -116,6 +151,7 @@ Public Class FileCopyTests
         End Using
         Dim strDest As String = Path.Combine(strBase, "out")
         Assert.Equal({"FileCopy_Log.txt", "css/s.css", "img/a.gif", "page.htm", "sub/p2.htm"}, Copied(strDest))
+        Assert.Equal(New Byte() {&HFF, &HFE}, File.ReadAllBytes(Path.Combine(strSource, "page.htm")).Take(2))
         Using objKey As RegistryKey = Registry.LocalMachine.OpenSubKey(KB_KEY & "\Compiler\KBFileCopy")
             Assert.Equal(strDest & "/", CStr(objKey.GetValue("Path")).Replace("\", "/"))
         End Using
