@@ -39,8 +39,6 @@ Public Class KB_TreeView
             ToolTip1.SetToolTip(tvwKB, Nothing)
         End If
 
-        ToolTip1.SetToolTip(tvwKB, Nothing)
-
     End Sub
 
     Private Sub UserControl_Initialize()
@@ -133,10 +131,10 @@ Public Class KB_TreeView
 
                     strTempKey = Strings.Right(tvwKB.SelectedNode.Tag, 4)
 
-                    If Not (StrComp(Strings.Right(strTempKey, 3), "htm", CompareMethod.Text) > 0 Or _
-                    StrComp(Strings.Right(strTempKey, 4), "html", CompareMethod.Text) Or _
-                    StrComp(Strings.Right(strTempKey, 3), "xml", CompareMethod.Text) > 0 Or _
-                    StrComp(Strings.Right(tvwKB.SelectedNode.Tag, 3), "doc", CompareMethod.Text) > 0 And _
+                    If Not (StrComp(Strings.Right(strTempKey, 3), "htm", CompareMethod.Text) = 0 Or _
+                    StrComp(Strings.Right(strTempKey, 4), "html", CompareMethod.Text) = 0 Or _
+                    StrComp(Strings.Right(strTempKey, 3), "xml", CompareMethod.Text) = 0 Or _
+                    StrComp(Strings.Right(tvwKB.SelectedNode.Tag, 3), "doc", CompareMethod.Text) = 0 And _
                     InStr(1, tvwKB.SelectedNode.Tag, "<-KB->", CompareMethod.Text) > 0) Then
                         mnuPrint_CurrentNode.Enabled = False
                     End If
@@ -2224,7 +2222,9 @@ GoFurthertoNext:
                         strTreeKey = strTreeKey & xmlNode.InnerText & "</KB/>"
                         strFileType = xmlNode.Attributes(0).InnerText
 
-                        strTreeKey = strTreeKey & strFileType & "\"
+                        ' The type ends the key, as it does where the TOC gives the type; the
+                        ' right-click menu reads it there.
+                        strTreeKey = strTreeKey & strFileType
 
                         Exit For
 
@@ -2474,8 +2474,9 @@ GoFurthertoNext:
                             'Change this error message appropriately, so that it explains that acronym was not found
                             If Len(strBookLink) = 0 Or Not clsWebInfo.CheckFileExists(strBookLink) Then
                                 strBookLink = objClsFavRepository.GetCompleteFilePath("KBT@kb@KB_Help@kb@Troubleshooting@kb@Favorites Link Not Found")
-
-                                Exit Sub
+                                ' The troubleshooting page is opened below, without the
+                                ' favourite's bookmark.
+                                strBookmark = vbNullString
                             End If
 
 
@@ -2644,9 +2645,10 @@ GoFurthertoNext:
         '******************************************************************************
 
 
+        Dim xmlTitles As System.Xml.XmlTextReader
+
         Try
 
-            Dim xmlTitles As System.Xml.XmlTextReader
             Dim strNewTitle As String
 
             xmlTitles = New System.Xml.XmlTextReader(strpath)
@@ -2672,6 +2674,8 @@ GoFurthertoNext:
             xmlTitles.Close()
 
         Catch
+            ' A failed read still lets go of the file.
+            If Not xmlTitles Is Nothing Then xmlTitles.Close()
         End Try
 
     End Function
@@ -2898,7 +2902,7 @@ GoFurthertoNext:
 
             ' If the recorded node already points at the current file, only the step to the
             ' previous or next page is needed.
-            If Not gsnode Is Nothing And InStr(1, gsnode.Tag, strcurrlocation, CompareMethod.Text) <> 0 Then
+            If Not gsnode Is Nothing AndAlso InStr(1, gsnode.Tag, strcurrlocation, CompareMethod.Text) <> 0 Then
                 SelectPrevNextNode(status)
 
             Else
@@ -3023,6 +3027,10 @@ GoFurthertoNext:
                         If gsnode.GetNodeCount(False) > 0 Then gsnode.Expand()
                         If gsnode.NextVisibleNode Is Nothing = False Then
                             gsnode = gsnode.NextVisibleNode
+                        Else
+                            ' The end of the tree without a further page: the recorded node stays.
+                            gsnode = saveNode
+                            Exit While
                         End If
                     End If
                 End While
@@ -3128,7 +3136,9 @@ GoFurthertoNext:
 
             If clsPrint.IsDefaulPrinter Then
 
-                objSelectedNode = tvwKB.SelectedNode
+                ' This runs on its own thread: the tree is read and expanded on the thread that
+                ' owns it.
+                objSelectedNode = Me.Invoke(New Func(Of System.Windows.Forms.TreeNode)(Function() tvwKB.SelectedNode))
                 objParentNode = objSelectedNode.Parent
                 objPreviousNode = objSelectedNode
 
@@ -3142,7 +3152,7 @@ GoFurthertoNext:
 
                 End While
 
-                tvwKB.SelectedNode.Expand()
+                Me.Invoke(New MethodInvoker(Sub() tvwKB.SelectedNode.Expand()))
 
                 'Call the print section function to print just the current node and not its subnodes
                 clsPrint.callPrintSection(objPreviousNode, True)

@@ -304,4 +304,41 @@ Public Class KBTreeTests
         Assert.NotNull(Tree.ImageList)
         Assert.Equal(2, Tree.Nodes(1).ImageIndex)
     End Sub
+
+    ' Print > Entire Book of a book not opened yet: its outline is read on the tree's own thread,
+    ' and every page of it is sent.
+    <Fact>
+    Public Sub PrintEntireBookOpensTheBookOnTheTreeThread()
+        Dim intThread As Integer
+        Tree.SelectedNode = Node("Knowledge Builder Help")
+        AddHandler Tree.BeforeExpand, Sub(s, e) intThread = Threading.Thread.CurrentThread.ManagedThreadId
+        Click("mnuPrint_EntireBook")
+
+        Assert.Contains(Prints(3), Function(p) p.EndsWith(Page("notfound.htm") & "|" & Page("favnotfound.htm")))
+        Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, intThread)
+    End Sub
+
+    ' Next before the tree has recorded a node starts from the page shown; Next from a book whose
+    ' last heading, the end of the tree, has no page stays on the book.
+    <Fact>
+    Public Sub NextFromThePageShownWithoutARecordedNodeOrAtTheEnd()
+        GetType(KB_TreeView).Assembly.GetType("KB_Tree.Global_Variables").GetField("gsnode").SetValue(Nothing, Nothing)
+        Using objAnswerer As New DialogAnswerer()
+            mobjTree.callShowInContents(mobjTree.GetFullLinkFromPhysicalPath("file://" & Page("navigating.htm").Replace("\", "/").Replace(" ", "%20")), "NextNode")
+            Assert.Empty(objAnswerer.Messages)
+        End Using
+        Assert.Equal("Searching", Tree.SelectedNode.Text)
+
+        ' Release Notes with an outline of one heading without a page.
+        Dim strSet As String = mstrServer & "/Docs/" & SET_NAME
+        File.WriteAllText(strSet & "/KB_TOC.xml", File.ReadAllText(strSet & "/KB_TOC.xml").Replace("<Book_File type=""doc"">notes.doc</Book_File>", "<Book_File>Book_RN.xml</Book_File>"))
+        File.WriteAllText(strSet & "/Notes/Book_RN.xml", "<Book_Master><Book><Book_File type=""doc"">notes.doc</Book_File></Book><Book_Headings><Heading level=""H1"" type=""none""><HName>Known Issues</HName></Heading></Book_Headings></Book_Master>")
+        mobjTree.InitialLoad()
+        Tree.Nodes(1).Nodes(3).Expand()
+        Tree.SelectedNode = Tree.Nodes(1).Nodes(3).Nodes(0)
+        mobjTree.callShowInContents(mobjTree.GetFullLinkFromPhysicalPath("file://" & mlstPages.Last().TrimEnd("|"c).Replace("\", "/").Replace(" ", "%20")), "NextNode")
+
+        Assert.Equal("Release Notes", Tree.SelectedNode.Text)
+        Assert.Equal({"Known Issues"}, Texts(Tree.SelectedNode.Nodes))
+    End Sub
 End Class
