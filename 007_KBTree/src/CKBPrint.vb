@@ -291,6 +291,7 @@ callPrintSectionErr:
                     'Get all Heading 1 nodes. Will be used later to creat table of contents
                     listXMLNodes = xmlDom.SelectNodes("Book_Master/Book_Headings/Heading[@level='H1']")
                 Catch ex As Exception
+                    mstrBookDate = strDateProcess
                 End Try
             End If
 
@@ -307,11 +308,14 @@ callPrintSectionErr:
             If listXMLNodes Is Nothing = False Then
                 CreateHTMFileForTOC()
                 If mvarsSingleFile = vbNullString = False Then
-                    CreateTableOfContents(listXMLNodes, 1)
                     ' CreateHTMFileForTOC leaves the stream open for the headings; it must be
-                    ' closed and the file finished before printing.
-                    mobjTextStream.WriteLine("</Body></HTML>")
-                    mobjTextStream.Close()
+                    ' closed and the file finished before printing, and closed on an error too.
+                    Try
+                        CreateTableOfContents(listXMLNodes, 1)
+                        mobjTextStream.WriteLine("</Body></HTML>")
+                    Finally
+                        mobjTextStream.Close()
+                    End Try
                     callPrint()
                 End If
             End If

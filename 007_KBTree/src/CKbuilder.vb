@@ -42,6 +42,10 @@ Public Class CKbuilder
 
     Private boolmercury As Boolean
     Private booltoccat As Boolean
+    ''' <summary>
+    ''' The CategoryName that subloadKBBookcat read last; the BookAcro entries after it belong to it.
+    ''' </summary>
+    Private cstrbookcat As String
 	
 	Public Property Name() As String
 		Get
@@ -283,15 +287,15 @@ ErrHand:
             'UPGRADE_WARNING: Lower bound of collection caBookFiles has changed from 1 to 0. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="0F1C9BE5-9CD9-4C8D-A7EB-6831A8963720"'
             cintBooks = cintBooks + 1
             ReDim Preserve caBookFiles(cintBooks)
-            caBookFiles(cintBooks - 1) = New CBook
-            caBookFiles(cintBooks - 1) = CType(Value, CBook)
+            caBookFiles(cintBooks) = New CBook
+            caBookFiles(cintBooks) = CType(Value, CBook)
 
             Exit Property
 ErrHand:
             gstrMsg = objResource.getString("str" & 2544) & " "
             gstrMsg = gstrMsg & ": " & Err.Description
             MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set Books")
-            caBookFiles(cintBooks - 1) = Nothing
+            caBookFiles(cintBooks) = Nothing
         End Set
     End Property
 	
@@ -356,9 +360,9 @@ ErrHand:
 	
 	
 	''' <summary>
-	''' Loads the TOC and categories for gckbKBs(intcurrentkb). Only the book and category counts
-	''' are reset here. The TOC category list, booltoccat and checkmercury carry over between calls
-	''' on the same instance.
+	''' Loads the TOC and categories for gckbKBs(intcurrentkb). Only the books and the book and
+	''' category counts are reset here. The TOC category list, booltoccat and checkmercury carry
+	''' over between calls on the same instance.
 	''' </summary>
 	Public Sub subLoadKBTOC(ByVal intcurrentkb As Integer)
 		
@@ -366,6 +370,7 @@ ErrHand:
 		
 		Dim KB_TreeView As New KB_TreeView
 		cintBooks = 0
+		Erase caBookFiles
 		cintTotalCat = 0
 		
 		Dim xmldoc As New System.Xml.XmlDocument
@@ -399,14 +404,12 @@ ErrHand:
 			' When the check returns True, no categories are loaded. The catch-all step below is
 			' also skipped.
 			If boolcheckkbbookcat = False Then
-				' From here on, Location holds the full path of KB_BookCategories.xml. A later
-				' call would build its KB_TOC.xml path from that.
-				cstrLocation = cstrLocation & "KB_BookCategories.xml"
+				Dim strcatfile As String = cstrLocation & "KB_BookCategories.xml"
 				
-				If File.Exists(cstrLocation) = True Then
+				If File.Exists(strcatfile) = True Then
 					
 					xmldoc.XmlResolver = Nothing
-					xmldoc.Load(cstrLocation)
+					xmldoc.Load(strcatfile)
 					subloadKBBookcat(xmldoc.ChildNodes, 0)
 				Else
 					Dim i As Integer
@@ -428,9 +431,8 @@ ErrHand:
 			subloadmyfavcat()
 		End If
 		
-		' Only the last category is tested. If no category was added, this reads slot 0, which is
-		' never filled, and the error exits through ErrHand1.
-		If castrCategories(cintTotalCat).categoryname = "Other Category" Then
+		' Only the last category is tested, when there is one.
+		If cintTotalCat > 0 AndAlso castrCategories(cintTotalCat).categoryname = "Other Category" Then
 			checkmercury = True
 		End If
 		
@@ -592,7 +594,8 @@ ErrHand:
 	
 	''' <summary>
 	''' This sub has no handler, so its errors reach subLoadKBTOC and end it silently. A category is
-	''' kept only if the TOC lists it, or it is "Other Category", and it is not already kept.
+	''' kept only if the TOC lists it, or it is "Other Category", and it is not already kept. Its book
+	''' acros go to the kept category of its name, so those of a category not kept are dropped.
 	''' </summary>
 	Private Sub subloadKBBookcat(ByRef rnodes As System.Xml.XmlNodeList, ByVal indent As Integer)
 		
@@ -618,6 +621,7 @@ ErrHand:
 					'search for the categories which are present in the KB toc
                     ''''''''''''''''''''''''''''''''''''''
                     Case "CategoryName"
+                        cstrbookcat = tmpstringbk
                         If booltoccat = True Then
 
                             boolskip = CheckforCategory(tmpstringbk)
@@ -640,7 +644,12 @@ ErrHand:
                         End If
                     Case "BookAcro"
                         'UPGRADE_WARNING: Couldn't resolve default property of object castrCategories().bookacros. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                        castrCategories(cintTotalCat).bookacros = tmpstringbk
+                        Dim i As Integer
+                        For i = 1 To cintTotalCat
+                            If String.Compare(castrCategories(i).categoryname, cstrbookcat) = 0 Then
+                                castrCategories(i).bookacros = tmpstringbk
+                            End If
+                        Next i
                 End Select
 
 			End If
@@ -683,8 +692,6 @@ ErrHand:
 		
 		Dim i As Integer
 		
-		' This uses the 1-based book range, so books added through the Books setter at slot 0 are
-		' not checked.
 		For i = 1 To cintBooks
             'UPGRADE_WARNING: Lower bound of collection caBookFiles has changed from 1 to 0. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="0F1C9BE5-9CD9-4C8D-A7EB-6831A8963720"'
             If caBookFiles(i).totalcategories = 0 Then

@@ -49,7 +49,7 @@ Module KB_TreeFuncs
             End While
             intCurrentKB = 0
         Catch ex As Exception
-            Err.Raise(CInt("KB_TreeFuncs - subDestroyGlobals "), ex.Message)
+            Err.Raise(Err.Number, "KB_TreeFuncs - subDestroyGlobals ", ex.Message)
         End Try
     End Sub
 
@@ -555,7 +555,8 @@ Module KB_TreeFuncs
                     ' When the available-products collection is empty, this loop never runs, so no
                     ' hidden entry is removed.
                     Do While intSecondColl < (colAvailableProductsInAllRepositories.Count + 1)
-                        If colHiddenProducts.Item(intFirstColl) = colAvailableProductsInAllRepositories.Item(intSecondColl) Then Exit Do
+                        ' Compared without case, as the tree hides them.
+                        If StrComp(colHiddenProducts.Item(intFirstColl), colAvailableProductsInAllRepositories.Item(intSecondColl), CompareMethod.Text) = 0 Then Exit Do
 
                         ' If we exit the loop and have reached the end, then remove the product from
                         ' the Hidden Products Collection. Assuming no intervening actions were taken
@@ -735,7 +736,7 @@ NextHiddenProduct:
             End If
         Catch MyException
             MsgBox(MyException.Message)
-            Err.Raise(CInt("KB_Tree - " & "KB_TreeFuncs::LoadBookSetInfoIntoGlobals"), MyException.Message)
+            Err.Raise(Err.Number, "KB_Tree - " & "KB_TreeFuncs::LoadBookSetInfoIntoGlobals", MyException.Message)
         End Try
     End Sub
 

@@ -341,4 +341,60 @@ Public Class KBTreeTests
         Assert.Equal("Release Notes", Tree.SelectedNode.Text)
         Assert.Equal({"Known Issues"}, Texts(Tree.SelectedNode.Nodes))
     End Sub
+
+    ' A bookset's contents as CKbuilder reads them (books and categories from 1): read again by
+    ' the same object they come out the same, and a book added afterwards follows the last one.
+    <Fact>
+    Public Sub BooksetContentsReadAgainAndTakeAnAddedBook()
+        Dim objKB As New CKbuilder
+        objKB.Location = mstrServer & "\Docs\" & SET_NAME & "\"
+        objKB.subLoadKBTOC(1)
+        objKB.subLoadKBTOC(1)
+        objKB.Books = New CBook With {.Name = "Added"}
+
+        Dim aBooks() As CBook = objKB.Books
+        Dim aCats() As CCatinfo = objKB.Categories
+        Assert.Equal({"Knowledge Builder Help", "Quick Reference", "Release Notes", "Added"}, Enumerable.Range(1, objKB.NumOfBooks).Select(Function(i) aBooks(i).Name).ToArray())
+        Assert.Equal(1, aBooks(1).totalcategories)
+        Assert.Equal({"Getting Started", "Reference", "Other Category"}, Enumerable.Range(1, objKB.totalcategories).Select(Function(i) aCats(i).categoryname).ToArray())
+    End Sub
+
+    ' With no category in the TOC and no category file, the books fall in "Other Category".
+    <Fact>
+    Public Sub BooksetWithoutCategoriesGetsOtherCategory()
+        Dim strSet As String = mstrServer & "/Docs/" & SET_NAME & "/"
+        File.Delete(strSet & "KB_BookCategories.xml")
+        Dim objToc As New XmlDocument
+        objToc.Load(strSet & "KB_TOC.xml")
+        For Each objNode As XmlNode In objToc.SelectNodes("//Book_Category").Cast(Of XmlNode)().ToList()
+            objNode.ParentNode.RemoveChild(objNode)
+        Next
+        objToc.Save(strSet & "KB_TOC.xml")
+
+        Dim objKB As New CKbuilder
+        objKB.Location = strSet
+        objKB.subLoadKBTOC(1)
+        Assert.Equal(1, objKB.totalcategories)
+        Assert.Equal("Other Category", CType(objKB.Categories, CCatinfo())(1).categoryname)
+    End Sub
+
+    ' A category file that ends with "Other Category" places the books itself; the books of a
+    ' category the TOC does not know (first or later) are left out of the categories.
+    <Fact>
+    Public Sub CategoryFilePlacesTheBooksOfItsCategories()
+        File.WriteAllText(mstrServer & "/Docs/" & SET_NAME & "/KB_BookCategories.xml",
+            "<BookSet_Categories>" &
+            "<Category><CategoryName>Retired</CategoryName><BookAcro>RN</BookAcro></Category>" &
+            "<Category><CategoryName>Getting Started</CategoryName><BookAcro>KB_Help</BookAcro><BookAcro>QREF</BookAcro></Category>" &
+            "<Category><CategoryName>Archive</CategoryName><BookAcro>RN</BookAcro></Category>" &
+            "<Category><CategoryName>Reference</CategoryName><BookAcro>QREF</BookAcro></Category>" &
+            "<Category><CategoryName>Other Category</CategoryName><BookAcro>RN</BookAcro></Category>" &
+            "</BookSet_Categories>")
+        mobjTree.InitialLoad()
+
+        Assert.Equal({"All", "Getting Started", "Reference", "Other Category"}, Texts(Tree.Nodes(1).Nodes))
+        Assert.Equal({"Knowledge Builder Help", "Quick Reference"}, Texts(Tree.Nodes(1).Nodes(1).Nodes))
+        Assert.Equal({"Quick Reference"}, Texts(Tree.Nodes(1).Nodes(2).Nodes))
+        Assert.Equal({"Release Notes"}, Texts(Tree.Nodes(1).Nodes(3).Nodes))
+    End Sub
 End Class
