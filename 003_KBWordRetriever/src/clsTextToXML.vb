@@ -146,14 +146,11 @@ Friend Class clsTextToXML
 				End If
 			Next 
 			objTSMaster.WriteLine("</KeyWords>")
-			objTSMaster.Close()
-			mobjTSMasterWrite.Close()
-			objFSO.DeleteFile(vstrPath & "\KB_Master_Temp.XML", False)
-		Else
-			mobjTSMasterWrite.Close()
-			objTSMaster.Close()
-			objFSO.DeleteFile(vstrPath & "\KB_Master_Temp.XML", False)
 		End If
+		' Also after a Stop, so that both streams are closed and the temporary list goes.
+		objTSMaster.Close()
+		mobjTSMasterWrite.Close()
+		objFSO.DeleteFile(vstrPath & "\KB_Master_Temp.XML", False)
 		objFSO = Nothing
 		mobjXMLContent = Nothing
 		mobjXMLWriter = Nothing
