@@ -184,7 +184,7 @@ l0:
         Do While vblnValue And CDbl(vlposStart) <= vintlenOfString
             vstrTempVal = Mid$(vstrCurWord, CInt(vlposStart), 1)
             vintAsciValue = Asc(vstrTempVal)
-            If vintAsciValue > 47 And vintAsciValue < 58 Then
+            If vintAsciValue > gGN_ASC_INT_START And vintAsciValue < gGN_ASC_INT_END Then
                 vstrIntegerStr = vstrIntegerStr & vstrTempVal
                 vlposStart = CDbl(vlposStart) + 1
             Else
@@ -224,7 +224,7 @@ l0:
             If Len(vstrCurWord) <> 0 Then
                 strChar = Mid$(vstrCurWord, lngCounter, 1)
                 asciiValue = AscW(strChar)
-                If Not (asciiValue > 29 And asciiValue < 127) Then
+                If Not (asciiValue > gGN_ASCVALIDCHAR_START And asciiValue < gGN_ASCVALIDCHAR_END) Then
                     ' A tab (Asc 9) becomes '&#9;'. The later '&' step turns this into
                     ' '&amp;#9;'.
                     vstrCurWord = Replace(vstrCurWord, strChar, "&#" & CStr(asciiValue) & ";")

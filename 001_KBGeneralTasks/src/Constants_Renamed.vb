@@ -52,9 +52,6 @@ Module Constants_Renamed
         Dim pobjCRegistry As KB_Utilities.CRegistry
         Dim pstrKBServer As String
 
-        '   Create the registry class
-        pobjCRegistry = New KB_Utilities.CRegistry
-
         GetKBSelectionFilePath = Nothing
 
         '   Get the KB_Server from the computer registry
