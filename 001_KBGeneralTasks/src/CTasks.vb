@@ -278,7 +278,7 @@ L0:
         Dim oSelectionXML As MSXML2.DOMDocument40
         Dim oOldNode As IXMLDOMNode
         Dim oKBNode As MSXML2.IXMLDOMNode
-        Dim oNewNodeList As MSXML2.IXMLDOMNodeList
+        Dim oOldNodeList As MSXML2.IXMLDOMNodeList
         Dim oNewNode As MSXML2.IXMLDOMNode
         Dim oDateNode As MSXML2.IXMLDOMNode
         Dim oMergeNode As MSXML2.IXMLDOMNode
@@ -288,7 +288,7 @@ L0:
         Dim sCurFullName As String
         Dim sLocalFullName As String
         Dim sNewFullName As String
-        Dim dOldNo As Double
+        Dim dNewNo As Double
         Dim dCurrentNo As Double
         Dim sTemp As String
         Dim sFreeString As String
@@ -345,14 +345,14 @@ L0:
                 End If
                 oOldNode = oOldXML.selectSingleNode("KB_Selection_List/KBs")
                 If Not oOldNode Is Nothing Then
-                    oNewNodeList = oOldXML.selectNodes("KB_Selection_List/KBs/KB/KB_Name")
+                    oOldNodeList = oOldXML.selectNodes("KB_Selection_List/KBs/KB/KB_Name")
                     oNewNode = Nothing
 
                     oMergeNode = oSelectionXML.selectSingleNode(ksKB_NAME)
                     If Not oMergeNode Is Nothing Then
                         sNewFullName = oMergeNode.text
                     End If
-                    dOldNo = 0
+                    dNewNo = 0
                     dCurrentNo = 0
                     ' Entries whose name contains the fixed tools prefix are ordered by the
                     ' version number that follows it, and this test ignores case. The trailing
@@ -361,17 +361,17 @@ L0:
                         'Extract version number from the New KB node
                         sFreeString = Trim(Right(sNewFullName, Len(sNewFullName) - Len("Knowledge Builder Tools")))
                         If Len(sFreeString) <> 0 Then
-                            dOldNo = CDbl(Trim(Right(sNewFullName, Len(sNewFullName) - Len("Knowledge Builder Tools"))))
+                            dNewNo = CDbl(Trim(Right(sNewFullName, Len(sNewFullName) - Len("Knowledge Builder Tools"))))
                         End If
                         'Enumerate the KBs in the Browser
-                        For Each objOldNode As MSXML2.IXMLDOMNode In oNewNodeList
+                        For Each objOldNode As MSXML2.IXMLDOMNode In oOldNodeList
                             If InStr(1, objOldNode.text, "Knowledge Builder Tools", CompareMethod.Text) > 0 Then
                                 sCurFullName = objOldNode.text
                                 sFreeString = Trim(Right(sCurFullName, Len(sCurFullName) - Len("Knowledge Builder Tools")))
                                 If Len(sFreeString) <> 0 Then
                                     dCurrentNo = CDbl(Trim(Right(sCurFullName, Len(sCurFullName) - Len("Knowledge Builder Tools"))))
                                 End If
-                                If dOldNo <= dCurrentNo Then
+                                If dNewNo <= dCurrentNo Then
                                     oNewNode = objOldNode.parentNode
                                 End If
                             End If
@@ -389,18 +389,18 @@ L0:
                             ' No listed version is as high as the incoming one, so the entry
                             ' goes in front of the first KB. With an empty list this gives
                             ' Nothing, and the entry is appended.
-                            If Not oNewNodeList.Item(0) Is Nothing Then
-                                oNewNode = oNewNodeList.Item(0).parentNode
+                            If Not oOldNodeList.Item(0) Is Nothing Then
+                                oNewNode = oOldNodeList.Item(0).parentNode
                             End If
                         End If
                     Else
                         'check with date
-                        For Each objOldNode1 As MSXML2.IXMLDOMNode In oNewNodeList
-                            If InStr(objOldNode1.text, "Knowledge Builder Tools") = 0 Then
+                        For Each objOldNode As MSXML2.IXMLDOMNode In oOldNodeList
+                            If InStr(objOldNode.text, "Knowledge Builder Tools") = 0 Then
                                 ' The date is read from the first attribute of KB_Name,
                                 ' whatever its name. An entry without it reuses the previous
                                 ' entry's date.
-                                oDateAttribute = objOldNode1.attributes.item(0)
+                                oDateAttribute = objOldNode.attributes.item(0)
                                 If Not oDateAttribute Is Nothing Then
                                     If Len(oDateAttribute.text) > 0 Then
                                         oContents = New CContent
@@ -410,7 +410,7 @@ L0:
                                 End If
                                 If Len(dDate) > 0 And Len(dDateFromOld) > 0 Then
                                     If dDate >= dDateFromOld Then
-                                        oNewNode = objOldNode1.parentNode
+                                        oNewNode = objOldNode.parentNode
                                         Exit For
                                     End If
                                 End If
@@ -516,15 +516,15 @@ ErrHandler:
     Public Function AppendBackSlash(ByVal sPath As String) As String
         '******************************************************************************
         On Error GoTo ErrHandler
-        Dim sFullPath As String
+        Dim sSeparator As String
         ' A trailing forward slash also counts as a separator. 'C:\KB' gives 'C:\KB\',
         ' 'C:\KB/' is unchanged, and an empty path gives '\'.
         If Right(sPath, 1) = "\" Or Right(sPath, 1) = "/" Then
-            sFullPath = vbNullString
+            sSeparator = vbNullString
         Else
-            sFullPath = "\"
+            sSeparator = "\"
         End If
-        AppendBackSlash = sPath & sFullPath
+        AppendBackSlash = sPath & sSeparator
         Exit Function
 ErrHandler:
         Err.Raise(Err.Number, "KB_GeneralTasks:: CTasks-AppendBackSlash()", Err.Description)
