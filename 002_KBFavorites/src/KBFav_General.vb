@@ -26,13 +26,13 @@ Module KBFav_General
 
     'This structure identifies the ability to pass classes between projects.
     Private Structure GUID
-        Dim Guid1 As Int32
-        Dim Guid2 As Short
-        Dim Guid3 As Short
-        <VBFixedArray(7)> Public Guid4() As Byte
+        Dim Data1 As Int32
+        Dim Data2 As Short
+        Dim Data3 As Short
+        <VBFixedArray(7)> Public Data4() As Byte
 
         Public Sub Initialize()
-            ReDim Guid4(7)
+            ReDim Data4(7)
         End Sub
     End Structure
 
@@ -388,11 +388,11 @@ Module KBFav_General
 
                 Case gsPROP_SHOWICONS
 
-                    rvRetValue = CBool(Not objFavorite.HideIcons)
+                    rvRetValue = Not objFavorite.HideIcons
 
                 Case gsPROP_SHOWFAVINCONTVIEW
 
-                    rvRetValue = CBool(Not objContent.HideFavorites)
+                    rvRetValue = Not objContent.HideFavorites
                 Case Else
 
                     GNbReadRegistry = False
@@ -449,13 +449,9 @@ Module KBFav_General
     Public Function GetObjectFromPtr(ByVal lPtr As Integer) As Object
 
 
-        Dim tSA As Object
-
         Try
             ' lPtr is the IntPtr value of a GCHandle to the object (GCHandle.ToIntPtr).
-            tSA = System.Runtime.InteropServices.GCHandle.FromIntPtr(New IntPtr(lPtr)).Target
-            GetObjectFromPtr = tSA
-            tSA = Nothing
+            GetObjectFromPtr = System.Runtime.InteropServices.GCHandle.FromIntPtr(New IntPtr(lPtr)).Target
 
         Catch excep As Exception
             MsgBox(Err.Description, MsgBoxStyle.ApplicationModal + MsgBoxStyle.Information, "KBFav_General::GetObjectFromPtr")
@@ -715,9 +711,7 @@ Module KBFav_General
             If InStr(1, sName, gsINV_DOC_CHARS) <> 0 Then
                 Err.Description = GNGetResString(gERR_INV_CHARS)
                 Err.Description = Replace(Err.Description, gsSTRING_PLACE_HOLDER, gsINV_DOC_CHARS)
-                ' vbObjectError (-2147221504) + 3018 = -2147218486. Keep this in step with
-                ' gERR_INV_CHARS.
-                Err.Number = -2147218486 'vbObjectError + 3018
+                Err.Number = vbObjectError + gERR_INV_CHARS
                 Err.Raise(Err.Number, , , , )
             End If
 
@@ -730,9 +724,7 @@ Module KBFav_General
             If lngCount <> 0 Then
                 Err.Description = GNGetResString(gERR_SPC_CHARS)
                 Err.Description = Err.Description & " [&amp;, &apos;, &gt;, &lt;, &quot;]"
-                ' vbObjectError (-2147221504) + 3042 = -2147218462. Keep this in step with
-                ' gERR_SPC_CHARS.
-                Err.Number = -2147218462 'vbObjectError + 3042
+                Err.Number = vbObjectError + gERR_SPC_CHARS
                 Err.Raise(Err.Number, , , , )
             End If
 
@@ -781,10 +773,8 @@ Module KBFav_General
         Try
 
             Dim newbuilder As New CHKLMKBuilder()
-            Dim kbcclient As String
-            kbcclient = newbuilder.ClientPath
 
-            objResource = New Honeywell.International.Resources("KBFavoritesWCL", (kbcclient & gsRC_DOTNET_DIR))
+            objResource = New Honeywell.International.Resources("KBFavoritesWCL", (newbuilder.ClientPath & gsRC_DOTNET_DIR))
 
         Catch excep As Exception
 
