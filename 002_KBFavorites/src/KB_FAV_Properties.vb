@@ -13,7 +13,7 @@ Public Class KB_FAV_Properties
                 clsContent.HideFavorites = True
             End If
         Catch
-            GNShowErrorMessage(3002, "KB_Favorites Property Page - chkShowFav_Click", 64)
+            GNShowErrorMessage(gERR_WRITE_REGISTRY, "KB_Favorites Property Page - chkShowFav_Click", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -24,10 +24,10 @@ Public Class KB_FAV_Properties
     Private Sub UserControl_Initialize()
 
         Try
-            chkShowFav.Text = GNGetResString(7510)
-            chkShowIcons.Text = GNGetResString(7509)
+            chkShowFav.Text = GNGetResString(gIDS_SHOW_FAV_CV)
+            chkShowIcons.Text = GNGetResString(gIDS_SHOW_ICONS)
         Catch ex As Exception
-            GNShowErrorMessage(3069, "KB_Fav_Properties::UserControl_Initialize", 48)
+            GNShowErrorMessage(gERR_USER_CTRL_INITIALIZE, "KB_Fav_Properties::UserControl_Initialize", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -38,7 +38,7 @@ Public Class KB_FAV_Properties
             Me.chkShowFav.BackColor = System.Drawing.ColorTranslator.FromOle(lngColor)
             Me.chkShowIcons.BackColor = System.Drawing.ColorTranslator.FromOle(lngColor)
         Catch ex As Exception
-            GNShowErrorMessage(3024, "KB_Fav_Properties::ChangeColor", 48)
+            GNShowErrorMessage(gERR_CHANGING_COLOR, "KB_Fav_Properties::ChangeColor", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -60,7 +60,7 @@ Public Class KB_FAV_Properties
                 .Font = FontChangeSize(.Font, lngSize)
             End With
         Catch ex As Exception
-            GNShowErrorMessage(3023, "KB_Fav_Properties::ChangeFont", 48)
+            GNShowErrorMessage(gERR_CHANGING_FONT, "KB_Fav_Properties::ChangeFont", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -71,14 +71,14 @@ Public Class KB_FAV_Properties
                 ' Only Unchecked maps to False, so an Indeterminate box reads as True.
                 ShowIcons = IIf(Me.chkShowIcons.CheckState = Windows.Forms.CheckState.Unchecked, False, True)
             Catch ex As Exception
-                GNShowErrorMessage(3070, "KB_Fav_Properties::ShowIcons", 48)
+                GNShowErrorMessage(gERR_SHOWICONS, "KB_Fav_Properties::ShowIcons", MsgBoxStyle.Exclamation)
             End Try
         End Get
         Set(ByVal bShowIcons As Boolean)
             Try
                 Me.chkShowIcons.CheckState = IIf(bShowIcons, Windows.Forms.CheckState.Checked, Windows.Forms.CheckState.Unchecked)
             Catch ex As Exception
-                GNShowErrorMessage(3070, "KB_Fav_Properties::ShowIcons", 48)
+                GNShowErrorMessage(gERR_SHOWICONS, "KB_Fav_Properties::ShowIcons", MsgBoxStyle.Exclamation)
             End Try
         End Set
     End Property
@@ -87,14 +87,14 @@ Public Class KB_FAV_Properties
             Try
                 ShowInContentView = IIf(Me.chkShowFav.CheckState = Windows.Forms.CheckState.Unchecked, False, True)
             Catch ex As Exception
-                GNShowErrorMessage(3071, "KB_Fav_Properties::ShowInContentView ", 48)
+                GNShowErrorMessage(gERR_SHOWINCONTENTVIEW, "KB_Fav_Properties::ShowInContentView ", MsgBoxStyle.Exclamation)
             End Try
         End Get
         Set(ByVal bShowFav As Boolean)
             Try
                 Me.chkShowFav.CheckState = IIf(bShowFav, Windows.Forms.CheckState.Checked, Windows.Forms.CheckState.Unchecked)
             Catch ex As Exception
-                GNShowErrorMessage(3071, "KB_Fav_Properties::ShowInContentView ", 48)
+                GNShowErrorMessage(gERR_SHOWINCONTENTVIEW, "KB_Fav_Properties::ShowInContentView ", MsgBoxStyle.Exclamation)
             End Try
         End Set
     End Property
@@ -113,7 +113,7 @@ Public Class KB_FAV_Properties
 
 
         Catch ex As Exception
-            GNShowErrorMessage(3001, "KB_FAV_Properties::ReadProperties", 48)
+            GNShowErrorMessage(gERR_READ_REGISTRY, "KB_FAV_Properties::ReadProperties", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -122,7 +122,7 @@ Public Class KB_FAV_Properties
             GNSaveRegistry("ShowIcons", ShowIcons)
             GNSaveRegistry("ShowFavInContentsView", ShowInContentView)
         Catch ex As Exception
-            GNShowErrorMessage(3002, "KB_FAV_Properties::SaveProperties", 48)
+            GNShowErrorMessage(gERR_WRITE_REGISTRY, "KB_FAV_Properties::SaveProperties", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -135,7 +135,7 @@ Public Class KB_FAV_Properties
             InitialLoad = False
             Call ReadProperties()
         Catch ex As Exception
-            GNShowErrorMessage(3007, "KB_FAV_Properties::InitialLoad", 48)
+            GNShowErrorMessage(gERR_INIT_INTERNAL_MEM, "KB_FAV_Properties::InitialLoad", MsgBoxStyle.Exclamation)
             InitialLoad = False
         End Try
     End Function
@@ -159,7 +159,7 @@ Public Class KB_FAV_Properties
                 IsModified = True
             End If
         Catch ex As Exception
-            GNShowErrorMessage(3043, "KB_FAV_Properties IsModified", 48)
+            GNShowErrorMessage(gERR_IS_MODIFIED, "KB_FAV_Properties IsModified", MsgBoxStyle.Exclamation)
             IsModified = False
         End Try
     End Function

@@ -118,7 +118,7 @@ Partial Friend Class frmAddNode
                 ' The default comparison is case-sensitive, so keywords that differ only in case
                 ' are both accepted.
                 If strKeyWord = GetItemString(lstKW, lngCount) Then
-                    MsgBox(objResource.getString("str7540"), 64)
+                    MsgBox(objResource.getString("str7540"), MsgBoxStyle.Information)
                     txtKeyWord.Text = vbNullString
                     cmdAdd.Enabled = False
                     Exit Sub
@@ -128,7 +128,7 @@ Partial Friend Class frmAddNode
             ' disables Add.
             If strKeyWord <> vbNullString Then
                 If Len(strKeyWord) > 100 Then
-                    MsgBox(objResource.getString("str7541"), 64)
+                    MsgBox(objResource.getString("str7541"), MsgBoxStyle.Information)
                     txtKeyWord.Focus()
                     Exit Sub
                 End If
@@ -139,7 +139,7 @@ Partial Friend Class frmAddNode
             txtKeyWord.Focus()
             cmdAdd.Enabled = False
         Catch
-            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::cmdAdd_click", 64)
+            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::cmdAdd_click", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -149,7 +149,7 @@ Partial Friend Class frmAddNode
             txtKeyWord.Text = vbNullString
             cmdAdd.Enabled = False
         Catch
-            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::cmdCancelKW_Click", 64)
+            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::cmdCancelKW_Click", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -158,9 +158,9 @@ Partial Friend Class frmAddNode
         ' Resets the delete button
         Dim intValue As Integer
         Try
-            ' Style 1 is OK/Cancel, and only OK deletes. With nothing selected, Text is empty and
+            ' Only OK deletes. With nothing selected, Text is empty and
             ' no item is removed.
-            intValue = MsgBox(objResource.getString("str7539"), 1)
+            intValue = MsgBox(objResource.getString("str7539"), MsgBoxStyle.OkCancel)
             If intValue = MsgBoxResult.Ok Then
                 If lstKW.Text <> vbNullString Then
                     lstKW.Items.RemoveAt(lstKW.SelectedIndex)
@@ -168,7 +168,7 @@ Partial Friend Class frmAddNode
                 cmdDelete.Enabled = False
             End If
         Catch
-            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::cmdDelete_Click", 64)
+            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::cmdDelete_Click", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -182,27 +182,27 @@ Partial Friend Class frmAddNode
         Try
 
             ' The resource strings replace the designer's English captions.
-            Me.Text = KBFav_General.GNGetResString(7522)
+            Me.Text = KBFav_General.GNGetResString(gIDS_KB_FAV_MANAGEMENT)
 
-            Me.frmSelect.Text = KBFav_General.GNGetResString(7511)
-            Me.frmAdd.Text = KBFav_General.GNGetResString(7518)
-            Me.frmName.Text = KBFav_General.GNGetResString(7515)
-            Me.optAtSameLevel.Text = KBFav_General.GNGetResString(7520)
-            Me.optWithinCurSel.Text = KBFav_General.GNGetResString(7519)
-            Me.optRootOfFav.Text = KBFav_General.GNGetResString(7521)
-            Me.optLinkToCurLoc.Text = KBFav_General.GNGetResString(7512)
-            Me.optCopyToLocalFavLoc.Text = KBFav_General.GNGetResString(7513)
-            Me.optRenameDoc.Text = KBFav_General.GNGetResString(7517)
-            Me.optSourceDocName.Text = KBFav_General.GNGetResString(7516)
-            Me.cmdBrowse.Text = KBFav_General.GNGetResString(7514)
-            Me.cmdOK.Text = KBFav_General.GNGetResString(7523)
-            Me.cmdCancel.Text = KBFav_General.GNGetResString(7524)
-            Me.fraSearchKW.Text = KBFav_General.GNGetResString(7531)
-            Me.lblEnterKW.Text = KBFav_General.GNGetResString(7532)
-            Me.cmdAdd.Text = KBFav_General.GNGetResString(7533)
-            Me.cmdDelete.Text = KBFav_General.GNGetResString(7534)
-            Me.cmdCancelKW.Text = KBFav_General.GNGetResString(7535)
-            Me.lblAssignKW.Text = KBFav_General.GNGetResString(7536)
+            Me.frmSelect.Text = KBFav_General.GNGetResString(gIDS_SEL_DOC_TO_ADD)
+            Me.frmAdd.Text = KBFav_General.GNGetResString(gIDS_ADD_DOC)
+            Me.frmName.Text = KBFav_General.GNGetResString(gIDS_NAME_DOC)
+            Me.optAtSameLevel.Text = KBFav_General.GNGetResString(gIDS_SAME_LEVEL_CUR_SEL)
+            Me.optWithinCurSel.Text = KBFav_General.GNGetResString(gIDS_WITHIN_CUR_SEL)
+            Me.optRootOfFav.Text = KBFav_General.GNGetResString(gIDS_ROOT_OF_FAV)
+            Me.optLinkToCurLoc.Text = KBFav_General.GNGetResString(gIDS_LINK_TO_CUR_LOC)
+            Me.optCopyToLocalFavLoc.Text = KBFav_General.GNGetResString(gIDS_MOVE_TO_LOCAL_FAV_LOC)
+            Me.optRenameDoc.Text = KBFav_General.GNGetResString(gIDS_RENAME_DOC)
+            Me.optSourceDocName.Text = KBFav_General.GNGetResString(gIDS_USE_SOURCE_DOC_NAME)
+            Me.cmdBrowse.Text = KBFav_General.GNGetResString(gIDS_BROWSE)
+            Me.cmdOK.Text = KBFav_General.GNGetResString(gIDS_OK)
+            Me.cmdCancel.Text = KBFav_General.GNGetResString(gIDS_CANCEL)
+            Me.fraSearchKW.Text = KBFav_General.GNGetResString(gIDS_SEARCHKW)
+            Me.lblEnterKW.Text = KBFav_General.GNGetResString(gIDS_ENTERKW)
+            Me.cmdAdd.Text = KBFav_General.GNGetResString(gIDS_ADDKW)
+            Me.cmdDelete.Text = KBFav_General.GNGetResString(gIDS_DELETEKW)
+            Me.cmdCancelKW.Text = KBFav_General.GNGetResString(gIDS_CANCELKW)
+            Me.lblAssignKW.Text = KBFav_General.GNGetResString(gIDS_ASSIGNKW)
             tt = Me.ToolTip1
             tt.SetToolTip(Me.cmdAdd, KBFav_General.GNGetResString(mIDS_CMDADD))
             tt.SetToolTip(Me.cmdDelete, KBFav_General.GNGetResString(mIDS_CMDDELETE))
@@ -223,7 +223,7 @@ Partial Friend Class frmAddNode
             tt.SetToolTip(Me.optCopyToLocalFavLoc, KBFav_General.GNGetResString(mIDS_optCopyToLocalFavLoc))
             tt = Nothing
         Catch ex As Exception
-            GNShowErrorMessage(3007, "frmAddNode::Form_Load", 64)
+            GNShowErrorMessage(gERR_INIT_INTERNAL_MEM, "frmAddNode::Form_Load", MsgBoxStyle.Information)
         End Try
 
     End Sub
@@ -239,7 +239,7 @@ Partial Friend Class frmAddNode
             cmdAdd.Enabled = False
             cmdDelete.Enabled = False
         Catch ex As System.Exception
-            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::Form_Initialize_Renamed", 64)
+            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::Form_Initialize_Renamed", MsgBoxStyle.Information)
         End Try
 
     End Sub
@@ -257,7 +257,7 @@ Partial Friend Class frmAddNode
 
         Try
             With cmndlgFileOpen
-                .Filter = GNGetResString(7528)
+                .Filter = GNGetResString(gIDS_ALL_SUP_FILES)
                 ' Preselects the second pair in the resource filter string.
                 .FilterIndex = 2
                 '*If the user presses Cancel on the file selection screen,
@@ -276,10 +276,10 @@ Partial Friend Class frmAddNode
                 'placed on the disk.
                 If StrComp(strFileName, "KB_TOC.XML", CompareMethod.Text) = 0 Then
                     With Err
-                        .Description = GNGetResString(3038)
-                        .Number = -2147218466
+                        .Description = GNGetResString(gERR_NO_KB_TOC)
+                        .Number = vbObjectError + gERR_NO_KB_TOC
                     End With
-                    Call GNShowErrorMessage(0, "frmAddNode::BrowseDoc", 64)
+                    Call GNShowErrorMessage(0, "frmAddNode::BrowseDoc", MsgBoxStyle.Information)
                     Exit Sub
                 End If
                 ' The chosen file's extension must appear in the dialog's filter string.
@@ -291,10 +291,10 @@ Partial Friend Class frmAddNode
                     strFilter = "*" & strFilter
                     If InStr(1, .Filter, strFilter, CompareMethod.Text) = 0 Then
                         With Err
-                            .Description = GNGetResString(3039)
-                            .Number = -2147218465
+                            .Description = GNGetResString(gERR_FILE_TYPE_NOT_SUPPORTED)
+                            .Number = vbObjectError + gERR_FILE_TYPE_NOT_SUPPORTED
                         End With
-                        Call GNShowErrorMessage(0, "frmAddNode::BrowseDoc", 64)
+                        Call GNShowErrorMessage(0, "frmAddNode::BrowseDoc", MsgBoxStyle.Information)
                         Exit Sub
                     Else
                         '*This is to prevent a user from adding an EBK xml file above
@@ -302,10 +302,10 @@ Partial Friend Class frmAddNode
                             ' An XML file whose name starts with BOOK_ (in any case) is rejected.
                             If StrComp(Strings.Left(strFileName, 5), msBOOK_FILE_PREFIX, CompareMethod.Text) = 0 Then
                                 With Err
-                                    .Description = GNGetResString(3040)
-                                    .Number = -2147218464
+                                    .Description = GNGetResString(gERR_NO_BOOK_FILE)
+                                    .Number = vbObjectError + gERR_NO_BOOK_FILE
                                 End With
-                                Call GNShowErrorMessage(0, "frmAddNode::BrowseDoc", 64)
+                                Call GNShowErrorMessage(0, "frmAddNode::BrowseDoc", MsgBoxStyle.Information)
                                 Exit Sub
                             End If
                         End If
@@ -318,7 +318,7 @@ Partial Friend Class frmAddNode
             End With
 
         Catch err As System.Exception
-            GNShowErrorMessage(3072, "frmAddNode::BrowseDoc", 64)
+            GNShowErrorMessage(gERR_BROWSERDOC, "frmAddNode::BrowseDoc", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -349,7 +349,7 @@ Partial Friend Class frmAddNode
             Exit Sub
 
         Catch err As System.Exception
-            GNShowErrorMessage(3073, "frmAddNode::SetDocName", 64)
+            GNShowErrorMessage(gERR_SETDOCNAME, "frmAddNode::SetDocName", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -384,7 +384,7 @@ Partial Friend Class frmAddNode
 
         Catch err As System.Exception
             GetFileName = vbNullString
-            GNShowErrorMessage(3074, "frmAddNode::GetFileName", 64)
+            GNShowErrorMessage(gERR_GETFILENAME, "frmAddNode::GetFileName", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -423,8 +423,8 @@ Partial Friend Class frmAddNode
             If Len(Trim(txtDocument.Text)) = 0 Then
                 objControl = txtDocument
                 With Err
-                    .Description = GNGetResString(3029)
-                    .Number = -2147218475
+                    .Description = GNGetResString(gERR_NO_FILES_SELECTED)
+                    .Number = vbObjectError + gERR_NO_FILES_SELECTED
                     .Raise(.Number)
                 End With
 
@@ -436,9 +436,9 @@ Partial Friend Class frmAddNode
                 ' No, the source document does not exist
                 ' let the user type a different source document path
                 With Err
-                    .Description = GNGetResString(3030)
+                    .Description = GNGetResString(gERR_INV_FILE)
                     .Description = Replace(.Description, "%s", txtDocument.Text)
-                    .Number = -2147218474
+                    .Number = vbObjectError + gERR_INV_FILE
                     objControl = txtDocument
                     .Raise(.Number)
                 End With
@@ -448,8 +448,8 @@ Partial Friend Class frmAddNode
             If Len(Trim(txtDocName.Text)) = 0 Then
                 objControl = txtDocName
                 With Err
-                    .Description = GNGetResString(3031)
-                    .Number = -2147218473
+                    .Description = GNGetResString(gERR_INV_DOC_NAME)
+                    .Number = vbObjectError + gERR_INV_DOC_NAME
                     .Raise(.Number)
                 End With
             End If
@@ -466,11 +466,11 @@ Partial Friend Class frmAddNode
             If mobjTreeNodes.Count <> 0 Then
                 ' get the first item in the collection of tree nodes.
                 Select Case GetAddDocumentTo()
-                    Case 3
+                    Case glngROOT_FAV
                         objTreeNode = mobjTreeNodes.Item(0).TreeView.Nodes.Item(0)
-                    Case 2
+                    Case glngSAME_LEVEL
                         objTreeNode = mobjTreeNodes.Item(mlngSelNodeIndex)
-                    Case 1
+                    Case glngWITHIN_CUR_SEL
                         objTreeNode = mobjTreeNodes.Item(mlngSelNodeIndex).FirstNode
                 End Select
                 If Not objTreeNode Is Nothing Then
@@ -493,8 +493,8 @@ Partial Friend Class frmAddNode
                                 If objTreeNode.Text = Trim(txtDocName.Text) Then
                                     objControl = txtDocName
                                     With Err
-                                        .Description = GNGetResString(3037)
-                                        .Number = -2147218467
+                                        .Description = GNGetResString(gERR_DOCUMENT_NAME_EXIST)
+                                        .Number = vbObjectError + gERR_DOCUMENT_NAME_EXIST
                                         .Raise(.Number)
                                     End With
                                 End If
@@ -552,7 +552,7 @@ Partial Friend Class frmAddNode
                     ' CKB_Fav.tvfav_AfterSelect find it: 008 takes a last segment with a dot as a file.
                     bFileCopied = objFileCopy.mbCopyFiles(0, 0, txtDocument.Text, strDest & "\")
                     If bFileCopied = False Then
-                        GNShowErrorMessage(3041, "frmAddNode::Validate", 64)
+                        GNShowErrorMessage(gERR_COPYING_FILE, "frmAddNode::Validate", MsgBoxStyle.Information)
                     End If
                 Else
                     objFileSystem.CopyFile(txtDocument.Text, strDest, True)
@@ -568,7 +568,7 @@ Partial Friend Class frmAddNode
 
                 '20030109: Encorporates change for id WX020456 & WX020109.
                 If gbFavoritesAdded = False Then
-                    MsgBox(objResource.getString("str" & 7560), 64, "Knowledge Builder")
+                    MsgBox(objResource.getString("str" & gIDS_RESTART_KB), MsgBoxStyle.Information, "Knowledge Builder")
                     gbFavoritesAdded = True
                 End If
             Else
@@ -578,7 +578,7 @@ Partial Friend Class frmAddNode
         Catch err As System.Exception
             ' default to not validated
             lRetVal = False
-            GNShowErrorMessage(3032, "frmAddNode::Validate", 64)
+            GNShowErrorMessage(gERR_VALIDATE_DATA, "frmAddNode::Validate", MsgBoxStyle.Information)
 
             ' Did the user omit data?
             If Not objControl Is Nothing Then
@@ -602,7 +602,7 @@ Partial Friend Class frmAddNode
             End If
 
         Catch err As System.Exception
-            GNShowErrorMessage(gERR_FRMADDNODE_KEYDOWN, "frmAddNode::frmAddNode_KeyDown", 64)
+            GNShowErrorMessage(gERR_FRMADDNODE_KEYDOWN, "frmAddNode::frmAddNode_KeyDown", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -618,7 +618,7 @@ Partial Friend Class frmAddNode
         Try
             BrowserDoc()
         Catch err As System.Exception
-            GNShowErrorMessage(3075, "frmAddNode::cmdBrowse_Click", 64)
+            GNShowErrorMessage(gERR_CMDBROWSE_CLICK, "frmAddNode::cmdBrowse_Click", MsgBoxStyle.Information)
         End Try
 
     End Sub
@@ -637,7 +637,7 @@ Partial Friend Class frmAddNode
             Me.Close()
 
         Catch err As System.Exception
-            GNShowErrorMessage(3076, "frmAddNode::cmdCancel_Click", 64)
+            GNShowErrorMessage(gERR_CMDCANCEL_CLICK, "frmAddNode::cmdCancel_Click", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -661,7 +661,7 @@ Partial Friend Class frmAddNode
             End If
 
         Catch err As System.Exception
-            GNShowErrorMessage(3077, "frmAddNode::cmdOk_Click", 64)
+            GNShowErrorMessage(gERR_CMDOK_CLICK, "frmAddNode::cmdOk_Click", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -678,7 +678,7 @@ Partial Friend Class frmAddNode
             cmdDelete.Enabled = True
 
         Catch err As System.Exception
-            GNShowErrorMessage(3079, "frmAddNode::lstKW_SelectedIndexChanged", 64)
+            GNShowErrorMessage(gERR_LSTKW_SELINDEXCHANGED, "frmAddNode::lstKW_SelectedIndexChanged", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -698,7 +698,7 @@ Partial Friend Class frmAddNode
             End If
 
         Catch err As System.Exception
-            GNShowErrorMessage(3080, "frmAddNode::optRenameDoc_CheckedChanged", 64)
+            GNShowErrorMessage(gERR_OPTRENAMEDOC_CHECKEDCHANGED, "frmAddNode::optRenameDoc_CheckedChanged", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -720,7 +720,7 @@ Partial Friend Class frmAddNode
             End If
 
         Catch err As System.Exception
-            GNShowErrorMessage(3081, "frmAddNode::optSourceDocName_CheckedChanged", 64)
+            GNShowErrorMessage(gERR_OPTSRCDOCNAME_CHECKEDCHANGED, "frmAddNode::optSourceDocName_CheckedChanged", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -761,7 +761,7 @@ Partial Friend Class frmAddNode
             ShowAddDialog = Not mbCancelled
         Catch err As System.Exception
             ShowAddDialog = False
-            GNShowErrorMessage(3082, "frmAddNode::ShowAddDialog", 64)
+            GNShowErrorMessage(gERR_SHOWADDDIALOG, "frmAddNode::ShowAddDialog", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -814,7 +814,7 @@ Partial Friend Class frmAddNode
             GetDocumentName = Trim(txtDocName.Text)
         Catch err As System.Exception
             GetDocumentName = vbNullString
-            GNShowErrorMessage(3083, "frmAddNode::GetDocumentName", 64)
+            GNShowErrorMessage(gERR_GETDOCUMENTNAME, "frmAddNode::GetDocumentName", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -830,17 +830,17 @@ Partial Friend Class frmAddNode
         ' root. Validate and callers depend on these numbers.
         Try
             '*if nothing is selected Add to the given location.
-            GetAddDocumentTo = 1
+            GetAddDocumentTo = glngWITHIN_CUR_SEL
             If optAtSameLevel.Checked = True Then
-                GetAddDocumentTo = 2
+                GetAddDocumentTo = glngSAME_LEVEL
             ElseIf optRootOfFav.Checked = True Then
-                GetAddDocumentTo = 3
+                GetAddDocumentTo = glngROOT_FAV
             End If
 
         Catch err As System.Exception
             ' On failure this falls back to the root.
-            GetAddDocumentTo = 3
-            GNShowErrorMessage(3084, "frmAddNode::GetAddDocumentTo", 64)
+            GetAddDocumentTo = glngROOT_FAV
+            GNShowErrorMessage(gERR_GETADDDOCUMENTTO, "frmAddNode::GetAddDocumentTo", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -849,7 +849,7 @@ Partial Friend Class frmAddNode
             ' Set in Load and never cleared here, so this stays True once the form has loaded.
             Loaded = mbLoaded
         Catch err As System.Exception
-            GNShowErrorMessage(3085, "frmAddNode::Loaded", 64)
+            GNShowErrorMessage(gERR_LOADED, "frmAddNode::Loaded", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -878,7 +878,7 @@ Partial Friend Class frmAddNode
                 End If
                 For lngCount = 0 To lstKW.Items.Count - 1
                     If strKeyWord = GetItemString(lstKW, lngCount) Then
-                        MsgBox(objResource.getString("str7540"), 64)
+                        MsgBox(objResource.getString("str7540"), MsgBoxStyle.Information)
                         txtKeyWord.Text = vbNullString
                         cmdAdd.Enabled = False
                         Exit Sub
@@ -886,7 +886,7 @@ Partial Friend Class frmAddNode
                 Next
                 If strKeyWord <> vbNullString Then
                     If Len(strKeyWord) > 100 Then
-                        MsgBox(objResource.getString("str7541"), 64)
+                        MsgBox(objResource.getString("str7541"), MsgBoxStyle.Information)
                         txtKeyWord.Focus()
                         Exit Sub
                     End If
@@ -897,7 +897,7 @@ Partial Friend Class frmAddNode
                 cmdAdd.Enabled = False
             End If
         Catch err As System.Exception
-            MsgBox("Error : " & err.Message & vbCr & "frmAddNode::txtkeyword_keypress", 64)
+            MsgBox("Error : " & err.Message & vbCr & "frmAddNode::txtkeyword_keypress", MsgBoxStyle.Information)
         Finally
             If KeyAscii = 0 Then
                 eventArgs.Handled = True
@@ -935,7 +935,7 @@ Partial Friend Class frmAddNode
             End If
 
         Catch ex As System.Exception
-            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::AddSearchwords", 16)
+            MsgBox("Error(" & Err.Number & "): " & Err.Description & vbCr & "frmAddNode::AddSearchwords", MsgBoxStyle.Critical)
         End Try
     End Sub
 
