@@ -1125,7 +1125,7 @@ Public Class CKB_Fav
     '
     '@return  String	: the complete acro
     '*
-    Private Function GetCompleteAcro(ByRef robjNode As TreeNode, ByVal lngObjIndex As System.IntPtr) As String
+    Private Function GetCompleteAcro(ByRef robjNode As TreeNode, ByVal ptrEndNode As System.IntPtr) As String
         ' Builds the reference link of a node, starting at the root. It uses the book's Acro for a
         ' book and the escaped Name for a heading, joined by "@kb@". Example: book acro "ABC", H1
         ' "Intro", H2 "Setup" gives "ABC@kb@Intro@kb@Setup".
@@ -1139,7 +1139,7 @@ Public Class CKB_Fav
                 Return Nothing
             End If
 
-            sAcro = GetCompleteAcro(robjNode.Parent, lngObjIndex)
+            sAcro = GetCompleteAcro(robjNode.Parent, ptrEndNode)
 
             objTag = robjNode.Tag
             If Not objTag Is Nothing Then
@@ -1152,7 +1152,7 @@ Public Class CKB_Fav
                 ' The separator goes after every node except the one whose handle was passed, so
                 ' the link has no trailing "@kb@". A node with no tag adds nothing and no
                 ' separator.
-                If Not robjNode.Handle.Equals(lngObjIndex) Then
+                If Not robjNode.Handle.Equals(ptrEndNode) Then
                     sAcro &= "@kb@"
                 End If
             End If
@@ -2565,7 +2565,7 @@ Public Class CKB_Fav
     Public Sub UpdateTree()
 
         Dim bAdded As Boolean
-        Dim objTempRoutineUsage As Object
+        Dim objFirstBook As Object
         Dim objBook As Object, objNode As TreeNode
 
 
@@ -2594,15 +2594,15 @@ Public Class CKB_Fav
 
                         ' Only the first root node is compared. The book may already be there when
                         ' the tree was refreshed from reports.
-                        objTempRoutineUsage = .Item(0).Tag
+                        objFirstBook = .Item(0).Tag
 
-                        If Not objTempRoutineUsage Is Nothing Then
+                        If Not objFirstBook Is Nothing Then
 
                             'If the Book already exist at root level, then set bAdded
                             'flag to false, so that it won't add to the tree.This is done
                             'as the root node whould have been added when refresh tree was
                             'launched from reports.
-                            If objTempRoutineUsage.Name = objBook.Name Then
+                            If objFirstBook.Name = objBook.Name Then
                                 bAdded = False
                             End If
 
