@@ -160,7 +160,7 @@ Public Class CKB_Fav
 
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(CInt(3095), "CKB_Fav::tvFav_MouseMoveEvent", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_TVFAV_MMOVEEVENT, "CKB_Fav::tvFav_MouseMoveEvent", MsgBoxStyle.Exclamation)
             Exit Sub
         End Try
 
@@ -180,11 +180,11 @@ Public Class CKB_Fav
 
             SetResource()
 
-            cmdAdd.Text = objResource.getString("str" & 7501.ToString)
-            cmdDelete.Text = objResource.getString("str" & 7502.ToString)
-            cmdRename.Text = objResource.getString("str" & 7503.ToString)
-            lblfavorites.Text = objResource.getString("str" & 7529.ToString)
-            frmOrg.Text = objResource.getString("str" & 7504.ToString)
+            cmdAdd.Text = objResource.getString("str" & gIDS_ADD.ToString)
+            cmdDelete.Text = objResource.getString("str" & gIDS_DELETE.ToString)
+            cmdRename.Text = objResource.getString("str" & gIDS_RENAME.ToString)
+            lblfavorites.Text = objResource.getString("str" & gIDS_FAV.ToString)
+            frmOrg.Text = objResource.getString("str" & gIDS_ORGANIZE.ToString)
             mnuCopyReferenceLink.Text = objResource.getString("str7562")
             MnuHelp.Text = objResource.getString("str7563")
         Catch objExp As Exception
@@ -274,7 +274,7 @@ Public Class CKB_Fav
             mobjResizeCtl.PrevCX = lngCtlWidth
             mobjResizeCtl.PrevCY = lngCtlHeight
         Catch objExp As Exception
-            GNShowErrorMessage(3092, "CKB_Fav::AdjustControls", MsgBoxStyle.Critical)
+            GNShowErrorMessage(gERR_ADJUSTCONTROLS, "CKB_Fav::AdjustControls", MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -292,7 +292,7 @@ Public Class CKB_Fav
                 tvfav.EndUpdate()
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3097, "CKB_Fav::Redraw", MsgBoxStyle.Critical)
+            GNShowErrorMessage(gERR_REDRAW, "CKB_Fav::Redraw", MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -338,7 +338,7 @@ Public Class CKB_Fav
                 End If
 
                 If ShowIcons Then
-                    .SelectedImageIndex = 4
+                    .SelectedImageIndex = glngSELECTED_IMG
                 End If
 
                 ' Moving up needs a previous sibling and moving down needs a next one, whatever
@@ -386,7 +386,7 @@ Public Class CKB_Fav
                 End If
             End With
         Catch objExp As Exception
-            GNShowErrorMessage(3016, "CKB_Fav::UpdateUI", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_UPDATE_UI_OBJECTS, "CKB_Fav::UpdateUI", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -407,23 +407,23 @@ Public Class CKB_Fav
             sNodes = sFullPath.Split("\"c)
 
             If sNodes.Length = 1 Then
-                GetImageIndex = 0
+                GetImageIndex = glngBOOK_IMG
                 Exit Function
             End If
             If sNodes.Length = 2 Then
-                GetImageIndex = 1
+                GetImageIndex = glngH1_IMG
                 Exit Function
             End If
             If sNodes.Length = 3 Then
-                GetImageIndex = 2
+                GetImageIndex = glngH2_IMG
                 Exit Function
             End If
             If sNodes.Length = 4 Then
-                GetImageIndex = 3
+                GetImageIndex = glngH3_IMG
                 Exit Function
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3048, "CKB_Fav::UpdateUI", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_GETIMAGEINDEX, "CKB_Fav::UpdateUI", MsgBoxStyle.Exclamation)
         End Try
     End Function
 
@@ -479,7 +479,7 @@ Public Class CKB_Fav
                 lngIndex = objNode.NextNode.Index
             Loop
         Catch objExp As Exception
-            GNShowErrorMessage(3098, "CKB_Fav::AssignImageToTree", MsgBoxStyle.Critical)
+            GNShowErrorMessage(gERR_ASSIGNIMAGETOTREE, "CKB_Fav::AssignImageToTree", MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -509,7 +509,7 @@ Public Class CKB_Fav
             sPath &= sBookFileName
         Catch objExp As Exception
             sPath = Nothing
-            GNShowErrorMessage(3099, "CKB_Fav::GetFavBookPath", MsgBoxStyle.Critical)
+            GNShowErrorMessage(gERR_GETFAVBOOKPATH, "CKB_Fav::GetFavBookPath", MsgBoxStyle.Critical)
         End Try
 
         Return sPath
@@ -539,7 +539,7 @@ Public Class CKB_Fav
             sPath &= "KB_TOC.xml"
         Catch objExp As Exception
             sPath = Nothing
-            GNShowErrorMessage(3100, "CKB_Fav::GetFavKBTOCPath", MsgBoxStyle.Critical)
+            GNShowErrorMessage(gERR_GETFAVKBTOCPATH, "CKB_Fav::GetFavKBTOCPath", MsgBoxStyle.Critical)
         End Try
 
         Return sPath
@@ -567,7 +567,7 @@ Public Class CKB_Fav
             Dim sTOCPath As String = GetFavKBTOCPath()
             If sTOCPath = vbNullString Then
                 bResult = False
-                GNShowErrorMessage(3008, "CKB_Fav::ReloadTOCXML", MsgBoxStyle.Information)
+                GNShowErrorMessage(gERR_KB_FAV_LOCATION, "CKB_Fav::ReloadTOCXML", MsgBoxStyle.Information)
             End If
 
             Try
@@ -577,7 +577,7 @@ Public Class CKB_Fav
                 End If
             Catch objLoadExp As Exception
                 bResult = False
-                GNShowErrorMessage(3009, "CKB_Fav::ReloadTOCXML", MsgBoxStyle.Information)
+                GNShowErrorMessage(gERR_LOAD_KBTOC, "CKB_Fav::ReloadTOCXML", MsgBoxStyle.Information)
             End Try
 
             ' Failures above are shown to the user, but the result is still True and the DOM may
@@ -585,7 +585,7 @@ Public Class CKB_Fav
             bResult = True
         Catch objExp As Exception
             bResult = False
-            GNShowErrorMessage(3050, "CKB_Fav::ReloadTOCXML", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_RELOADTOCXML, "CKB_Fav::ReloadTOCXML", MsgBoxStyle.Information)
         End Try
 
         Return bResult
@@ -615,7 +615,7 @@ Public Class CKB_Fav
 
             bResult = bSuccess
         Catch objExp As Exception
-            GNShowErrorMessage(3051, "CKB_Fav::LoadKBTOC", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_LOADKBTOC, "CKB_Fav::LoadKBTOC", MsgBoxStyle.Information)
         End Try
 
         Return bResult
@@ -664,7 +664,7 @@ Public Class CKB_Fav
 
             GetBookObject = objBook
         Catch objExp As Exception
-            GNShowErrorMessage(3052, "CKB_Fav::GetBookObject", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETBOOKOBJECT, "CKB_Fav::GetBookObject", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -718,7 +718,7 @@ Public Class CKB_Fav
 
             GetHeadingObject = objHeading
         Catch objExp As Exception
-            GNShowErrorMessage(3053, "CKB_Fav::GetHeadingObject", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETHEADINGOBJECT, "CKB_Fav::GetHeadingObject", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -768,7 +768,7 @@ Public Class CKB_Fav
             ' rRetLevel is left unchanged. Callers treat an empty query as "no children".
             GetH1H2H3Query = sQuery
         Catch objExp As Exception
-            GNShowErrorMessage(3054, "CKB_Fav::GetH1H2H3Query", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETH1H2H3QUERY, "CKB_Fav::GetH1H2H3Query", MsgBoxStyle.Information)
             GetH1H2H3Query = Nothing
         End Try
     End Function
@@ -818,7 +818,7 @@ Public Class CKB_Fav
 
             LoadBookNodes = True
         Catch objExp As Exception
-            GNShowErrorMessage(3010, "CKB_Fav::LoadBookNodes", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_LOAD_CHILD_NODE, "CKB_Fav::LoadBookNodes", MsgBoxStyle.Exclamation)
         End Try
     End Function
 
@@ -846,7 +846,7 @@ Public Class CKB_Fav
 
             LoadChildNodes = True
         Catch objExp As Exception
-            GNShowErrorMessage(3010, "CKB_Fav::LoadChildNodes", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_LOAD_CHILD_NODE, "CKB_Fav::LoadChildNodes", MsgBoxStyle.Exclamation)
         End Try
     End Function
 
@@ -912,16 +912,16 @@ Public Class CKB_Fav
                 Catch objLoadExp As Exception
                     ' The load error is raised again with the book path in message 3033, and the
                     ' outer handler below catches it.
-                    Err.Description = GNGetResString(3033)
+                    Err.Description = GNGetResString(gERR_LOAD_BOOK_XML)
                     Err.Description = Replace(Err.Description, "%s", sBookPath)
-                    Err.Number = vbObjectError + 3033
+                    Err.Number = vbObjectError + gERR_LOAD_BOOK_XML
                     Err.Raise(Err.Number)
                 End Try
             End If
 
             LoadH1Node = True
         Catch objExp As Exception
-            GNShowErrorMessage(3010, "CKB_Fav::LoadH1Node", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_LOAD_CHILD_NODE, "CKB_Fav::LoadH1Node", MsgBoxStyle.Exclamation)
         End Try
     End Function
 
@@ -1005,16 +1005,16 @@ Public Class CKB_Fav
                         End If
                     Next
                 Catch objLoadExp As Exception
-                    Err.Description = GNGetResString(3033)
+                    Err.Description = GNGetResString(gERR_LOAD_BOOK_XML)
                     Err.Description = Replace(Err.Description, "%s", sBookPath)
-                    Err.Number = vbObjectError + 3033
+                    Err.Number = vbObjectError + gERR_LOAD_BOOK_XML
                     Err.Raise(Err.Number)
                 End Try
             End If
 
             LoadH2H3Node = True
         Catch objExp As Exception
-            GNShowErrorMessage(3010, "CKB_Fav::LoadH2H3Node", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_LOAD_CHILD_NODE, "CKB_Fav::LoadH2H3Node", MsgBoxStyle.Exclamation)
         End Try
     End Function
 
@@ -1045,7 +1045,7 @@ Public Class CKB_Fav
                 Exit Function
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3055, "CKB_Fav::GetNewBookAdded", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETNEWBOOKADDED, "CKB_Fav::GetNewBookAdded", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1113,7 +1113,7 @@ Public Class CKB_Fav
                 End If
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3056, "CKB_Fav::GetNewHeadingAdded", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETNEWHEADINGADDED, "CKB_Fav::GetNewHeadingAdded", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1157,7 +1157,7 @@ Public Class CKB_Fav
                 End If
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3057, "CKB_Fav::GetCompleteAcro", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETCOMPLETEACRO, "CKB_Fav::GetCompleteAcro", MsgBoxStyle.Information)
             sAcro = Nothing
         End Try
 
@@ -1201,7 +1201,7 @@ Public Class CKB_Fav
             End If
         Catch objExp As Exception
             GetBookData = Nothing
-            GNShowErrorMessage(3058, "CKB_Fav::GetBookData", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETBOOKDATA, "CKB_Fav::GetBookData", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1213,7 +1213,7 @@ Public Class CKB_Fav
         Try
             GetBookAcro = GetBookData(sBookName, msTAG_BOOK_ACRO, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3059, "CKB_Fav::GetBookAcro", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETBOOKACRO, "CKB_Fav::GetBookAcro", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1225,7 +1225,7 @@ Public Class CKB_Fav
         Try
             GetBookFile = GetBookData(sBookName, msTAG_BOOK_FILE, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3060, "CKB_Fav::GetBookFile", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETBOOKFILE, "CKB_Fav::GetBookFile", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1237,7 +1237,7 @@ Public Class CKB_Fav
         Try
             GetBookFileType = GetBookData(sBookName, msTAG_BOOK_FILE, msTAG_BOOK_ATT_TYPE)
         Catch objExp As Exception
-            GNShowErrorMessage(3061, "CKB_Fav::GetBookFileType", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETBOOKFILETYPE, "CKB_Fav::GetBookFileType", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1286,7 +1286,7 @@ Public Class CKB_Fav
                 Exit Function
             End Try
         Catch objExp As Exception
-            GNShowErrorMessage(3062, "CKB_Fav::GetBookDataFromBookXML", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETBOOKDATAFROMBOOKXML, "CKB_Fav::GetBookDataFromBookXML", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1298,7 +1298,7 @@ Public Class CKB_Fav
         Try
             GetFileFromBookXML = GetBookDataFromBookXML(sBookXML, msTAG_BOOK_FILE, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3063, "CKB_Fav::GetFileFromBookXML", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETFILEFROMBOOKXML, "CKB_Fav::GetFileFromBookXML", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1310,7 +1310,7 @@ Public Class CKB_Fav
         Try
             GetFileTypeFromBookXML = GetBookDataFromBookXML(sBookXML, msTAG_BOOK_FILE, msTAG_BOOK_ATT_TYPE)
         Catch objExp As Exception
-            GNShowErrorMessage(3064, "CKB_Fav::GetFileTypeFromBookXML", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_GETFILETYPEFROMBOOKXML, "CKB_Fav::GetFileTypeFromBookXML", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1397,7 +1397,7 @@ Public Class CKB_Fav
             AssignImageToNode(tvfav.SelectedNode)
             UpdateUI()
         Catch objExp As Exception
-            GNShowErrorMessage(3011, "CKB_Fav::SwapChilds", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_UPDATING_NODE_DATA, "CKB_Fav::SwapChilds", MsgBoxStyle.Exclamation)
         Finally
             Redraw(True)
         End Try
@@ -1446,7 +1446,7 @@ Public Class CKB_Fav
                 Loop
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3065, "CKB_Fav::IsUnique", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_ISUNIQUE, "CKB_Fav::IsUnique", MsgBoxStyle.Information)
         End Try
     End Function
 
@@ -1491,7 +1491,7 @@ Public Class CKB_Fav
                 AssignImageToNode(robjNode)
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3012, "CKB_Fav::PromoteObjLevel", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_PROMOTING_NODE, "CKB_Fav::PromoteObjLevel", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -1524,7 +1524,7 @@ Public Class CKB_Fav
                 lngIndex = objNode.NextNode.Index
             Loop
         Catch objExp As Exception
-            GNShowErrorMessage(3012, "CKB_Fav::PromoteNodeLevels", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_PROMOTING_NODE, "CKB_Fav::PromoteNodeLevels", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -1581,7 +1581,7 @@ Public Class CKB_Fav
                 objTag = Nothing
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3012, "CKB_Fav::PromoteNode", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_PROMOTING_NODE, "CKB_Fav::PromoteNode", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -1678,7 +1678,7 @@ Public Class CKB_Fav
                 End If
             End With
         Catch objExp As Exception
-            GNShowErrorMessage(3013, "CKB_Fav::DemoteNode", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_DEMOTING_NODE, "CKB_Fav::DemoteNode", MsgBoxStyle.Exclamation)
         Finally
             ' The flag is reset and redraw turned back on even on failure. Otherwise later
             ' expansions would never load children and the tree would stay frozen.
@@ -1699,7 +1699,7 @@ Public Class CKB_Fav
             ' If the registry value cannot be read, icons are shown.
             mbShowIcons = IIf(GNbReadRegistry("ShowIcons", objValue), objValue, True)
         Catch objExp As Exception
-            GNShowErrorMessage(3001, "CKB_Fav ReadAllFromRegistry", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_READ_REGISTRY, "CKB_Fav ReadAllFromRegistry", MsgBoxStyle.Information)
         End Try
     End Sub
 #End Region
@@ -1740,7 +1740,7 @@ Public Class CKB_Fav
 
             RaiseEvent evtUpdateFavorites(Me, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3014, "CKB_Fav::MoveUP", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_MOVING_UP, "CKB_Fav::MoveUP", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -1774,7 +1774,7 @@ Public Class CKB_Fav
 
             RaiseEvent evtUpdateFavorites(Me, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3015, "CKB_Fav::MoveDown", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_MOVING_DOWN, "CKB_Fav::MoveDown", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -1813,8 +1813,8 @@ Public Class CKB_Fav
                     End With
 
                     If Not bUnique Then
-                        Err.Description = GNGetResString(3037)
-                        Err.Number = vbObjectError + 3101
+                        Err.Description = GNGetResString(gERR_DOCUMENT_NAME_EXIST)
+                        Err.Number = vbObjectError + gERR_DOCUMENT_NAME_EXIST_ISUNIQUE
                         MsgBox(Err.Description, MsgBoxStyle.Exclamation)
                         mbSwapping = False
                         Exit Sub
@@ -1841,7 +1841,7 @@ Public Class CKB_Fav
 
             RaiseEvent evtUpdateFavorites(Me, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3012, "CKB_Fav::PromoteNodeClick", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_PROMOTING_NODE, "CKB_Fav::PromoteNodeClick", MsgBoxStyle.Exclamation)
             mbSwapping = False
         End Try
     End Sub
@@ -1881,7 +1881,7 @@ Public Class CKB_Fav
 
             RaiseEvent evtUpdateFavorites(Me, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3013, "CKB_Fav::DemoteNodeClick", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_DEMOTING_NODE, "CKB_Fav::DemoteNodeClick", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -1896,7 +1896,7 @@ Public Class CKB_Fav
         Try
             mnuCopyReferenceLink_Click(eventSender, eventArgs)
         Catch objExp As Exception
-            GNShowErrorMessage(3066, "CKB_Fav::mnuCopyReferenceLink_Popup", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_MNUCOPYREFERENCELINK_POPUP, "CKB_Fav::mnuCopyReferenceLink_Popup", MsgBoxStyle.Information)
         End Try
     End Sub
 
@@ -1920,10 +1920,10 @@ Public Class CKB_Fav
                 Clipboard.SetDataObject(objData)
             Else
                 Err.Clear()
-                GNShowErrorMessage(3021, "CKB_Fav::CopyReferenceLink", MsgBoxStyle.Exclamation)
+                GNShowErrorMessage(gERR_IDENTIFY_SEL_NODE, "CKB_Fav::CopyReferenceLink", MsgBoxStyle.Exclamation)
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3034, "CKB_Fav::CopyReferenceLink", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_COPY_TO_CLIPBOARD, "CKB_Fav::CopyReferenceLink", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -1938,7 +1938,7 @@ Public Class CKB_Fav
         Try
             MnuHelp_Click1(eventSender, eventArgs)
         Catch objExp As Exception
-            GNShowErrorMessage(3067, "CKB_Fav::mnuHelp_Popup", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_MNUHELP_POPUP, "CKB_Fav::mnuHelp_Popup", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -1959,12 +1959,12 @@ Public Class CKB_Fav
 
         Try
             With tvfav
-                If lngAddTo = 3 Then
+                If lngAddTo = glngROOT_FAV Then
                     objTag = GetNewBookAdded(sDocName)
                     If Not objTag Is Nothing Then
                         objNewNode = .Nodes.Add(sDocName)
                     End If
-                ElseIf lngAddTo = 2 Then
+                ElseIf lngAddTo = glngSAME_LEVEL Then
                     If Not .SelectedNode.Parent Is Nothing Then
                         objTag = GetNewHeadingAdded(sDocName, .SelectedNode.Parent)
                         If Not objTag Is Nothing Then
@@ -1983,7 +1983,7 @@ Public Class CKB_Fav
                             objNewNode = .Nodes.Add(sDocName)
                         End If
                     End If
-                ElseIf lngAddTo = 1 Then
+                ElseIf lngAddTo = glngWITHIN_CUR_SEL Then
                     objTag = .SelectedNode.Tag
                     If Not objTag Is Nothing AndAlso TypeOf objTag Is CBook Then
                         With objTag
@@ -2021,7 +2021,7 @@ Public Class CKB_Fav
                 tvfav.SelectedNode = objNewNode
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3017, "CKB_Fav::AddFavoriteNode", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_ADD_NODE, "CKB_Fav::AddFavoriteNode", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2079,7 +2079,7 @@ Public Class CKB_Fav
                     objRepository = New KB_Utilities.CFavOCXRepository
 
                     lngAddTo = .GetAddDocumentTo()
-                    If lngAddTo <> 3 Then
+                    If lngAddTo <> glngROOT_FAV Then
                         With tvfav
                             sAcro = GetCompleteAcro(.SelectedNode, .SelectedNode.Handle)
                         End With
@@ -2102,7 +2102,7 @@ Public Class CKB_Fav
                             ' For a child, the new name is added to the selected node's acro. For
                             ' a sibling, the last segment is replaced. Example: selected
                             ' "ABC@kb@Intro" with the sibling "Setup" added gives "ABC@kb@Setup".
-                            If lngAddTo = 1 Then
+                            If lngAddTo = glngWITHIN_CUR_SEL Then
                                 sAcro = sAcro & "@kb@" & sDocName
                             Else
                                 lngPos = InStrRev(sAcro, "@kb@")
@@ -2126,7 +2126,7 @@ Public Class CKB_Fav
 
             RaiseEvent evtUpdateFavorites(Me, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3017, "CKB_Fav::AddClick", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_ADD_NODE, "CKB_Fav::AddClick", MsgBoxStyle.Exclamation)
         Finally
             ' The dialog is closed only if it is still loaded, even when adding failed.
             If Not mobjFrmAddNode Is Nothing AndAlso mobjFrmAddNode.Loaded() Then
@@ -2157,7 +2157,7 @@ Public Class CKB_Fav
             End If
 
             sNewName = tvfav.SelectedNode.Text
-            sNewName = InputBox(GNGetResString(7525), GNGetResString(7526), sNewName)
+            sNewName = InputBox(GNGetResString(gIDS_NEW_NAME), GNGetResString(gIDS_RENAME_NODE), sNewName)
 
             ' A blank or unchanged name, or one that IsValidDocName rejects, ends the rename with
             ' nothing changed.
@@ -2174,8 +2174,8 @@ Public Class CKB_Fav
             End If
 
             If Not IsUnique(sNewName, tvfav.SelectedNode) Then
-                Err.Description = GNGetResString(3037)
-                Err.Number = vbObjectError + 3037
+                Err.Description = GNGetResString(gERR_DOCUMENT_NAME_EXIST)
+                Err.Number = vbObjectError + gERR_DOCUMENT_NAME_EXIST
                 ' Raising here sends control to the handler below, which shows message 3019.
                 Err.Raise(Err.Number)
             End If
@@ -2211,7 +2211,7 @@ Public Class CKB_Fav
 
             RaiseEvent evtUpdateFavorites(Me, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3019, "CKB_Fav::RenameClick", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_RENAME_NODE, "CKB_Fav::RenameClick", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2231,7 +2231,7 @@ Public Class CKB_Fav
             With tvfav
                 If Not tvfav.SelectedNode Is Nothing Then
                     ' The confirmation defaults to No, so pressing Enter does not delete.
-                    If MsgBox(GNGetResString(7527), MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
+                    If MsgBox(GNGetResString(gIDS_DEL_CUR_NODE), MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
                         sAcro = GetCompleteAcro(.SelectedNode, .SelectedNode.Handle)
                     End If
                 Else
@@ -2274,7 +2274,7 @@ Public Class CKB_Fav
             RaiseEvent evtUpdateFavorites(Me, Nothing)
             RaiseEvent evtDeletedFavNode(Me, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3020, "CKB_Fav::DeleteClick", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_DELETE_NODE, "CKB_Fav::DeleteClick", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2292,7 +2292,7 @@ Public Class CKB_Fav
                 mnuRightClick.Show(Me, New Point(eventArgs.X, eventArgs.Y))
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3068, "CKB_Fav::tvFav_MouseDownEvent", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_TVFAV_MOUSEDOWNEVENT, "CKB_Fav::tvFav_MouseDownEvent", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2316,7 +2316,7 @@ Public Class CKB_Fav
                 e.Node.FirstNode.Remove()
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3022, "CKB_Fav::Expand", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_EXPAND_NODE, "CKB_Fav::Expand", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2332,7 +2332,7 @@ Public Class CKB_Fav
             MyBase.BackColor = ColorTranslator.FromOle(lngColor)
             frmOrg.BackColor = ColorTranslator.FromOle(lngColor)
         Catch objExp As Exception
-            GNShowErrorMessage(3024, "CKB_Fav::ChangeColor", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_CHANGING_COLOR, "CKB_Fav::ChangeColor", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2395,7 +2395,7 @@ Public Class CKB_Fav
                 .Font = MyBase.Font
             End With
         Catch objExp As Exception
-            GNShowErrorMessage(3023, "CKB_Fav::ChangeFont", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_CHANGING_FONT, "CKB_Fav::ChangeFont", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2431,7 +2431,7 @@ Public Class CKB_Fav
                 frmOrg.Top = CInt(VB6.TwipsToPixelsY(VB6.PixelsToTwipsY(tvfav.Top) + VB6.PixelsToTwipsY(tvfav.Height) + lngSpacing))
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3025, "CKB_Fav::Resize", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_RESIZING, "CKB_Fav::Resize", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2453,7 +2453,7 @@ Public Class CKB_Fav
             Try
                 ShowIcons = mbShowIcons
             Catch objExp As Exception
-                GNShowErrorMessage(3093, "CKB_Fav::ShowIcons", MsgBoxStyle.Exclamation)
+                GNShowErrorMessage(gERR_GET_SHOW_ICON, "CKB_Fav::ShowIcons", MsgBoxStyle.Exclamation)
             End Try
         End Get
         Set(ByVal Value As Boolean)
@@ -2471,7 +2471,7 @@ Public Class CKB_Fav
                     tvfav.ImageList = Nothing
                 End If
             Catch objExp As Exception
-                GNShowErrorMessage(3026, "CKB_Fav::ShowIcons", MsgBoxStyle.Exclamation)
+                GNShowErrorMessage(gERR_SET_SHOW_ICON, "CKB_Fav::ShowIcons", MsgBoxStyle.Exclamation)
             End Try
         End Set
     End Property
@@ -2522,7 +2522,7 @@ Public Class CKB_Fav
 
             UpdateUI()
         Catch objExp As Exception
-            GNShowErrorMessage(3007, "CKB_Fav::InitialLoad", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_INIT_INTERNAL_MEM, "CKB_Fav::InitialLoad", MsgBoxStyle.Exclamation)
             InitialLoad = False
         End Try
     End Function
@@ -2536,7 +2536,7 @@ Public Class CKB_Fav
             ReadAllFromRegistry()
             ShowIcons = mbShowIcons
         Catch objExp As Exception
-            GNShowErrorMessage(3027, "CKB_Fav::RefreshProperties", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_APPLY_NEW_SETTINGS, "CKB_Fav::RefreshProperties", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2551,7 +2551,7 @@ Public Class CKB_Fav
             ' This rebuilds the whole tree from the TOC, and all expanded state is lost.
             Me.LoadKBTOC()
         Catch objExp As Exception
-            GNShowErrorMessage(CInt(3028), "CKB_Fav::RefreshTree", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_REFRESH_FAV_TREE, "CKB_Fav::RefreshTree", MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -2631,7 +2631,7 @@ Public Class CKB_Fav
             End If
 
         Catch objExp As Exception
-            GNShowErrorMessage(CInt(3028), "CKB_Fav::UpdateTree", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_REFRESH_FAV_TREE, "CKB_Fav::UpdateTree", MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -2687,10 +2687,10 @@ Public Class CKB_Fav
                 ' If the link is not found, the tree is reloaded before the message so no
                 ' half-expanded path stays shown.
                 InitialLoad()
-                MsgBox(objResource.getString("str" & 7542.ToString), MsgBoxStyle.Information, "KB Favorites")
+                MsgBox(objResource.getString("str" & gIDS_FAV_FULL_LINK.ToString), MsgBoxStyle.Information, "KB Favorites")
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(CInt(3044), "CKB_Fav::ExpandTree", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_EXPANDTREE, "CKB_Fav::ExpandTree", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -2796,7 +2796,7 @@ Public Class CKB_Fav
             Return sBook
 
         Catch objExp As Exception
-            GNShowErrorMessage(CInt(3045), "CKB_Fav::GetLeftFullLink", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_GETLEFTFULLLINK, "CKB_Fav::GetLeftFullLink", MsgBoxStyle.Exclamation)
             Return Nothing
         End Try
     End Function
@@ -2883,7 +2883,7 @@ Public Class CKB_Fav
             ' Help is not opened when no KB server is known.
             If sServer = vbNullString Then
                 Err.Clear()
-                GNShowErrorMessage(3035, "CKB_Fav::HelpClick", MsgBoxStyle.Exclamation)
+                GNShowErrorMessage(gERR_INV_SERVER_PATH, "CKB_Fav::HelpClick", MsgBoxStyle.Exclamation)
                 Exit Sub
             End If
 
@@ -2898,7 +2898,7 @@ Public Class CKB_Fav
 
             RaiseEvent navigatepage(sHelpPath, Nothing)
         Catch objExp As Exception
-            GNShowErrorMessage(3036, "CKB_Fav::HelpClick", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_SHOW_HELPFILE, "CKB_Fav::HelpClick", MsgBoxStyle.Exclamation)
         End Try
     End Sub
 #End Region
@@ -2924,7 +2924,7 @@ Public Class CKB_Fav
 
             GetLastSiblingIndex = lngIndex
         Catch objExp As Exception
-            GNShowErrorMessage(3046, "CKB_Fav::GetLastSiblingIndex", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_GETLASTSIBLINGINDEX, "CKB_Fav::GetLastSiblingIndex", MsgBoxStyle.Exclamation)
         End Try
     End Function
 
@@ -2952,7 +2952,7 @@ Public Class CKB_Fav
                 GetNodeLevel = "H3"
             End If
         Catch objExp As Exception
-            GNShowErrorMessage(3047, "CKB_Fav::GetNodeLevel", MsgBoxStyle.Exclamation)
+            GNShowErrorMessage(gERR_GETNODELEVEL, "CKB_Fav::GetNodeLevel", MsgBoxStyle.Exclamation)
         End Try
     End Function
 
@@ -3029,7 +3029,7 @@ Public Class CKB_Fav
 
             'Word documents need Word to be installed
             If LCase(sFileType) = "doc" AndAlso Not objWordRetriever.bCheckifwordInstalled() Then
-                MsgBox(objResource.getString("str" & 3120.ToString), MsgBoxStyle.Information)
+                MsgBox(objResource.getString("str" & gIDS_MSWORD_NOT_INSTALLED.ToString), MsgBoxStyle.Information)
                 Exit Sub
             End If
 
@@ -3052,7 +3052,7 @@ Public Class CKB_Fav
                 End If
 
                 If gbFirstOccurence And Not objWebInfo.CheckFileExists(sFile) Then
-                    MsgBox(GNGetResString(3049), MsgBoxStyle.Information)
+                    MsgBox(GNGetResString(gERR_TVFAVAFTERSELECT), MsgBoxStyle.Information)
                     Exit Sub
                 End If
             End If
@@ -3088,7 +3088,7 @@ Public Class CKB_Fav
 
             bDemote = True
         Catch objExp As Exception
-            GNShowErrorMessage(3065, "CKB_Fav::bDemote", MsgBoxStyle.Information)
+            GNShowErrorMessage(gERR_ISUNIQUE, "CKB_Fav::bDemote", MsgBoxStyle.Information)
         End Try
     End Function
 
