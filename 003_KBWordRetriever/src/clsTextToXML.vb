@@ -493,7 +493,7 @@ ErrHandler:
 			robjAtrs.clear()
 			
 		Catch excep As Exception
-			MsgBox("Function:clsTextToXML::mGenerateXMLTag" & excep.Message, 16)
+			MsgBox("Function:clsTextToXML::mGenerateXMLTag" & excep.Message, MsgBoxStyle.Critical)
 		End Try
 	End Sub
 	
@@ -524,7 +524,7 @@ ErrHandler:
 			
 			mstrCheckSpecialCharecters = vstrCurWord
 		Catch excep As Exception
-			MsgBox("Error Description :" & excep.Message, 16)
+			MsgBox("Error Description :" & excep.Message, MsgBoxStyle.Critical)
 		End Try
 		
 	End Function

@@ -830,7 +830,7 @@ L0:
                     gNoKBTOCContent = False
                     mobjErrorStreamWrite.WriteBlankLines(2)
                     mobjErrorStreamWrite.WriteLine("#################################")
-                    mobjErrorStreamWrite.WriteLine(LoadResString(122) & vstrSourcePath)
+                    mobjErrorStreamWrite.WriteLine(LoadResString(gIDS_FILE) & vstrSourcePath)
                     mobjErrorStreamWrite.WriteLine(LoadResString(123))
                     mobjErrorStreamWrite.WriteLine("#################################")
                     mintErrorCount = mintErrorCount + 1
@@ -1164,7 +1164,7 @@ L0:
                         ' own file have already been written.
                         mobjErrorStreamWrite.WriteBlankLines(2)
                         mobjErrorStreamWrite.WriteLine("#################################")
-                        mobjErrorStreamWrite.WriteLine(LoadResString(122) & vstrBookPath)
+                        mobjErrorStreamWrite.WriteLine(LoadResString(gIDS_FILE) & vstrBookPath)
                         mobjErrorStreamWrite.WriteLine(LoadResString(128))
                         mobjErrorStreamWrite.WriteLine("#################################")
                         mintErrorCount = mintErrorCount + 1
@@ -1173,7 +1173,7 @@ L0:
                     MsgBox(objException.Message)
                     mobjErrorStreamWrite.WriteBlankLines(2)
                     mobjErrorStreamWrite.WriteLine("#################################")
-                    mobjErrorStreamWrite.WriteLine(LoadResString(122) & vstrBookPath)
+                    mobjErrorStreamWrite.WriteLine(LoadResString(gIDS_FILE) & vstrBookPath)
                     mobjErrorStreamWrite.WriteLine(LoadResString(129))
                     mobjErrorStreamWrite.WriteLine("#################################")
                     mintErrorCount = mintErrorCount + 1
@@ -1182,8 +1182,8 @@ L0:
             Else
                 mobjErrorStreamWrite.WriteBlankLines(2)
                 mobjErrorStreamWrite.WriteLine("#################################")
-                mobjErrorStreamWrite.WriteLine(LoadResString(122) & vstrBookPath)
-                mobjErrorStreamWrite.WriteLine(LoadResString(130))
+                mobjErrorStreamWrite.WriteLine(LoadResString(gIDS_FILE) & vstrBookPath)
+                mobjErrorStreamWrite.WriteLine(LoadResString(gIDS_FILENOTFOUND))
                 mobjErrorStreamWrite.WriteLine("#################################")
                 mintErrorCount = mintErrorCount + 1
             End If
@@ -1314,8 +1314,8 @@ L0:
                 On Error Resume Next
                 mobjErrorStreamWrite.WriteBlankLines(2)
                 mobjErrorStreamWrite.WriteLine("#################################")
-                mobjErrorStreamWrite.WriteLine(LoadResString(122) & vstrFileName)
-                mobjErrorStreamWrite.WriteLine(LoadResString(130))
+                mobjErrorStreamWrite.WriteLine(LoadResString(gIDS_FILE) & vstrFileName)
+                mobjErrorStreamWrite.WriteLine(LoadResString(gIDS_FILENOTFOUND))
                 mobjErrorStreamWrite.WriteLine("#################################")
                 mintErrorCount = mintErrorCount + 1
             End If
@@ -1412,7 +1412,7 @@ L0:
                     Call mGenerateNonCodeWords(strParse, vstrFileName)
 
                 Else
-                    MsgBox(LoadResString(101), MsgBoxStyle.Information)
+                    MsgBox(LoadResString(gIDS_ACROBAT_WRITER_NOT_INSTALLED), MsgBoxStyle.Information)
                 End If
             End If
         End If
@@ -1471,7 +1471,7 @@ L0:
                 ' The message about Word not being present is shown once per mGet_Words call,
                 ' which resets the flag.
                 If mblnWordPresent = False Then
-                    MsgBox(LoadResString(134), MsgBoxStyle.Information)
+                    MsgBox(LoadResString(gIDS_WORD_NOT_INSTALLED), MsgBoxStyle.Information)
                     mblnWordPresent = True
                 End If
             End If
