@@ -791,7 +791,7 @@ L0:
         Dim mobjXMLNode As Xml.XmlNode
         Dim objXMLDOM As Xml.XmlDocument
         Dim strPath As String
-        Dim xNodeName As Xml.XmlNode
+        Dim objPlatformNode As Xml.XmlNode
 
         Try
             objXMLDOM = New Xml.XmlDocument
@@ -812,12 +812,12 @@ L0:
                 Next i
 
                 ''get the project name
-                xNodeName = objXMLDOM.SelectSingleNode("KB_Master/KB/KB_Platform")
+                objPlatformNode = objXMLDOM.SelectSingleNode("KB_Master/KB/KB_Platform")
 
                 ' The project name from KB_Platform goes into Book_Key and Book_Path of every
                 ' temporary book XML.
-                If Not (xNodeName Is Nothing) Then
-                    global_variables.gstrProjectName = xNodeName.InnerText
+                If Not (objPlatformNode Is Nothing) Then
+                    global_variables.gstrProjectName = objPlatformNode.InnerText
                 End If
 
                 'get the list nodes
@@ -1292,11 +1292,11 @@ L0:
 
         Dim lnoofChar As Integer
         Dim strParse As String
-        Dim lstniFileNo As Short
+        Dim lintTextNo As Short
         Dim mlVariableCt As Integer
         Dim objTextStream As Scripting.TextStream
         Dim tmpCurTime1, tmpCurTime2, tmpDiff As String
-        Dim strWord As Word.Range
+        Dim objWordRange As Word.Range
         Dim objWordApp As Word.Application
         Dim objWordDoc As Word.Document
         On Error GoTo L0
@@ -1393,9 +1393,9 @@ L0:
 
                             ' With no text items the loop runs from 0 to -1 and does nothing. A
                             ' page with more than 32768 items overflows the Short and jumps to L0.
-                            For lstniFileNo = 0 To CShort(mobjTxtStream.GetNumText - 1)
+                            For lintTextNo = 0 To CShort(mobjTxtStream.GetNumText - 1)
                                 System.Windows.Forms.Application.DoEvents()
-                                strParse = strParse & " " & mobjTxtStream.GetText(lstniFileNo)
+                                strParse = strParse & " " & mobjTxtStream.GetText(lintTextNo)
 
                             Next
 
@@ -1450,15 +1450,15 @@ L0:
                     ' The third argument opens the document read-only.
                     objWordDoc = objWordApp.Documents.Open(vstrFileName, , True)
 
-                    For Each strWord In objWordDoc.Words
-                        If strWord.Text <> vbNullString Then
+                    For Each objWordRange In objWordDoc.Words
+                        If objWordRange.Text <> vbNullString Then
                             ' Word ranges containing "µ" are skipped.
-                            lnoofChar = InStr(strWord.Text, "µ")
+                            lnoofChar = InStr(objWordRange.Text, "µ")
                             If lnoofChar = 0 Then
-                                strParse = strParse & " " & strWord.Text
+                                strParse = strParse & " " & objWordRange.Text
                             End If
                         End If
-                    Next strWord
+                    Next objWordRange
 
                     objWordDoc.Close()
                     objWordApp.Quit(False)
@@ -1726,7 +1726,7 @@ L0:
     Private Sub mGenerateNonCodeWords(ByVal vstrParse As String, ByVal vstrFileName As String)
 
         Dim lstrSplitWords() As String
-        Dim lstrTempFilePath() As String
+        Dim lstrWordParts() As String
         Dim lstrTempWords(0) As String
         Dim lstrWordsArray(0) As String
         Dim v As Integer
@@ -1774,12 +1774,12 @@ L0:
                         strTempWord = Trim(strTempWord)
                         ' Cleaning can put spaces inside a token, so it is split again and each
                         ' part is added separately.
-                        lstrTempFilePath = Split(strTempWord, " ")
+                        lstrWordParts = Split(strTempWord, " ")
 
-                        For w = 0 To UBound(lstrTempFilePath)
+                        For w = 0 To UBound(lstrWordParts)
 
-                            If lstrTempFilePath(w) <> Nothing Then
-                                Call mConcatinateToArray(lstrTempFilePath(w), lstrWordsArray)
+                            If lstrWordParts(w) <> Nothing Then
+                                Call mConcatinateToArray(lstrWordParts(w), lstrWordsArray)
 
                             End If
                         Next w
@@ -1817,7 +1817,7 @@ L0:
 
         Dim larrBeginBraces(3) As String
         Dim larrEndBraces(3) As String
-        Dim mloneLevel() As Integer
+        Dim mlOpenBracePos() As Integer
         Dim mlBeginCounter As Integer
         Dim mlEndCounter As Integer
         Dim mlStrLen As Integer
@@ -1837,7 +1837,7 @@ L0:
 
             ' Slot 0 is allocated before the scan so it can act as the empty-stack marker. Slots 1
             ' and up hold the 1-based positions of the open braces not yet matched.
-            ReDim Preserve mloneLevel(mlBeginCounter) 'subscript OUT of range
+            ReDim Preserve mlOpenBracePos(mlBeginCounter) 'subscript OUT of range
             ' Each brace kind gets its own pass, so kinds are balanced independently. "([)]" is
             ' kept whole, while in "(]" both characters are blanked.
             For lnoBracesLevel As Integer = 0 To 3
@@ -1847,21 +1847,21 @@ L0:
                     mstrOneChar = Mid(rstrparse, mlEndCounter, 1)
                     If mstrOneChar = larrBeginBraces(lnoBracesLevel) Then
                         mlBeginCounter = mlBeginCounter + 1
-                        ReDim Preserve mloneLevel(mlBeginCounter)
-                        mloneLevel(mlBeginCounter) = mlEndCounter
+                        ReDim Preserve mlOpenBracePos(mlBeginCounter)
+                        mlOpenBracePos(mlBeginCounter) = mlEndCounter
                     End If
                     If mstrOneChar = larrEndBraces(lnoBracesLevel) Then
-                        ' mloneLevel(0) is never set to anything but 0. A closing brace met while
+                        ' mlOpenBracePos(0) is never set to anything but 0. A closing brace met while
                         ' the stack is empty therefore finds 0 here and is blanked instead of
                         ' popping a partner.
-                        If mloneLevel(mlBeginCounter) = 0 Then
+                        If mlOpenBracePos(mlBeginCounter) = 0 Then
                             ' Each replacement swaps one character for one space, so the length of
-                            ' rstrparse never changes and the positions kept in mloneLevel stay
+                            ' rstrparse never changes and the positions kept in mlOpenBracePos stay
                             ' valid. Example: "a(b))c(" becomes "a(b) c ", because the second ")"
                             ' has no partner and the "(" at position 7 is never closed.
                             rstrparse = Left(rstrparse, mlEndCounter - 1) & " " & Right(rstrparse, Len(rstrparse) - mlEndCounter)
                         Else
-                            mloneLevel(mlBeginCounter) = 0
+                            mlOpenBracePos(mlBeginCounter) = 0
                             mlBeginCounter = mlBeginCounter - 1
                         End If
                     End If
@@ -1869,8 +1869,8 @@ L0:
                 ' Opening braces still on the stack after the scan have no partner and are blanked
                 ' as well.
                 For mlEndCounter = 1 To mlBeginCounter
-                    If mloneLevel(mlEndCounter) <> 0 Then
-                        rstrparse = Left(rstrparse, mloneLevel(mlEndCounter) - 1) & " " & Right(rstrparse, Len(rstrparse) - mloneLevel(mlEndCounter))
+                    If mlOpenBracePos(mlEndCounter) <> 0 Then
+                        rstrparse = Left(rstrparse, mlOpenBracePos(mlEndCounter) - 1) & " " & Right(rstrparse, Len(rstrparse) - mlOpenBracePos(mlEndCounter))
                     End If
                 Next mlEndCounter
 
@@ -2300,7 +2300,7 @@ L0:
     Private Function mstrRemoveInvalidCharecters(ByVal vstrCurWord As String) As String
 
         Dim mlAsciiCode As Short
-        Dim strCurWord As String
+        Dim strCurChar As String
         Dim m As Integer
         Dim MlPrevAscii As Short
         Dim mstrPrev As String
@@ -2319,8 +2319,8 @@ L0:
                 ' "...hello!!" becomes " hello!!" here and " hello" after the trailing pass.
                 If mlAsciiCode <> 36 And mlAsciiCode <> 38 And (mlAsciiCode < 48 Or mlAsciiCode > 57) And (mlAsciiCode < 65 Or mlAsciiCode > 90) And (mlAsciiCode < 97 Or mlAsciiCode > 122) Then
                     For m = 2 To Len(vstrCurWord)
-                        strCurWord = UCase(Mid(vstrCurWord, m, 1))
-                        MlPrevAscii = Asc(strCurWord)
+                        strCurChar = UCase(Mid(vstrCurWord, m, 1))
+                        MlPrevAscii = Asc(strCurChar)
                         If (MlPrevAscii > 47 And MlPrevAscii < 58) Or (MlPrevAscii > 64 And MlPrevAscii < 91) Or (MlPrevAscii > 96 And MlPrevAscii < 123) Then
                             ' Replace with count 1 hits the first occurrence, which is the prefix
                             ' itself because it starts at position 1.
@@ -2328,7 +2328,7 @@ L0:
                             Exit For
                         Else
                             mstrPrev = mstrPrev & Chr(MlPrevAscii)
-                            mstrCurTemp = strCurWord
+                            mstrCurTemp = strCurChar
                             mlAsciiCode = MlPrevAscii
                         End If
                     Next
@@ -2347,14 +2347,14 @@ L0:
                 If mlAsciiCode <> 93 And (mlAsciiCode < 48 Or mlAsciiCode > 57) And (mlAsciiCode < 65 Or mlAsciiCode > 90) And (mlAsciiCode < 97 Or mlAsciiCode > 122) Then
 
                     For m = Len(vstrCurWord) - 1 To 1 Step -1
-                        strCurWord = UCase(Mid(vstrCurWord, m, 1))
-                        MlPrevAscii = Asc(strCurWord)
+                        strCurChar = UCase(Mid(vstrCurWord, m, 1))
+                        MlPrevAscii = Asc(strCurChar)
                         If (MlPrevAscii = 93) Or (MlPrevAscii > 47 And MlPrevAscii < 58) Or (MlPrevAscii > 64 And MlPrevAscii < 91) Or (MlPrevAscii > 96 And MlPrevAscii < 123) Then
                             vstrCurWord = Mid(vstrCurWord, 1, m)
                             Exit For
                         Else
                             mstrPrev = Chr(MlPrevAscii) & mstrPrev
-                            mstrCurTemp = strCurWord
+                            mstrCurTemp = strCurChar
                             mlAsciiCode = MlPrevAscii
                         End If
                     Next
@@ -2548,7 +2548,7 @@ L0:
         Dim objTextStream As Scripting.TextStream
         Dim objCountent As MSXML2.IVBSAXContentHandler
         Dim objXMLWriter As MSXML2.MXXMLWriter40
-        Dim larrsYears() As String
+        Dim larrsNameParts() As String
         Dim i As Integer
         Dim lstrXmlContentText As String
         Dim lastLinkFile As MSXML2.SAXXMLReader40
@@ -2612,7 +2612,7 @@ L0:
             ' Index 0 is the "level" attribute added first.
             atrs.removeAttribute(0)
 
-            larrsYears = Split(mstrFileName, ".")
+            larrsNameParts = Split(mstrFileName, ".")
             GenerateXMLTag(objCountent, atrs, "HName", gstrBookName)
             GenerateXMLTag(objCountent, atrs, "HFile", mstrFileName)
 
@@ -2824,13 +2824,13 @@ L0:
     Private Function GetWords(ByVal strText As String, ByVal strFileName As String) As String()
 
 
-        Dim StrXMlData() As String
+        Dim strarrWords() As String
         Dim sw As System.IO.StreamWriter
         Dim lwApp As Word.Application
         Dim lwDoc As Word.Document
         Dim lwRange As Word.Range
         Dim lerrFile As Boolean
-        ReDim StrXMlData(0)
+        ReDim strarrWords(0)
 
         Try
 
@@ -2855,11 +2855,11 @@ L0:
                     i = 0
                     ' ReDim gives Count + 1 slots. Blank ranges are skipped, so trailing slots
                     ' stay empty and the caller drops them.
-                    ReDim StrXMlData(lwDoc.Words.Count)
+                    ReDim strarrWords(lwDoc.Words.Count)
                     For Each lwRange In lwDoc.Words
 
                         If Trim(lwRange.Text) <> vbNullString Then
-                            StrXMlData(i) = Trim(lwRange.Text)
+                            strarrWords(i) = Trim(lwRange.Text)
                             i = i + 1
                         End If
 
@@ -2874,7 +2874,7 @@ L0:
                 End Try
 
             End If
-            Return StrXMlData
+            Return strarrWords
 
         Catch ex As Exception
             MsgBox("GetWords::KB_WordRetriever" & " - " & ex.Message)
