@@ -65,7 +65,7 @@ ErrHandler:
         'Purpose: Write the file entry of the current heading
 
         ' VARIABLES
-        Dim i As Short, j As Short, Val1 As Short, Val2 As Short
+        Dim i As Short, j As Short, intLastSlot As Short, intLevel As Short
         Dim objAttributs As SAXAttributes40
 
         On Error Resume Next
@@ -83,24 +83,24 @@ ErrHandler:
             If (strFlink <> "none") Then strTempFullname = strFlink
 
             ' Only the last character of the level is used, e.g. level "3" stores at slot 4. A
-            ' non-numeric level leaves Err set and Val1 at 0, so no link path is rebuilt.
-            Val2 = CShort(VB.Right(Trim(strLevel), 1))
+            ' non-numeric level leaves Err set and intLastSlot at 0, so no link path is rebuilt.
+            intLevel = CShort(VB.Right(Trim(strLevel), 1))
 
             If Err.Number = 0 Then
                 ' Resizing to the current depth drops deeper slots, so the array holds only the
                 ' chain leading to this heading.
-                ReDim Preserve gArrFullLink(Val2 + 1)
-                gArrFullLink(Val2 + 1) = strTempFullname
-                Val1 = Val2 + 1
+                ReDim Preserve gArrFullLink(intLevel + 1)
+                gArrFullLink(intLevel + 1) = strTempFullname
+                intLastSlot = intLevel + 1
             End If
 
 
-            ' Slots 1 to Val1 are joined with "@kb@", skipping entries equal to gFPath except slot
+            ' Slots 1 to intLastSlot are joined with "@kb@", skipping entries equal to gFPath except slot
             ' 1, e.g. "A","B","C" give "A@kb@B@kb@C".
-            If Val1 > 1 Then
+            If intLastSlot > 1 Then
                 strFullLinkValue = gArrFullLink(1)
 
-                For j = 2 To Val1
+                For j = 2 To intLastSlot
                     If gArrFullLink(j) <> gFPath Then strFullLinkValue = strFullLinkValue + "@kb@" + gArrFullLink(j)
                 Next j
             End If
