@@ -979,7 +979,7 @@ L0:
                                 Call createtemporaryXmlFile(strTempXmlName, gArrFullLink(1))
                                 xmlRdr.parseURL(strTempXmlName)
                                 ' Cleared for each book: a local keeps its value between loop
-                                ' passes, which gave the next book the keywords of this one.
+                                ' passes, so the next book would get the keywords of this one.
                                 Dim arrsWords() As String = Nothing
                                 ' Keywords for the book come from KB_SearchKeywords.xml and are
                                 ' indexed against the current file as if they were words found in
@@ -1954,7 +1954,6 @@ L0:
     Private Sub mConcatinateToFinalString(ByRef rarrsWords() As String, ByVal vstrFileName As String)
 
         Try
-            Dim larrstrTemp() As String
             Dim lbFirstLetterStr As Boolean
             Dim lintAsci As Integer
             Dim i As Integer
@@ -1963,11 +1962,8 @@ L0:
             Dim lstrFilePath As String
             Dim lstrWordFilePath As String
 
-            larrstrTemp = Split(vstrFileName, "\")
-            vstrFileName = larrstrTemp(UBound(larrstrTemp))
-
             ' The file name written comes from mstrFileName, which the caller sets, not from the
-            ' path passed in. The result of the Split above is overwritten.
+            ' path passed in.
             vstrFileName = mstrFileName
             For i = 0 To UBound(rarrsWords)
                 If mblShowWordList Then
