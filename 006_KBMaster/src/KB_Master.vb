@@ -100,29 +100,29 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 
             ' Indexes follow the order the designer adds the pages: Contents, Search, Favorites,
             ' Preferences. Resource keys are "str" plus the number, e.g. "str8096".
-            TabControl.Controls(0).Text = objResource.getString("str" & 8096.ToString)
-            TabControl.Controls(1).Text = objResource.getString("str" & 8097.ToString)
-            TabControl.Controls(2).Text = objResource.getString("str" & 8098.ToString)
-            TabControl.Controls(3).Text = objResource.getString("str" & 8099.ToString)
-            cmdDetails.Text = objResource.getString("str" & 8100.ToString)
-            CboSelection.Items.Add(objResource.getString("str" & 8001.ToString))
-            CboSelection.Items.Add(objResource.getString("str" & 8004.ToString))
+            TabControl.Controls(0).Text = objResource.getString("str" & gSTR_CONTENT_TAB)
+            TabControl.Controls(1).Text = objResource.getString("str" & gSTR_SEARECH_TAB)
+            TabControl.Controls(2).Text = objResource.getString("str" & gSTR_FAVOURITE_TAB)
+            TabControl.Controls(3).Text = objResource.getString("str" & gSTR_PREFERENCE_TAB)
+            cmdDetails.Text = objResource.getString("str" & gSTRDETAILS)
+            CboSelection.Items.Add(objResource.getString("str" & gSTR_CONTENTS_SEARCH))
+            CboSelection.Items.Add(objResource.getString("str" & gSTR_ACCESSIBILITY))
             ' Changing from -1 to 1 raises SelectedIndexChanged, which shows the font and colour
             ' page. Item 0 is the search-properties page.
             CboSelection.SelectedIndex = 1
-            grbFont.Text = objResource.getString("str" & 8088.ToString)
-            grbColor.Text = objResource.getString("str" & 8087.ToString)
-            grbKnowledgeInfo.Text = objResource.getString("str" & 8025.ToString)
-            chkShowIcons.Text = objResource.getString("str" & 8084.ToString)
-            cmdSave.Text = objResource.getString("str" & 8085.ToString)
-            cmdRestore.Text = objResource.getString("str" & 8045.ToString)
-            cmdFontChange.Text = objResource.getString("str" & 8044.ToString)
-            cmdColorChange.Text = objResource.getString("str" & 8091.ToString)
-            lblSelectPrefPg.Text = objResource.getString("str" & 8089.ToString)
-            lblFont.Text = objResource.getString("str" & 8080.ToString)
-            lblFontStyle.Text = objResource.getString("str" & 8081.ToString)
-            lblFontSize.Text = objResource.getString("str" & 8082.ToString)
-            lblbackground.Text = objResource.getString("str" & 8083.ToString)
+            grbFont.Text = objResource.getString("str" & gSTR_FONTSETTINGS)
+            grbColor.Text = objResource.getString("str" & gSTR_BACK_COLOR_SETTINGS)
+            grbKnowledgeInfo.Text = objResource.getString("str" & gSTR_KBT_INFO)
+            chkShowIcons.Text = objResource.getString("str" & gSTR_SHOW_ICONS)
+            cmdSave.Text = objResource.getString("str" & gSTR_SAVE_SETTINGS)
+            cmdRestore.Text = objResource.getString("str" & gSTR_RESTORE)
+            cmdFontChange.Text = objResource.getString("str" & gSTR_CHANGE)
+            cmdColorChange.Text = objResource.getString("str" & gSTR_CHANGECOLOR)
+            lblSelectPrefPg.Text = objResource.getString("str" & gSTR_SELECT_PREF_PAGE_CONF)
+            lblFont.Text = objResource.getString("str" & gSTR_FONT)
+            lblFontStyle.Text = objResource.getString("str" & gSTR_FONT_STYLE)
+            lblFontSize.Text = objResource.getString("str" & gSTR_FONT_SIZE)
+            lblbackground.Text = objResource.getString("str" & gSTR_BACKGROUND)
             lblKbTInfoKB.Text = "Knowledge Builder:"
             lblKBTInfoUtility.Text = "KB Administration Utility:"
             lblKBTInfoDeveloper.Text = "KB Developer:"
@@ -442,7 +442,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
             End If
             ' The message box shows before the new font and colour are applied, so the panes
             ' update after it is dismissed.
-            MsgBox(objResource.getString("str" & 8074.ToString), , objResource.getString("str" & 8090.ToString))
+            MsgBox(objResource.getString("str" & gSTR_PROP_SAVED), , objResource.getString("str" & gSTR_PROPERTIES))
             ChangeFontForPreferences(gstr_Currentfont)
             ' The size text converts to Short, so a fractional size is rounded.
             ChangeFontForOthers(lblCurrentFontSize.Text, lblCurrentFont.Text, intgetfontStyle(lblCurrentFontStyle.Text))
