@@ -23,11 +23,11 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 
         ' In a process named IEXPLORE the parent is set to -1. The preferences page disables the
         ' version group when cWebInfo.miParent is -1.
-        If System.Diagnostics.Process.GetCurrentProcess.ProcessName.CompareTo("IEXPLORE") = 0 Then
+        If System.Diagnostics.Process.GetCurrentProcess.ProcessName.CompareTo(gWEB_PARENT) = 0 Then
             'This IE process hosts the delivery engine
             Dim objWebInfo As New KB_Utilities.cWebInfo
 
-            objWebInfo.SetKBParent(-1)
+            objWebInfo.SetKBParent(mintWebParentValue)
         End If
 
         'Set the resource variable based on delivery enivronment
@@ -47,8 +47,8 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
         mintDPIValue = objreg.GetCurrentDPIValue
         ' 96 DPI is the baseline and leaves the designer size untouched. A ratio below 1 means
         ' more than 96 DPI; the Else branch handles DPI values below 96.
-        If mintDPIValue <> 96 Then
-            dHeight = 96 / mintDPIValue
+        If mintDPIValue <> gINT_STANDARD_DPI Then
+            dHeight = gINT_STANDARD_DPI / mintDPIValue
 
             ' This implies the user has enlarged the font/selected a different DPI value from the Windows setting
             If dHeight < 1 Then
@@ -57,13 +57,13 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
                 ' the nearest value.
                 dHeight = dHeight * Me.KB_TreeView.Size.Width
                 intHeight = ((dHeight * 2) + 20)
-                intWidth = (dHeight) - (mintDPIValue - 96)
+                intWidth = (dHeight) - (mintDPIValue - gINT_STANDARD_DPI)
                 Me.KB_TreeView.Size = New System.Drawing.Size(intWidth, intHeight)
             Else
-                dHeight = (dHeight * Me.KB_TreeView.Size.Width) + (mintDPIValue - 96)
+                dHeight = (dHeight * Me.KB_TreeView.Size.Width) + (mintDPIValue - gINT_STANDARD_DPI)
 
                 intHeight = (dHeight * 2)
-                intWidth = (dHeight) - (mintDPIValue - 96)
+                intWidth = (dHeight) - (mintDPIValue - gINT_STANDARD_DPI)
                 Me.KB_TreeView.Size = New System.Drawing.Size(intWidth, intHeight)
             End If
 
@@ -123,18 +123,18 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
             lblFontStyle.Text = objResource.getString("str" & gSTR_FONT_STYLE)
             lblFontSize.Text = objResource.getString("str" & gSTR_FONT_SIZE)
             lblbackground.Text = objResource.getString("str" & gSTR_BACKGROUND)
-            lblKbTInfoKB.Text = "Knowledge Builder:"
-            lblKBTInfoUtility.Text = "KB Administration Utility:"
-            lblKBTInfoDeveloper.Text = "KB Developer:"
-            lblKbTInfoBackup.Text = "KB Backup Restore Utility :"
+            lblKbTInfoKB.Text = gSTR_KNOWLEDGE_BUILDER
+            lblKBTInfoUtility.Text = gSTR_KBSAU
+            lblKBTInfoDeveloper.Text = gSTR_KBDEVELOPER
+            lblKbTInfoBackup.Text = gSTR_BRU
             ' ClientPath is concatenated directly, so it must already end with a path separator.
-            lblVersion1.Text = objSystem.FileVersion(objClient.ClientPath & "Bin\StartApp.exe")
+            lblVersion1.Text = objSystem.FileVersion(objClient.ClientPath & gstrBINFOLDER & gstrSTARTAPP)
             lblversion2.Text = objSystem.KBSystemAdminVersion
             lblversion3.Text = objSystem.KBDeveloperVersion
             lblversion4.Text = objSystem.KBBRUVersion
             ' This value is the default colour. GetFromUtilities applies a stored colour only when
             ' it differs from it, and setdefaultcolor restores it.
-            gstr_Currentcolor = &H8000000F
+            gstr_Currentcolor = gSTR_DEFAULTCOLOR
 
         Catch ex As Exception
             MsgBox(ex.Message, , System.Reflection.MethodInfo.GetCurrentMethod.Name)
@@ -221,7 +221,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 
             KB_SearchProperties.Visible = False
             grbKnowledgeInfo.Visible = True
-            If KB_Utilities.cWebInfo.miParent = -1 Then
+            If KB_Utilities.cWebInfo.miParent = mintWebParentValue Then
                 ' Once disabled, the group is never re-enabled here.
                 grbKnowledgeInfo.Enabled = False
             End If
@@ -270,11 +270,11 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
             Select Case objOption.FontStyle
                 ' 1, 2 and 3 match FontStyle Bold, Italic and Bold + Italic, the values
                 ' intgetfontStyle saves. Any other value gives Regular.
-                Case 1
+                Case FontStyle.Bold
                     blIsbold = True
-                Case 2
+                Case FontStyle.Italic
                     blIsItalic = True
-                Case 3
+                Case FontStyle.Bold + FontStyle.Italic
                     blIsbold = True
                     blIsItalic = True
             End Select
@@ -286,7 +286,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
             gstr_Currentfont = Support.FontChangeItalic(gstr_Currentfont, blIsItalic)
 
             '' Set Color
-            If Not objOption.BackgroundColor = &H8000000F Then
+            If Not objOption.BackgroundColor = gSTR_DEFAULTCOLOR Then
                 gstr_Currentcolor = objOption.BackgroundColor
                 Me.lblbackgroundColor.BackColor = System.Drawing.ColorTranslator.FromOle(gstr_Currentcolor)
                 changecolor(objOption.BackgroundColor)
@@ -328,8 +328,8 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
             intLblsize = CInt(lblCurrentFontSize.Text)
             ' Limits the dialog to sizes 8 to 10. ShowEffects off keeps underline and strikeout
             ' out, which strGetfontstyleName cannot name.
-            FontDialog.MaxSize = 10
-            FontDialog.MinSize = 8
+            FontDialog.MaxSize = gstr_MaxfontSize
+            FontDialog.MinSize = gstr_MinfontSize
             FontDialog.ShowEffects = False
             ' The dialog result is not checked. On Cancel, FontDialog.Font keeps its previous
             ' value and the labels are reset to it. That is why GetFromUtilities and
@@ -360,13 +360,13 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
         Try
             Select Case intFontStyle
                 Case FontStyle.Regular
-                    strGetfontstyleName = "Regular"
+                    strGetfontstyleName = gSTR_REGULAR
                 Case FontStyle.Bold
-                    strGetfontstyleName = "Bold"
+                    strGetfontstyleName = gSTR_BOLD
                 Case FontStyle.Italic
-                    strGetfontstyleName = "Italic"
+                    strGetfontstyleName = gSTR_ITALIC
                 Case FontStyle.Italic + FontStyle.Bold
-                    strGetfontstyleName = "Bold Italic"
+                    strGetfontstyleName = gSTR_BOLD_ITALIC
             End Select
         Catch ex As Exception
             MsgBox(ex.Message, , System.Reflection.MethodInfo.GetCurrentMethod.Name)
@@ -379,13 +379,13 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
     Private Function intgetfontStyle(ByVal strfontstyle As String) As Integer
         Try
             Select Case strfontstyle
-                Case "Regular"
+                Case gSTR_REGULAR
                     intgetfontStyle = FontStyle.Regular
-                Case "Bold"
+                Case gSTR_BOLD
                     intgetfontStyle = FontStyle.Bold
-                Case "Italic"
+                Case gSTR_ITALIC
                     intgetfontStyle = FontStyle.Italic
-                Case "Bold Italic"
+                Case gSTR_BOLD_ITALIC
                     intgetfontStyle = FontStyle.Italic + FontStyle.Bold
             End Select
         Catch ex As Exception
@@ -537,7 +537,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 
         Try
             gstr_Defaultfont = Me.lblFont.Font
-            gstr_Defaultfont = Support.FontChangeName(gstr_Defaultfont, "Tahoma")
+            gstr_Defaultfont = Support.FontChangeName(gstr_Defaultfont, gSTR_TAHOMAFONT)
             gstr_Defaultfont = Support.FontChangeSize(gstr_Defaultfont, 8)
             gstr_Defaultfont = Support.FontChangeBold(gstr_Defaultfont, False)
             gstr_Defaultfont = Support.FontChangeItalic(gstr_Defaultfont, False)
@@ -552,9 +552,9 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 	''' </summary>
 	Private Sub setdefaultcolor()
 		Try
-			Me.lblbackgroundColor.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
-			Me.lblbackgroundColor.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
-			gstr_Currentcolor = &H8000000F
+			Me.lblbackgroundColor.BackColor = System.Drawing.ColorTranslator.FromOle(gSTR_DEFAULTCOLOR)
+			Me.lblbackgroundColor.BackColor = System.Drawing.ColorTranslator.FromOle(gSTR_DEFAULTCOLOR)
+			gstr_Currentcolor = gSTR_DEFAULTCOLOR
 		Catch ex As Exception
 			MsgBox(ex.Message, , System.Reflection.MethodInfo.GetCurrentMethod.Name)
 		End Try
@@ -568,7 +568,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 		Try
             ' Mono's FromOle does not map the OLE system colours (&H80000000 plus an index): the
             ' default, the button face colour, is passed on as that system colour's RGB value.
-            If lngcolor = &H8000000F Then lngcolor = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)
+            If lngcolor = gSTR_DEFAULTCOLOR Then lngcolor = System.Drawing.ColorTranslator.ToOle(System.Drawing.SystemColors.Control)
 			Me.grbKnowledgeInfo.BackColor = System.Drawing.ColorTranslator.FromOle(lngcolor)
 			Me.lblbackgroundColor.BackColor = System.Drawing.ColorTranslator.FromOle(lngcolor)
 			Me.TabControl.BackColor = System.Drawing.ColorTranslator.FromOle(lngcolor)
