@@ -158,12 +158,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
     End Property
     Public Function ExpandTree(ByVal vstrFullLink As String, Optional ByVal vbHelp As Boolean = True, Optional ByVal bFavIncontents As Boolean = False) As Boolean
         Try
-            Dim strResult As String
-
-            ' The result goes through a String; anything not convertible to Boolean throws, and
-            ' the function then returns False.
-            strResult = CType(KB_TreeView.ExpandTree(vstrFullLink, vbHelp, bFavIncontents), String)
-            Return CType(strResult, Boolean)
+            Return KB_TreeView.ExpandTree(vstrFullLink, vbHelp, bFavIncontents)
 
         Catch ex As Exception
             MsgBox(ex.Message, , System.Reflection.MethodInfo.GetCurrentMethod.Name)
@@ -552,7 +547,6 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 	''' </summary>
 	Private Sub setdefaultcolor()
 		Try
-			Me.lblbackgroundColor.BackColor = System.Drawing.ColorTranslator.FromOle(gSTR_DEFAULTCOLOR)
 			Me.lblbackgroundColor.BackColor = System.Drawing.ColorTranslator.FromOle(gSTR_DEFAULTCOLOR)
 			gstr_Currentcolor = gSTR_DEFAULTCOLOR
 		Catch ex As Exception
