@@ -24,7 +24,7 @@ Public Class CBook
 			Catch ex As Exception
 				' The resource key is built as "str" plus the number, for example "str2508". Each
 				' message replaces whatever text gstrMsg held before.
-				gstrMsg = objResource.getString("str" & 2508) & " "
+				gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKNAME) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Get Name")
 			End Try
@@ -33,7 +33,7 @@ Public Class CBook
 			Try
 				cstrName = value
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2509) & " "
+				gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKNAME) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Set Name")
 			End Try
@@ -45,7 +45,7 @@ Public Class CBook
 			Try
 				Acro = cstrAcro
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2510) & " "
+				gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKACRO) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Get Acro")
 			End Try
@@ -54,7 +54,7 @@ Public Class CBook
 			Try
 				cstrAcro = value
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2511) & " "
+				gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKACRO) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Set Acro")
 			End Try
@@ -66,7 +66,7 @@ Public Class CBook
 			Try
 				Folder = cstrFolder
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2512) & " "
+				gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKFOLDER) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Get Folder")
 			End Try
@@ -75,7 +75,7 @@ Public Class CBook
 			Try
 				cstrFolder = value
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2513) & " "
+				gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKFOLDER) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Set Folder")
 			End Try
@@ -87,7 +87,7 @@ Public Class CBook
 			Try
 				File = cstrFile
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2514) & " "
+				gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKFILE) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Get File")
 			End Try
@@ -96,7 +96,7 @@ Public Class CBook
 			Try
 				cstrFile = value
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2515) & " "
+				gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKFILE) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Set File")
 			End Try
@@ -114,7 +114,7 @@ Public Class CBook
 				' book's categories.
 				Categories = VB6.CopyArray(castrCategories)
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2516) & " "
+				gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKCATEGORIES) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Get Categories")
 			End Try
@@ -132,7 +132,7 @@ Public Class CBook
 				' conversion fails, the count has already gone up and the new slot stays empty.
 				castrCategories(cintTotalCat - 1) = value
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2517) & " "
+				gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKCATEGORIES) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Set Categories")
 			End Try
@@ -154,7 +154,7 @@ Public Class CBook
 			Try
 				Status = cboolStatus
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2518) & " "
+				gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKSTATUS) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Get Status")
 			End Try
@@ -163,7 +163,7 @@ Public Class CBook
 			Try
 				cboolStatus = value
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2519) & " "
+				gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKSTATUS) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Set Status")
 			End Try
@@ -175,7 +175,7 @@ Public Class CBook
 			Try
 				ID = cstrID
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2520) & " "
+				gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKID) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Get ID")
 			End Try
@@ -184,7 +184,7 @@ Public Class CBook
 			Try
 				cstrID = value
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2521) & " "
+				gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKID) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Set ID")
 			End Try
@@ -196,7 +196,7 @@ Public Class CBook
 			Try
 				FileType = cstrType
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2522) & " "
+				gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKFILETYPE) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Get FileType")
 			End Try
@@ -205,7 +205,7 @@ Public Class CBook
 			Try
 				cstrType = value
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2523) & " "
+				gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKFILETYPE) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Set FileType")
 			End Try
@@ -220,7 +220,7 @@ Public Class CBook
 			Try
 				HasSubNodes = cboolSingleFile
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2524) & " "
+				gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKSUBNODESTATUS) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Get HasSubNodes")
 			End Try
@@ -229,7 +229,7 @@ Public Class CBook
 			Try
 				cboolSingleFile = value
 			Catch ex As Exception
-				gstrMsg = objResource.getString("str" & 2525) & " "
+				gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKSUBNODESTATUS) & " "
 				gstrMsg = gstrMsg & ": " & ex.Message
 				MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Set HasSubNodes")
 			End Try
@@ -241,7 +241,7 @@ Public Class CBook
 			cboolSingleFile = True
 		Catch ex As Exception
 			' There has been an error
-			gstrMsg = objResource.getString("str" & 2526) & " "
+			gstrMsg = objResource.getString("str" & gERR_INITIALIZE_BOOKCLASS) & " "
 			gstrMsg = gstrMsg & ": " & ex.Message
 			MsgBox(gstrMsg, MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "CBook::Class_Initialize")
 		End Try

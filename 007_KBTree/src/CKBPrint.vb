@@ -158,7 +158,7 @@ callPrintPageErr:
 		NodesToPrint(nodNode, colLink)
         'If there are no links in the collection, cancel the print
 		If colLink.Count = 0 Then
-            MsgBox(objResource.getString("str" & (7040).ToString), vbOKOnly + vbInformation, "Knowledge Builder")
+            MsgBox(objResource.getString("str" & gMSG_ONLY_HTM_XML_NO), vbOKOnly + vbInformation, "Knowledge Builder")
 			Exit Sub
 		End If
 		'Get the values in the <KB></KB> for cover page
@@ -631,7 +631,7 @@ ASErr:
             Next I
 
             If Not blnThisOne Then
-                MsgBox(objResource.getString("str" & (7038).ToString), vbOKOnly + vbInformation, "Knowledge Builder")
+                MsgBox(objResource.getString("str" & gERR_NO_DEFAULT_PRINTER), vbOKOnly + vbInformation, "Knowledge Builder")
             End If
         Catch ex As Exception
             Err.Raise(Err.Number, "KB_Tree - CKBPrint::IsDefaulPrinter", ex.Message)

@@ -56,7 +56,7 @@ Public Class CKbuilder
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2527) & " "
+			gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKSETNAME) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get Name")
 		End Get
@@ -68,7 +68,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2528) & " "
+			gstrMsg = objResource.getString("str" & gERR_SETTING_BOOKSETNAME) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set Name")
 		End Set
@@ -83,7 +83,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2529) & " "
+			gstrMsg = objResource.getString("str" & gERR_GETTING_KBLOCATION) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get Location")
 		End Get
@@ -95,7 +95,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2530) & " "
+			gstrMsg = objResource.getString("str" & gERR_SETTING_KBLOCATION) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set Location")
 		End Set
@@ -110,7 +110,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2531) & " "
+			gstrMsg = objResource.getString("str" & gERR_GETTING_KBPLATFORM) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get Platform")
 		End Get
@@ -122,7 +122,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2532) & " "
+			gstrMsg = objResource.getString("str" & gERR_SETTING_KBPLATFORM) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set Platform")
 		End Set
@@ -137,7 +137,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2533) & " "
+			gstrMsg = objResource.getString("str" & gERR_GETTING_KBVARIATION) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get Variation")
 		End Get
@@ -149,7 +149,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2534) & " "
+			gstrMsg = objResource.getString("str" & gERR_SETTING_KBVARIATION) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set Variation")
 		End Set
@@ -164,7 +164,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2535) & " "
+			gstrMsg = objResource.getString("str" & gERR_GETTING_KBID) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get ID")
 		End Get
@@ -176,7 +176,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2536) & " "
+			gstrMsg = objResource.getString("str" & gERR_SETTING_KBID) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set ID")
 		End Set
@@ -191,7 +191,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2537) & " "
+			gstrMsg = objResource.getString("str" & gERR_GETTING_KBIS_DATE) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get InstallDate")
 		End Get
@@ -203,7 +203,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2538) & " "
+			gstrMsg = objResource.getString("str" & gERR_SETTING_KBIS_DATE) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set InstallDate")
 		End Set
@@ -218,7 +218,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2539) & " "
+			gstrMsg = objResource.getString("str" & gERR_GETTING_KBBUILD_DATE) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get BuildDate")
 		End Get
@@ -230,7 +230,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2540) & " "
+			gstrMsg = objResource.getString("str" & gERR_SETTING_KBBUILD_DATE) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set BuildDate")
 		End Set
@@ -245,7 +245,7 @@ ErrHand:
 
             Exit Property
 ErrHand:
-            gstrMsg = objResource.getString("str" & 2541) & " "
+            gstrMsg = objResource.getString("str" & gERR_GETTING_KB_CATS) & " "
             gstrMsg = gstrMsg & ": " & Err.Description
             MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get Categories")
         End Get
@@ -261,7 +261,7 @@ ErrHand:
 
             Exit Property
 ErrHand:
-            gstrMsg = objResource.getString("str" & 2542) & " "
+            gstrMsg = objResource.getString("str" & gERR_SETTING_KB_CATS) & " "
             gstrMsg = gstrMsg & ": " & Err.Description
             MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set Categories")
         End Set
@@ -276,7 +276,7 @@ ErrHand:
 
             Exit Property
 ErrHand:
-            gstrMsg = objResource.getString("str" & 2543) & " "
+            gstrMsg = objResource.getString("str" & gERR_GETTING_KB_BOOK_LIST) & " "
             gstrMsg = gstrMsg & ": " & Err.Description
             MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get Books")
         End Get
@@ -292,7 +292,7 @@ ErrHand:
 
             Exit Property
 ErrHand:
-            gstrMsg = objResource.getString("str" & 2544) & " "
+            gstrMsg = objResource.getString("str" & gERR_SETTING_KB_BOOK_LIST) & " "
             gstrMsg = gstrMsg & ": " & Err.Description
             MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set Books")
             caBookFiles(cintBooks) = Nothing
@@ -308,7 +308,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2545) & " "
+			gstrMsg = objResource.getString("str" & gERR_GETTING_KB_BOOK_COUNT) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Get NumOfBooks")
 		End Get
@@ -321,7 +321,7 @@ ErrHand:
 			
 			Exit Property
 ErrHand: 
-			gstrMsg = objResource.getString("str" & 2546) & " "
+			gstrMsg = objResource.getString("str" & gERR_SETTING_KB_BOOK_COUNT) & " "
 			gstrMsg = gstrMsg & ": " & Err.Description
 			MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::Set NumOfBooks")
 		End Set
@@ -460,7 +460,7 @@ ErrHand:
 ErrHand1: 
 		Exit Sub
 ErrHand: 
-		gstrMsg = objResource.getString("str" & 2547) & " "
+		gstrMsg = objResource.getString("str" & gERR_LOADING_KB_CONTENTS) & " "
 		gstrMsg = gstrMsg & ": " & Err.Description
 		MsgBox(gstrMsg, MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "CKbuilder::subLoadKBTOC")
 	End Sub

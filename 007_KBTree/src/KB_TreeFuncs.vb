@@ -27,7 +27,7 @@ Module KB_TreeFuncs
             Call subDestroyGlobals()
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2503) & " "
+            gstrMsg = objResource.getString("str" & gERR_KBUTILITES_NOT_INSTALLED) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, "KB_TreeFuncs - subLoadGlobals ")
@@ -116,7 +116,7 @@ Module KB_TreeFuncs
 
             '''Added From VB6 Also
 
-            gstrMsg = objResource.getString("str" & 2503) & " "
+            gstrMsg = objResource.getString("str" & gERR_KBUTILITES_NOT_INSTALLED) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Critical, "KB_TreeFuncs - subLoadGlobals ")
@@ -209,7 +209,7 @@ Module KB_TreeFuncs
             funReturnBookmark = objTasks.funReturnBookmark(rstrTemp)
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2550) & " "
+            gstrMsg = objResource.getString("str" & gERR_GETTING_BOOKMARK) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::funReturnBookmark")
@@ -236,7 +236,7 @@ Module KB_TreeFuncs
             funGetFullLink = strFullLink
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2551) & " "
+            gstrMsg = objResource.getString("str" & gERR_EXTRACT_FULL_LINK) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::funGetFullLink")
@@ -269,7 +269,7 @@ Module KB_TreeFuncs
             End If
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2552) & " "
+            gstrMsg = objResource.getString("str" & gERR_GETTING_FILE_LINK) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::funGetFileLink")
@@ -291,7 +291,7 @@ Module KB_TreeFuncs
             funGetFileType = strFileType
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2553) & " "
+            gstrMsg = objResource.getString("str" & gERR_GETTING_FILE_TYPE) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::funGetFileType")
@@ -319,7 +319,7 @@ Module KB_TreeFuncs
             funGetLeftFullLink = strLeftFullLink
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2554) & " "
+            gstrMsg = objResource.getString("str" & gERR_GETTING_LEFT_SECTION) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::funGetLeftFullLink")
@@ -347,7 +347,7 @@ Module KB_TreeFuncs
             vtvOne.Visible = True
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2556) & " "
+            gstrMsg = objResource.getString("str" & gERR_COLLAPSE_TREE) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::TreeCollapse")
@@ -380,7 +380,7 @@ Module KB_TreeFuncs
             vtvOne.Visible = True
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2557) & " "
+            gstrMsg = objResource.getString("str" & gERR_COLLAPSE_NODE) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::TreeCollapse")
@@ -440,7 +440,7 @@ Module KB_TreeFuncs
             End If
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2558) & " "
+            gstrMsg = objResource.getString("str" & gERR_REPLACE_XML_VALUES) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::funReplaceCharacters")
@@ -458,7 +458,7 @@ Module KB_TreeFuncs
             End If
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2558) & " "
+            gstrMsg = objResource.getString("str" & gERR_REPLACE_XML_VALUES) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::funReplaceSpecialCharacters")
@@ -486,7 +486,7 @@ Module KB_TreeFuncs
                 End If
             End With
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2567) & " "
+            gstrMsg = objResource.getString("str" & gERR_PROD_CAT) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::subGetProductNode ")
         End Try
@@ -505,7 +505,7 @@ Module KB_TreeFuncs
                 Application.DoEvents()
             Loop
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2569) & " "
+            gstrMsg = objResource.getString("str" & gERR_DELAYING) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::Delay ")
@@ -580,7 +580,7 @@ NextHiddenProduct:
             End If
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2570) & " "
+            gstrMsg = objResource.getString("str" & gERR_SYNC_KBSELECTION) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::SyncContents ")
         End Try
@@ -604,7 +604,7 @@ NextHiddenProduct:
             CountStrings = intCounter
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2572) & " "
+            gstrMsg = objResource.getString("str" & gERR_RETRIEVE_STRING_QTY) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::CountStrings ")
         End Try
@@ -640,7 +640,7 @@ NextHiddenProduct:
             DynHelpCur = MyDynHelp
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2573) & " "
+            gstrMsg = objResource.getString("str" & gERR_REMOVE_TRAIL_PARAMS) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
             MsgBox(gstrMsg, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::DynHelpCur ")
         End Try

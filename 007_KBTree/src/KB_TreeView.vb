@@ -51,7 +51,7 @@ Public Class KB_TreeView
             Call LoadResourceFile()
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 2502) & " "
+            gstrMsg = objResource.getString("str" & gERR_LOADRESOURCEFILE) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Information, "KB_Tree - UserControl_Initialize ")
@@ -65,19 +65,19 @@ Public Class KB_TreeView
 
         Try
 
-            mnuCloseAll.Text = objResource.getString("str" & 7041)
-            MnuPrint.Text = objResource.getString("str" & 7002)
+            mnuCloseAll.Text = objResource.getString("str" & gERR_CLOSE_ALL)
+            MnuPrint.Text = objResource.getString("str" & gERR_PRINT)
 
-            mnuPrint_CurrentNode.Text = objResource.getString("str" & 7003)
-            mnuPrint_CompleteSection.Text = objResource.getString("str" & 7004)
-            mnuPrint_EntireBook.Text = objResource.getString("str" & 7005)
-            mnuFavorites.Text = objResource.getString("str" & 7006)
-            mnuCopy.Text = objResource.getString("str" & 7007)
-            mnuHelp.Text = objResource.getString("str" & 7008)
+            mnuPrint_CurrentNode.Text = objResource.getString("str" & gERR_CURRENT_NODE)
+            mnuPrint_CompleteSection.Text = objResource.getString("str" & gERR_COMPLETE_SECTION)
+            mnuPrint_EntireBook.Text = objResource.getString("str" & gERR_ENTIRE_BOOK)
+            mnuFavorites.Text = objResource.getString("str" & gERR_ADDTOFAV)
+            mnuCopy.Text = objResource.getString("str" & gERR_COPYREFLINK)
+            mnuHelp.Text = objResource.getString("str" & gERR_HELP)
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 2559) & " "
+            gstrMsg = objResource.getString("str" & gERR_LOADING_RES) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Information, "KB_Tree - LoadResourceFile ")
@@ -180,7 +180,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 2560) & " "
+            gstrMsg = objResource.getString("str" & gERR_RIGHT_MENU) & " "
             gstrMsg += (": " & ex.Message)
 
             MsgBox(gstrMsg, 64, "KB_Tree - tvwKB_MouseDown ")
@@ -213,7 +213,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 2502) & " "
+            gstrMsg = objResource.getString("str" & gERR_LOADRESOURCEFILE) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Information, "KB_Tree - UserControl_InitProperties ")
@@ -247,7 +247,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 2561) & " "
+            gstrMsg = objResource.getString("str" & gERR_RESIZE) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Information, "KB_Tree - UserControl_Resize ")
@@ -305,7 +305,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 2563) & " "
+            gstrMsg = objResource.getString("str" & gERR_TREE_BASED_ON_CATS) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Critical, "KB_Tree - cboSelect_Click ")
@@ -348,7 +348,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 2564) & " "
+            gstrMsg = objResource.getString("str" & gERR_INITIAL_LOAD) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Critical, "KB_Tree - InitialLoad ")
@@ -394,7 +394,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 2565) & " "
+            gstrMsg = objResource.getString("str" & gERR_CONTENTS_INTO_TREE) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Critical, "KB_Tree - TreeLoad ")
@@ -541,7 +541,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 2566) & " "
+            gstrMsg = objResource.getString("str" & gERR_KB_CATS_INTO_TREE) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Critical, "KB_Tree - subKBCatLoad ")
@@ -784,7 +784,7 @@ Public Class KB_TreeView
 
                         With tempnode
                             .Tag = gstrLinkType + strTempBooksetName
-                            .Text = objResource.getString("str" & 7028)
+                            .Text = objResource.getString("str" & gERR_LOADING_BOOKS_CONTS)
                             If gboolIconsPref = True Then
                                 .ImageIndex = 1
                                 .SelectedImageIndex = 1
@@ -1088,7 +1088,7 @@ Public Class KB_TreeView
 
                         With tempnode
                             .Tag = gstrLinkType + strTempBooksetName
-                            .Text = objResource.getString("str" & 7028)
+                            .Text = objResource.getString("str" & gERR_LOADING_BOOKS_CONTS)
                             If gboolIconsPref = True Then
                                 .ImageIndex = 1
                                 .SelectedImageIndex = 1
@@ -1190,7 +1190,7 @@ GoFurthertoNext:
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 2574) & " "
+            gstrMsg = objResource.getString("str" & gERR_LOADING_NODES_UNDER_BOOK) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Critical, "KB_TreeView - subLoadBookContents ")
@@ -2012,7 +2012,7 @@ GoFurthertoNext:
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 7031) & " "
+            gstrMsg = objResource.getString("str" & gERR_ERROR_PRINTING_CUR_NODE) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Information, "KB_Tree - mnuPrint_CurrentNode_Click")
@@ -2047,7 +2047,7 @@ GoFurthertoNext:
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 7032) & " "
+            gstrMsg = objResource.getString("str" & gERR_ERROR_PRINTING_SECTION) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Information, "KB_Tree - mnuPrint_CompleteSection_Click")
@@ -2078,7 +2078,7 @@ GoFurthertoNext:
             objthread.Start()
 
         Catch ex As Exception
-            gstrMsg = objResource.getString("str" & 7033) & " "
+            gstrMsg = objResource.getString("str" & gERR_ERROR_PRINTING_BOOK) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Information, "KB_Tree - mnuPrint_EntireBook_Click")
@@ -2302,7 +2302,7 @@ GoFurthertoNext:
         Try
 
             'find the name of value of the dummy node that is being added
-            strTest = objResource.getString("str" & 7028)
+            strTest = objResource.getString("str" & gERR_LOADING_BOOKS_CONTS)
 
             objFavorites = New KB_Utilities.CFavorites
 
@@ -3161,7 +3161,7 @@ GoFurthertoNext:
 
         Catch ex As Exception
 
-            gstrMsg = objResource.getString("str" & 7033) & " "
+            gstrMsg = objResource.getString("str" & gERR_ERROR_PRINTING_BOOK) & " "
             gstrMsg = gstrMsg & ": " & ex.Message
 
             MsgBox(gstrMsg, MsgBoxStyle.Information, "KB_Tree - mnuPrint_EntireBook_Click")
