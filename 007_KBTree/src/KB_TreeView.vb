@@ -123,7 +123,7 @@ Public Class KB_TreeView
                     mnuFavorites.Enabled = True
                     mnuCopy.Enabled = True
 
-                    If cWebInfo.miParent = 1 Then
+                    If cWebInfo.miParent = mintWinParentValue Then
                         MnuPrint.Enabled = True
                     Else
                         MnuPrint.Enabled = False
@@ -183,7 +183,7 @@ Public Class KB_TreeView
             gstrMsg = objResource.getString("str" & gERR_RIGHT_MENU) & " "
             gstrMsg += (": " & ex.Message)
 
-            MsgBox(gstrMsg, 64, "KB_Tree - tvwKB_MouseDown ")
+            MsgBox(gstrMsg, MsgBoxStyle.Information, "KB_Tree - tvwKB_MouseDown ")
 
         End Try
 
@@ -441,7 +441,7 @@ Public Class KB_TreeView
         Catch ex As Exception
 
 
-            MsgBox(ex.Message, 64, "KB_TreeView::categoryload")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::categoryload")
 
         End Try
 
@@ -507,7 +507,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            MsgBox(ex.Message, 64, "KB_TreeView::subaddcategories")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::subaddcategories")
 
         End Try
 
@@ -589,7 +589,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            MsgBox(ex.Message, 64, "KB_TreeView::SubLoadBooks")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::SubLoadBooks")
 
         End Try
 
@@ -818,7 +818,7 @@ Public Class KB_TreeView
 
         Catch ex As Exception
 
-            MsgBox(ex.Message, 64, "KB_TreeView::subAddMercuryBookNodes")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::subAddMercuryBookNodes")
 
         End Try
 
@@ -1124,7 +1124,7 @@ GoFurthertoNext:
 
         Catch ex As Exception
 
-            MsgBox(ex.Message, 64, "KB_TreeView::subAddGeminiBookNodes")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::subAddGeminiBookNodes")
 
         End Try
 
@@ -1158,7 +1158,7 @@ GoFurthertoNext:
 
         Catch ex As Exception
 
-            MsgBox(ex.Message, 64, "KB_TreeView::findcategoryindex")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::findcategoryindex")
 
 
         End Try
@@ -2099,7 +2099,7 @@ GoFurthertoNext:
             tvwKB.Visible = True
 
         Catch ex As Exception
-            MsgBox(ex.Message, 64, "KB_TreeView::UserControl_Terminate")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::UserControl_Terminate")
 
         End Try
 
@@ -2275,7 +2275,7 @@ GoFurthertoNext:
             End If
 
         Catch ex As Exception
-            MsgBox(ex.Message, 64, "KB_TreeView::tvwKB_AfterExpand")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::tvwKB_AfterExpand")
         End Try
 
     End Sub
@@ -2366,7 +2366,7 @@ GoFurthertoNext:
             End If
 
         Catch ex As Exception
-            MsgBox(ex.Message, 64, "tvwkb::BeforeExpand")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "tvwkb::BeforeExpand")
 
         End Try
 
@@ -2535,7 +2535,7 @@ GoFurthertoNext:
 
         Catch ex As Exception
 
-            MsgBox(ex.Message, 64, "KB_TreeView::mnuCloseAll::Click")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::mnuCloseAll::Click")
 
         End Try
 
@@ -2627,7 +2627,7 @@ GoFurthertoNext:
 
         Catch ex As Exception
 
-            MsgBox(ex.Message, 64, "KB_TreeView::GetFullLinkFromPhysicalPath")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::GetFullLinkFromPhysicalPath")
 
         End Try
 
@@ -2879,7 +2879,7 @@ GoFurthertoNext:
             GetActBookMark = strtempbkmark
 
         Catch ex As Exception
-            MsgBox(ex.Message, 64, "KB_TreeView::GetActBookMark")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::GetActBookMark")
         End Try
     End Function
 
@@ -2927,7 +2927,7 @@ GoFurthertoNext:
             gbbadacro = False
 
         Catch ex As Exception
-            MsgBox(ex.Message, 64, "KB_TreeView::callShowInContents")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::callShowInContents")
         End Try
     End Sub
 
@@ -2954,7 +2954,7 @@ GoFurthertoNext:
             End If
         Catch ex As Exception
 
-            MsgBox(ex.Message, 64, "KB_TreeView::ChangeNodeBackcolor")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::ChangeNodeBackcolor")
 
         End Try
 
@@ -2965,7 +2965,7 @@ GoFurthertoNext:
         Try
             changenodebackcolor()
         Catch ex As Exception
-            MsgBox(ex.Message, 64, "KB_TreeView::tvKB_BeforeSelect")
+            MsgBox(ex.Message, MsgBoxStyle.Information, "KB_TreeView::tvKB_BeforeSelect")
 
         End Try
     End Sub
