@@ -287,7 +287,6 @@ ErrHand:
             'UPGRADE_WARNING: Lower bound of collection caBookFiles has changed from 1 to 0. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="0F1C9BE5-9CD9-4C8D-A7EB-6831A8963720"'
             cintBooks = cintBooks + 1
             ReDim Preserve caBookFiles(cintBooks)
-            caBookFiles(cintBooks) = New CBook
             caBookFiles(cintBooks) = CType(Value, CBook)
 
             Exit Property
@@ -446,8 +445,7 @@ ErrHand:
 				End If
 			Else
 				' A catch-all category is added only when some book has no category of its own.
-				Dim boolcheckotherbooks As Boolean = checkbooksetforothercat
-				If boolcheckotherbooks = True Then
+				If checkbooksetforothercat() = True Then
 					cintTotalCat = cintTotalCat + 1
 					ReDim Preserve castrCategories(cintTotalCat)
 					castrCategories(cintTotalCat) = New CCatinfo
@@ -489,7 +487,7 @@ ErrHand:
 				'UPGRADE_WARNING: Couldn't resolve default property of object rNode.ParentNode.Name. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                 Dim strparentnodename As String = rNode.ParentNode.Name
                 'UPGRADE_WARNING: Couldn't resolve default property of object rNode.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                tmpstr = CStr(rNode.Value)
+                tmpstr = rNode.Value
                 tmpstr = funReplaceCharacters(tmpstr)
 				Select Case strparentnodename
 					Case "KB_Platform"
@@ -614,7 +612,7 @@ ErrHand:
                 Dim boolskip As Boolean
 				Dim bool As Boolean
 				'UPGRADE_WARNING: Couldn't resolve default property of object rnode.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				tmpstringbk = CStr(rnode.Value)
+				tmpstringbk = rnode.Value
 				tmpstringbk = funReplaceCharacters(tmpstringbk)
 				Select Case strparentnodename
 					''''''''''''''''''''''''''''''''''''''
@@ -675,9 +673,8 @@ ErrHand:
 		castrCategories(cintTotalCat) = New CCatinfo
 		castrCategories(cintTotalCat).categoryname = "Other Category"
 		Dim i As Integer
-		Dim intcountbooks As Integer = NumOfBooks
 		' This reads books 1 to NumOfBooks, matching the 1-based storage of the TOC loader.
-		For i = 1 To intcountbooks
+		For i = 1 To NumOfBooks
 			
 			'UPGRADE_WARNING: Lower bound of collection caBookFiles has changed from 1 to 0. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="0F1C9BE5-9CD9-4C8D-A7EB-6831A8963720"'
 			castrCategories(cintTotalCat).bookacros = caBookFiles(i).Acro

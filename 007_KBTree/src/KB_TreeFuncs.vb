@@ -61,7 +61,6 @@ Module KB_TreeFuncs
         Dim domDOMDOC As System.Xml.XmlDocument
         Dim objTasks As KB_GeneralTasks.CTasks
         Dim objSysInfo As KB_Utilities.CSystemInfo
-        Dim strHelpPathWrkAheadMsg As String
 
         Try
             domDOMDOC = New System.Xml.XmlDocument
@@ -82,9 +81,7 @@ Module KB_TreeFuncs
 
             Catch myexceptionerr As Exception
 
-                strHelpPathWrkAheadMsg = objTasks.TACHelpInformation()
-
-                MsgBox(strHelpPathWrkAheadMsg, MsgBoxStyle.Information, "KB_Tree - SubLoadKBData()")
+                MsgBox(objTasks.TACHelpInformation(), MsgBoxStyle.Information, "KB_Tree - SubLoadKBData()")
 
             End Try
 
@@ -279,16 +276,13 @@ Module KB_TreeFuncs
     Public Function funGetFileType(ByVal vstrNode As String) As String
         'This function pulls the file type from the tag information
         Try
-            Dim strFileType As String
             Dim intDelimiterPos As Short
 
-            strFileType = vbNullString
             intDelimiterPos = InStr(1, vstrNode, "</KB/>", CompareMethod.Text)
             ' Takes everything after "</KB/>": in the 22-character tag above, the delimiter starts
             ' at 14, leaving the 3 characters "htm". When "</KB/>" is absent, InStr gives 0 and
             ' the whole tag is returned.
-            strFileType = Right(vstrNode, Len(vstrNode) - (intDelimiterPos + (Len("</KB/>") - 1)))
-            funGetFileType = strFileType
+            funGetFileType = Right(vstrNode, Len(vstrNode) - (intDelimiterPos + (Len("</KB/>") - 1)))
 
         Catch ex As Exception
             gstrMsg = objResource.getString("str" & gERR_GETTING_FILE_TYPE) & " "
@@ -304,7 +298,6 @@ Module KB_TreeFuncs
             Dim intFullLinkDelPos As Short
             Dim strLeftFullLink As String
 
-            strLeftFullLink = vbNullString
             intFullLinkDelPos = InStr(1, rstrFullLink, "@kb@", CompareMethod.Text)
             If intFullLinkDelPos = 0 Then
                 strLeftFullLink = rstrFullLink
@@ -659,7 +652,6 @@ NextHiddenProduct:
         Dim strIdenticalBookFound As Boolean
         Dim strAvailProduct As String
         Dim strHiddenProduct As String
-        Dim strAddDate As String
         Dim strProductLocationPath As String
 
         Dim ObjSystemInfo As KB_Utilities.CSystemInfo
@@ -708,8 +700,7 @@ NextHiddenProduct:
                             Global_Variables.gckbKBs(Global_Variables.gintKBs - 1) = New CKbuilder
                         End If
                         'store the Install Date
-                        strAddDate = objKBContentRepositories.GetKBSelectionAddDate(strAvailProduct)
-                        Global_Variables.gckbKBs(Global_Variables.gintKBs - 1).InstallDate = strAddDate
+                        Global_Variables.gckbKBs(Global_Variables.gintKBs - 1).InstallDate = objKBContentRepositories.GetKBSelectionAddDate(strAvailProduct)
 
                         'Read the Product name from the registry
                         strProductLocationPath = objKBContentRepositories.GetKBLocationPath(strAvailProduct)
@@ -848,14 +839,12 @@ NextHiddenProduct:
     Public Function Getfullpath(ByVal strtag As String) As String
         'This function returns the exact path for a given link
         Try
-            Dim mypath As String
             ' Keeps the text between "<-KB->" and "</KB/>" and prefixes gstrKBServer & "Docs\".
             ' "<KB>x<-KB->a\b.htm</KB/>htm" yields the server path plus "Docs\a\b.htm". A tag
             ' without "</KB/>" makes Left throw, which shows a message and returns Nothing.
             strtag = Left(strtag, InStr(1, strtag, "</KB/>", CompareMethod.Text) - 1)
             strtag = Right(strtag, Len(strtag) - InStr(1, strtag, "<-KB->", CompareMethod.Text) - 5)
-            mypath = gstrKBServer & "Docs\"
-            strtag = mypath & strtag
+            strtag = gstrKBServer & "Docs\" & strtag
             Getfullpath = strtag
 
         Catch ex As Exception

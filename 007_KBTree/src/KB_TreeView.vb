@@ -274,16 +274,12 @@ Public Class KB_TreeView
     Public Sub ChangeFont(ByVal vintSize As Short, ByVal vstrName As String, ByVal blnBold As Boolean, ByVal blnItalic As Boolean)
 
         Try
-            Dim objfont As System.Drawing.Font
-
-            objfont = tvwKB.Font
             ' Each helper returns a new font, so each step builds on the result of the previous
             ' one.
             tvwKB.Font = VB6.FontChangeName(tvwKB.Font, vstrName)
             tvwKB.Font = VB6.FontChangeSize(tvwKB.Font, vintSize)
             tvwKB.Font = VB6.FontChangeBold(tvwKB.Font, blnBold)
             tvwKB.Font = VB6.FontChangeItalic(tvwKB.Font, blnItalic)
-            objfont = Nothing
 
         Catch ex As Exception
             Err.Raise(Err.Number, "KB Tree Property Page - ChangeFont ", ex.Message)
@@ -2068,11 +2064,8 @@ GoFurthertoNext:
         Try
 
             Dim objthread As System.Threading.Thread
-            Dim objThreadStart As Threading.ThreadStart
-            
-            objThreadStart = New System.Threading.ThreadStart(AddressOf PrintEntireBook)
 
-            objthread = New System.Threading.Thread(objThreadStart)
+            objthread = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf PrintEntireBook))
 
             ' Printing runs on its own thread, so the menu returns at once.
             objthread.Start()
