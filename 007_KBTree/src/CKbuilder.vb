@@ -474,7 +474,7 @@ ErrHand:
 		
 		Dim bolcat As Boolean
 		Dim i As Integer
-        Dim tmpstr As String
+        Dim strnodevalue As String
         Dim rNode As System.Xml.XmlNode
 		Indent = Indent + 2
 		
@@ -487,17 +487,17 @@ ErrHand:
 				'UPGRADE_WARNING: Couldn't resolve default property of object rNode.ParentNode.Name. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                 Dim strparentnodename As String = rNode.ParentNode.Name
                 'UPGRADE_WARNING: Couldn't resolve default property of object rNode.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                tmpstr = rNode.Value
-                tmpstr = funReplaceCharacters(tmpstr)
+                strnodevalue = rNode.Value
+                strnodevalue = funReplaceCharacters(strnodevalue)
 				Select Case strparentnodename
 					Case "KB_Platform"
-                        cstrPlatform = tmpstr
+                        cstrPlatform = strnodevalue
                     Case "KB_Variation"
-                        cstrVariation = tmpstr
+                        cstrVariation = strnodevalue
                     Case "KB_ID"
-                        cstrID = tmpstr
+                        cstrID = strnodevalue
                     Case "KB_Date"
-                        cstrBuildDate = tmpstr
+                        cstrBuildDate = strnodevalue
                     Case "Book_Name"
                         cintBooks = cintBooks + 1
                         'UPGRADE_WARNING: Lower bound of collection caBookFiles has changed from 1 to 0. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="0F1C9BE5-9CD9-4C8D-A7EB-6831A8963720"'
@@ -510,20 +510,20 @@ ErrHand:
                                 caBookFiles(istartbook) = New CBook
                             End If
                         Next
-                        caBookFiles(cintBooks).Name = tmpstr
+                        caBookFiles(cintBooks).Name = strnodevalue
                     Case "Book_Acro"
-                        caBookFiles(cintBooks).Acro = tmpstr
+                        caBookFiles(cintBooks).Acro = strnodevalue
                     Case "Book_Folder"
-                        caBookFiles(cintBooks).Folder = tmpstr
+                        caBookFiles(cintBooks).Folder = strnodevalue
                     Case "Book_File"
-                        caBookFiles(cintBooks).File = tmpstr
+                        caBookFiles(cintBooks).File = strnodevalue
                     Case "Book_Category"
 
                         If cinttoctotcat <> 0 Then
                             ' Slot 0 is empty and never matches. The comparison is case-sensitive,
                             ' so "Tools" and "tools" count as two categories.
                             For i = 0 To UBound(cstrtoccat)
-                                If String.Compare(cstrtoccat(i), tmpstr) = 0 Then
+                                If String.Compare(cstrtoccat(i), strnodevalue) = 0 Then
                                     bolcat = True
                                     Exit For
                                 Else
@@ -535,10 +535,10 @@ ErrHand:
                         If bolcat = False Then
                             cinttoctotcat = cinttoctotcat + 1
                             ReDim Preserve cstrtoccat(cinttoctotcat)
-                            cstrtoccat(cinttoctotcat) = tmpstr
+                            cstrtoccat(cinttoctotcat) = strnodevalue
                         End If
                         ' This runs even when the category was already listed.
-                        caBookFiles(cintBooks).Categories = tmpstr
+                        caBookFiles(cintBooks).Categories = strnodevalue
 
                 End Select
 
@@ -563,25 +563,25 @@ ErrHand:
 		On Error Resume Next
 		
 		Dim i As Integer
-        Dim tmp_att As String
+        Dim strattvalue As String
         Dim xml_att As System.Xml.XmlAttribute
 		For i = 0 To rxml_namedNodeMap.Count - 1 'each attridute
 			xml_att = CType(rxml_namedNodeMap.Item(i), System.Xml.XmlAttribute)
 			'********************************************************************************************
 			'****Code for traversing special characters in bellelia XML TOC file
 			'UPGRADE_WARNING: Couldn't resolve default property of object xml_att.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            tmp_att = xml_att.Value
-            tmp_att = funReplaceCharacters(tmp_att)
+            strattvalue = xml_att.Value
+            strattvalue = funReplaceCharacters(strattvalue)
 			'********************************************************************************************
 			
 			
 			'UPGRADE_WARNING: Couldn't resolve default property of object xml_att.Name. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 			If xml_att.Name = "id" Then
 				'UPGRADE_WARNING: Lower bound of collection caBookFiles has changed from 1 to 0. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="0F1C9BE5-9CD9-4C8D-A7EB-6831A8963720"'
-				caBookFiles(vintBook).ID = tmp_att
+				caBookFiles(vintBook).ID = strattvalue
 			ElseIf xml_att.Name = "type" Then 
 				' A "type" attribute also marks the book as having no sub-nodes.
-				caBookFiles(vintBook).FileType = tmp_att
+				caBookFiles(vintBook).FileType = strattvalue
 				caBookFiles(vintBook).HasSubNodes = False
 			End If
 			
@@ -607,37 +607,37 @@ ErrHand:
 				
 				'UPGRADE_WARNING: Couldn't resolve default property of object rnode.ParentNode.Name. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                 Dim strparentnodename As String = rnode.ParentNode.Name
-                Dim tmpstringbk As String
+                Dim strnodevalue As String
 
-                Dim boolskip As Boolean
-				Dim bool As Boolean
+                Dim boolintoc As Boolean
+				Dim booldup As Boolean
 				'UPGRADE_WARNING: Couldn't resolve default property of object rnode.Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-				tmpstringbk = rnode.Value
-				tmpstringbk = funReplaceCharacters(tmpstringbk)
+				strnodevalue = rnode.Value
+				strnodevalue = funReplaceCharacters(strnodevalue)
 				Select Case strparentnodename
 					''''''''''''''''''''''''''''''''''''''
 					'search for the categories which are present in the KB toc
                     ''''''''''''''''''''''''''''''''''''''
                     Case "CategoryName"
-                        cstrbookcat = tmpstringbk
+                        cstrbookcat = strnodevalue
                         If booltoccat = True Then
 
-                            boolskip = CheckforCategory(tmpstringbk)
-                            bool = checkforDupCategory(tmpstringbk)
-                            If boolskip = True And bool = False Then
+                            boolintoc = CheckforCategory(strnodevalue)
+                            booldup = checkforDupCategory(strnodevalue)
+                            If boolintoc = True And booldup = False Then
                                 cintTotalCat = cintTotalCat + 1
                                 ReDim Preserve castrCategories(cintTotalCat)
                                 castrCategories(cintTotalCat) = New CCatinfo
-                                castrCategories(cintTotalCat).categoryname = tmpstringbk
+                                castrCategories(cintTotalCat).categoryname = strnodevalue
                             End If
                         Else
-                            boolskip = CheckforCategory(tmpstringbk)
-                            bool = checkforDupCategory(tmpstringbk)
-                            If boolskip = True And bool = False Then
+                            boolintoc = CheckforCategory(strnodevalue)
+                            booldup = checkforDupCategory(strnodevalue)
+                            If boolintoc = True And booldup = False Then
                                 cintTotalCat = cintTotalCat + 1
                                 ReDim Preserve castrCategories(cintTotalCat)
                                 castrCategories(cintTotalCat) = New CCatinfo
-                                castrCategories(cintTotalCat).categoryname = tmpstringbk
+                                castrCategories(cintTotalCat).categoryname = strnodevalue
                             End If
                         End If
                     Case "BookAcro"
@@ -645,7 +645,7 @@ ErrHand:
                         Dim i As Integer
                         For i = 1 To cintTotalCat
                             If String.Compare(castrCategories(i).categoryname, cstrbookcat) = 0 Then
-                                castrCategories(i).bookacros = tmpstringbk
+                                castrCategories(i).bookacros = strnodevalue
                             End If
                         Next i
                 End Select
