@@ -462,15 +462,15 @@ Module KB_TreeFuncs
         'This function creates and populates the top-level node of the tree specified by
         'vintProduct
         Dim strTemp, strProductName As String
-        Dim Node1 As System.Windows.Forms.TreeNode
+        Dim nodProduct As System.Windows.Forms.TreeNode
         Try
             strProductName = gckbKBs(vintProduct).Name
             ' The four-character "<KB>" prefix matches the four characters funGetFullLink strips
             ' from a tag.
             strTemp = "<KB>" & strProductName
             ' Add parent node(s) to the tree
-            Node1 = rtvTree.Nodes.Add(" ")
-            With Node1
+            nodProduct = rtvTree.Nodes.Add(" ")
+            With nodProduct
                 .Tag = strTemp
                 .Text = strProductName
                 If gboolIconsPref Then
@@ -649,7 +649,7 @@ NextHiddenProduct:
 
         Dim objContent As KB_Utilities.CContent
         Dim objKBContentRepositories As KB_Utilities.CKBContentRepositories
-        Dim strIdenticalBookFound As Boolean
+        Dim bProductHidden As Boolean
         Dim strAvailProduct As String
         Dim strHiddenProduct As String
         Dim strProductLocationPath As String
@@ -672,7 +672,7 @@ NextHiddenProduct:
                 ' For each product pulled from the registry, test to see if its hidden
                 For intFirstColl = 1 To colAvailableProductsInAllRepositories.Count
                     strAvailProduct = colAvailableProductsInAllRepositories.Item(intFirstColl)
-                    strIdenticalBookFound = False
+                    bProductHidden = False
 
                     If Not colHiddenProducts Is Nothing Then
                         For intSecondColl = 1 To colHiddenProducts.Count
@@ -680,13 +680,13 @@ NextHiddenProduct:
                             ' Text comparison makes the hide list case-insensitive, so a hidden
                             ' "abc" also hides "ABC".
                             If StrComp(strAvailProduct, strHiddenProduct, CompareMethod.Text) = 0 Then
-                                strIdenticalBookFound = True
+                                bProductHidden = True
                                 Exit For
                             End If
                         Next
                     End If
 
-                    If Not strIdenticalBookFound Then
+                    If Not bProductHidden Then
                         'And if we again get a new product then
                         '-----------Code Added from VB6--------------------------
                         Global_Variables.gintKBs = Global_Variables.gintKBs + 1
@@ -738,7 +738,7 @@ NextHiddenProduct:
         'This function returns the category number in which we find "bookacro"
         Dim books() As CBook
         Dim catinfo() As CCatinfo
-        Dim i, j, totcats, tempi1, numofbooks, tempi2, count, tempi As Integer
+        Dim i, j, totcats, totacros, numofbooks, bookcatno, count, totbookcats As Integer
         Dim bookacros, categories As String()
         Dim flag As Boolean
         Try
@@ -752,9 +752,9 @@ NextHiddenProduct:
             If flag = True Then
                 'if mercury is present then directly under category he has Acro
                 For i = 1 To totcats
-                    tempi1 = catinfo(i).totbookacros
+                    totacros = catinfo(i).totbookacros
                     bookacros = catinfo(i).bookacros
-                    For j = 0 To tempi1 - 1
+                    For j = 0 To totacros - 1
                         If bookacro = bookacros(j) Then
                             searchincategories = i
                             Exit Function
@@ -769,8 +769,8 @@ NextHiddenProduct:
                     'find it
                     If bookacro = books(i).Acro Then
                         'If found, check the number of categories for that book
-                        tempi = books(i).totalcategories
-                        If tempi = 0 Then
+                        totbookcats = books(i).totalcategories
+                        If totbookcats = 0 Then
                             ' A book with no categories maps to totcats - 1.
                             searchincategories = totcats - 1
                             Exit Function
@@ -778,10 +778,10 @@ NextHiddenProduct:
                             categories = books(i).Categories
                             'get the Category in which the book is present, and in which we have to search in.
                             For count = 1 To totcats
-                                For tempi2 = 0 To tempi - 1
+                                For bookcatno = 0 To totbookcats - 1
                                     ' Categories form the outer loop, so the lowest-numbered
                                     ' matching category wins, not the book's first listed one.
-                                    If catinfo(count).categoryname = categories(tempi2) Then
+                                    If catinfo(count).categoryname = categories(bookcatno) Then
                                         searchincategories = count
                                         Exit Function
                                     End If
@@ -803,11 +803,11 @@ NextHiddenProduct:
     Public Function getbookname(ByVal bookacro As String, ByVal booksetno As Integer) As String
         'This function returns the book "name" from a given booksetno and its book-acro
         Dim books() As CBook
-        Dim i, tempi As Integer
+        Dim i, numofbooks As Integer
         Try
             books = gckbKBs(booksetno).Books
-            tempi = gckbKBs(booksetno).NumOfBooks
-            For i = 1 To tempi
+            numofbooks = gckbKBs(booksetno).NumOfBooks
+            For i = 1 To numofbooks
                 If bookacro = books(i).Acro Then
                     getbookname = books(i).Name
                     Exit Function 'found, so we dont need to search any further
@@ -821,15 +821,15 @@ NextHiddenProduct:
 
     Public Function getacrosforlinks(ByVal tempnode As String) As String
         'This function tells the order in which acros are present in LFLs
-        Dim tempstr1, holder As String
+        Dim fulllink, leftlink As String
         Try
-            tempstr1 = funGetFullLink(tempnode)
+            fulllink = funGetFullLink(tempnode)
 
             'Loop thru all the LFLs in the full-link
-            While tempstr1 <> Nothing
-                holder = funGetLeftFullLink(tempstr1)
+            While fulllink <> Nothing
+                leftlink = funGetLeftFullLink(fulllink)
             End While
-            getacrosforlinks = holder
+            getacrosforlinks = leftlink
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.OKOnly Or MsgBoxStyle.Information, "KB_TreeFuncs::getacrosforlinks")
