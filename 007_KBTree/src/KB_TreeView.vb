@@ -1131,16 +1131,16 @@ GoFurthertoNext:
     ''' matches.
     ''' </summary>
     Private Function findcategoryindex(ByVal strcategory As String, _
-                                ByVal boosetkno As Integer) As Object
+                                ByVal booksetno As Integer) As Object
 
         Dim i As Integer
         Dim intTotalCategories As Integer
         Dim arrCategories() As CCatinfo
         Try
 
-            arrCategories = gckbKBs(boosetkno).Categories
+            arrCategories = gckbKBs(booksetno).Categories
 
-            intTotalCategories = gckbKBs(boosetkno).totalcategories
+            intTotalCategories = gckbKBs(booksetno).totalcategories
 
             For i = 1 To intTotalCategories
 
@@ -2170,8 +2170,8 @@ GoFurthertoNext:
 
             Dim xmlDoc As System.Xml.XmlDocument
             Dim xmlNode As System.Xml.XmlNode
-            Dim xmlcatergeyNode As System.Xml.XmlNode
-            Dim strCustomerCode As String
+            Dim xmlBookNode As System.Xml.XmlNode
+            Dim strBookXPath As String
             Dim strBookDetailsContent As String
             Dim clsFav As KB_Utilities.CFavorites
             Dim strProductCode As String
@@ -2195,20 +2195,20 @@ GoFurthertoNext:
                 strTreeKey = strTreeKey & strBookSetName & "\"
             End If
 
-            strCustomerCode = "Book_Master/Book"
+            strBookXPath = "Book_Master/Book"
 
             Try
 
                 xmlDoc.Load(strBookDetailsContent)
 
-                xmlcatergeyNode = xmlDoc.SelectSingleNode(strCustomerCode)
+                xmlBookNode = xmlDoc.SelectSingleNode(strBookXPath)
 
                 If Len(Trim(strBookFolder)) > 0 Then
                     strTreeKey = strTreeKey & strBookFolder & "\"
 
                 End If
 
-                For Each xmlNode In xmlcatergeyNode.ChildNodes
+                For Each xmlNode In xmlBookNode.ChildNodes
 
                     If StrComp(xmlNode.Name, "Book_File") = 0 Then
 
@@ -2541,8 +2541,8 @@ GoFurthertoNext:
         Dim intSearchContacts As Integer
         Dim intSearchNotices As Integer
         Dim strServerDocs As String
+        Dim strPagePath As String
         Dim strBooksetName As String
-        Dim strtitle As String
         Dim strBookmark As String
         Dim strSearchInTitles As String
         Dim strFullLink As String
@@ -2572,24 +2572,24 @@ GoFurthertoNext:
                 ' bookmark of a selected node.
                 gstrcurrentfilelocation = strpath
                 strServerDocs = gstrKBServer & "Docs\"
-                ' Keeps the part after the last "Docs\", here "Set\Folder\page.htm#b". strtitle
-                ' becomes "Set" and strBooksetName "Folder\page.htm#b". A path with no "\" after
+                ' Keeps the part after the last "Docs\", here "Set\Folder\page.htm#b". strBooksetName
+                ' becomes "Set" and strPagePath "Folder\page.htm#b". A path with no "\" after
                 ' "Docs\" makes Left fail and ends in the error box.
-                strBooksetName = Strings.Right(strpath, Len(strpath) - (InStrRev(strpath, "Docs\", -1, CompareMethod.Text) + Len("Docs\")) + 1)
-                strtitle = Strings.Left(strBooksetName, InStr(1, strBooksetName, "\", CompareMethod.Text) - 1)
-                strBooksetName = Strings.Right(strBooksetName, Len(strBooksetName) - InStr(1, strBooksetName, "\", CompareMethod.Text))
+                strPagePath = Strings.Right(strpath, Len(strpath) - (InStrRev(strpath, "Docs\", -1, CompareMethod.Text) + Len("Docs\")) + 1)
+                strBooksetName = Strings.Left(strPagePath, InStr(1, strPagePath, "\", CompareMethod.Text) - 1)
+                strPagePath = Strings.Right(strPagePath, Len(strPagePath) - InStr(1, strPagePath, "\", CompareMethod.Text))
 
 
-                If InStr(1, strBooksetName, "#", CompareMethod.Text) <> 0 Then
-                    strBookmark = Strings.Right(strBooksetName, (Len(strBooksetName) - InStr(1, strBooksetName, "#", CompareMethod.Text)))
-                    strBooksetName = Strings.Left(strBooksetName, InStr(1, strBooksetName, "#", CompareMethod.Text) - 1)
+                If InStr(1, strPagePath, "#", CompareMethod.Text) <> 0 Then
+                    strBookmark = Strings.Right(strPagePath, (Len(strPagePath) - InStr(1, strPagePath, "#", CompareMethod.Text)))
+                    strPagePath = Strings.Left(strPagePath, InStr(1, strPagePath, "#", CompareMethod.Text) - 1)
 
                 End If
 
-                strTitles = strServerDocs & strtitle & "\Search_Words\KB_Titles.xml"
-                strSearchInTitles = SearchInTitles(strBooksetName, strTitles)
+                strTitles = strServerDocs & strBooksetName & "\Search_Words\KB_Titles.xml"
+                strSearchInTitles = SearchInTitles(strPagePath, strTitles)
 
-                strFullLink = strtitle & "@kb@" & strSearchInTitles
+                strFullLink = strBooksetName & "@kb@" & strSearchInTitles
                 ' The acro replacement runs before the bookmark is appended.
                 strFullLink = clsKBContentRepositories.replaceWithAcro(strFullLink)
 
