@@ -52,7 +52,7 @@ sTypeErr:
     ''' </summary>
     Private Sub callPrint()
         On Error GoTo callPrintErr:
-        Dim strRTF, strHTML, strPrintPgm As String
+        Dim strDateLine, strBookTitle, strPrintPgm As String
 		
         strPrintPgm = gstrKBClient & "Bin\SurfPrint.exe"
 
@@ -84,13 +84,13 @@ sTypeErr:
 				
                 PrepareForPrint(mstrFile)
 
-                strHTML = Chr(34) & mstrProduct & " " & mstrBookName & Chr(34)
+                strBookTitle = Chr(34) & mstrProduct & " " & mstrBookName & Chr(34)
                 ' /2 carries product and book name and /3 the build date and print time. "@Page of
                 ' @PageTot" is passed literally to the print utility.
-                strRTF = Chr(34) & mstrBookDate & _
+                strDateLine = Chr(34) & mstrBookDate & _
                  "             Printed from Knowledge Builder - " & Today & "," & TimeOfDay & Chr(34)
 
-                mstrFileToPrint = "/1 /2" & strHTML & " /3" & strRTF & " " & _
+                mstrFileToPrint = "/1 /2" & strBookTitle & " /3" & strDateLine & " " & _
                     "/4" & Chr(34) & "@Page of @PageTot" & Chr(34) & " /F" & Chr(34) & _
                     mstrFile & Chr(34)
 
@@ -514,7 +514,7 @@ NodesToPrintErr1:
     Private Function modCreateKBPrintSectionFile(ByRef colLink As Microsoft.VisualBasic.Collection)
         On Error GoTo ASErr:
         Dim i As Short
-        Dim objFSO As System.IO.StreamWriter
+        Dim objWriter As System.IO.StreamWriter
         Dim objSystemInfo As New KB_Utilities.CSystemInfo
 
         If Not objSystemInfo Is Nothing Then
@@ -525,13 +525,13 @@ NodesToPrintErr1:
             System.IO.File.Delete(mstrFile)
         End If
 
-        objFSO = New System.IO.StreamWriter(mstrFile)
+        objWriter = New System.IO.StreamWriter(mstrFile)
 
         For i = 1 To colLink.Count
-            objFSO.WriteLine(colLink.Item(i))
+            objWriter.WriteLine(colLink.Item(i))
         Next i
 
-        objFSO.Close()
+        objWriter.Close()
         Exit Function
 ASErr:
         Err.Raise(Err.Number, "CKBPrint - modCreateKBPrintSectionFile ", Err.Description)
