@@ -853,7 +853,7 @@ Public Class KB_TreeView
             Dim intCategoryBookCont As Integer
             Dim tempnode As System.Windows.Forms.TreeNode
             Dim tempnodeC As System.Windows.Forms.TreeNode
-            Dim strServerDocsFolderPath As String
+            Dim strCategoryFilePath As String
             Dim clsReposStr As KB_Utilities.CRepositoryStructure
             Dim strbookacro() As String
             Dim boolMapBooks As Boolean
@@ -893,14 +893,14 @@ Public Class KB_TreeView
             End Try
 
 
-            strServerDocsFolderPath = gstrKBServer & "Docs\" & strBookSetName & _
+            strCategoryFilePath = gstrKBServer & "Docs\" & strBookSetName & _
                                         "\KB_BookCategories.xml"
 
             boolMapBooks = False
 
             ' When BookSet_Categories is empty, books are taken in the repository's acro order,
             ' and book i is matched by its acro.
-            If CheckForMDBFile(strServerDocsFolderPath) = -1 Then
+            If CheckForMDBFile(strCategoryFilePath) = -1 Then
 
                 clsReposStr = New KB_Utilities.CRepositoryStructure
 
@@ -1664,7 +1664,7 @@ GoFurthertoNext:
         Dim strFullFileLink As String
         Dim strdoubleconfirm As String
         Dim strTempFullLocLink As String
-        Dim strServerDocsFolderPath As String
+        Dim strCategoryFilePath As String
 
         Try
 
@@ -1778,11 +1778,11 @@ GoFurthertoNext:
 
                     strBookname = getbookname(strkey, k)
 
-                    strServerDocsFolderPath = strPath & strcategory1 & "\KB_BookCategories.xml"
+                    strCategoryFilePath = strPath & strcategory1 & "\KB_BookCategories.xml"
 
                     ' When BookSet_Categories is empty, the node found above is compared itself
                     ' rather than its children.
-                    If CheckForMDBFile(strServerDocsFolderPath) = -1 Then
+                    If CheckForMDBFile(strCategoryFilePath) = -1 Then
 
                         sobjectNode = objNode    ' added for final database change
 
