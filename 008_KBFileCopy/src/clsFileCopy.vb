@@ -462,10 +462,10 @@ Public Class clsFileCopy
     Private Sub mtransformXML(ByRef rstrXML As String, ByVal vstrSourceFile As String, ByVal vstrDesPath As String, ByRef rstrCurFile As String, ByVal vintLevel As Short)
         Dim intpos As Integer
         Dim intHoldingpos As Integer
-        Dim objstylesheetDoc As MSXML2.DOMDocument40
-        Dim objTransformDoc As MSXML2.DOMDocument40
-        objstylesheetDoc = New MSXML2.DOMDocument40Class
-        objTransformDoc = New MSXML2.DOMDocument40Class
+        Dim objXMLDoc As MSXML2.DOMDocument40
+        Dim objStylesheetDoc As MSXML2.DOMDocument40
+        objXMLDoc = New MSXML2.DOMDocument40Class
+        objStylesheetDoc = New MSXML2.DOMDocument40Class
         Try
             'transform this file if it has a stylesheet attached to it
             intpos = InStr(UCase(rstrXML), "<?XML-STYLESHEET")
@@ -489,12 +489,9 @@ Public Class clsFileCopy
                                 frmFileCopy.DefInstance.pbFileCopyStatus.Max = Len(rstrXML)
                             End If
                             Call mparseForValidFiles(rstrXML, vstrSourceFile, vstrDesPath, rstrCurFile, vintLevel)
-                            ' objstylesheetDoc holds the XML file and objTransformDoc the
-                            ' stylesheet; transformNode is called on the XML with the stylesheet
-                            ' as its argument.
-                            objstylesheetDoc.load(vstrSourceFile & rstrCurFile)
-                            objTransformDoc.load(strSource)
-                            rstrXML = objstylesheetDoc.transformNode(objTransformDoc)
+                            objXMLDoc.load(vstrSourceFile & rstrCurFile)
+                            objStylesheetDoc.load(strSource)
+                            rstrXML = objXMLDoc.transformNode(objStylesheetDoc)
                             If mstrSource = UCase(vstrSourceFile & rstrCurFile) Then
                                 frmFileCopy.DefInstance.lblStatusinfo.Text = LoadResString(117)
                                 frmFileCopy.DefInstance.Refresh()
@@ -662,14 +659,14 @@ Public Class clsFileCopy
                 End If
 
                 ' Copying line by line rewrites every line ending as CR LF.
-                Dim colorOutput As New IO.StreamReader(strSourceFile)
+                Dim readInStream As New IO.StreamReader(strSourceFile)
                 Dim writeOutStream As New IO.StreamWriter(strDestFile, False, System.Text.Encoding.Unicode)
-                Dim dataFromRtf As String = colorOutput.ReadLine
-                While Not dataFromRtf Is Nothing
-                    writeOutStream.WriteLine(dataFromRtf)
-                    dataFromRtf = colorOutput.ReadLine
+                Dim dataLine As String = readInStream.ReadLine
+                While Not dataLine Is Nothing
+                    writeOutStream.WriteLine(dataLine)
+                    dataLine = readInStream.ReadLine
                 End While
-                colorOutput.Close()
+                readInStream.Close()
                 writeOutStream.Close()
                 'Overwrites current file if new file was written to temp
                 If Convert Then
