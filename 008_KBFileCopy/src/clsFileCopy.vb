@@ -512,15 +512,13 @@ Public Class clsFileCopy
     ''' </summary>
     Private Function mbcreateFolders(ByVal vstrFilePath As String) As Boolean
         Dim arrHolder() As String
-        Dim intHoldvar As Integer
         Dim intCounter As Integer
         Try
             vstrFilePath = Replace(vstrFilePath, "/", "\")
             arrHolder = Split(vstrFilePath, "\")
-            intHoldvar = UBound(arrHolder)
             vstrFilePath = arrHolder(0)
             'build the path and create the folder if it does not exist
-            For intCounter = 1 To intHoldvar - 1
+            For intCounter = 1 To UBound(arrHolder) - 1
                 vstrFilePath = vstrFilePath & "\" & arrHolder(intCounter)
                 If Not mobjFso.FolderExists(vstrFilePath) Then
                     mobjFso.CreateFolder(vstrFilePath)
