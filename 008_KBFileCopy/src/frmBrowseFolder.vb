@@ -66,29 +66,29 @@ Friend Partial Class frmBrowseFolder
 	End Sub
 	
 	Private Sub cmdOk_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOk.Click
-		Dim objFile As Interop.Scripting.FileSystemObject
+		Dim objFSO As Interop.Scripting.FileSystemObject
 		
 		Try
-			Dim setPathInfo As New clsRegAccess
-			objFile = New Interop.Scripting.FileSystemObject
+			Dim objClsReg As New clsRegAccess
+			objFSO = New Interop.Scripting.FileSystemObject
 			
 			' If the folder does not exist, the dialog stays open and neither the registry nor the
 			' input form is changed.
-			If objFile.FolderExists(txtSelectPath.Text) = False Then
+			If objFSO.FolderExists(txtSelectPath.Text) = False Then
 				MsgBox(LoadResString(124), MsgBoxStyle.OKOnly + MsgBoxStyle.Information)
 			Else
-				Call setPathInfo.msetPathInfo(txtSelectPath.Text)
+				Call objClsReg.msetPathInfo(txtSelectPath.Text)
 				frmUserInput.DefInstance.txtDesFolder.Text = txtSelectPath.Text
 				Me.Close()
 			End If
 			
-			objFile = Nothing
+			objFSO = Nothing
 			Exit Sub
 		Catch ex As Exception
 			MsgBox(LoadResString(123), MsgBoxStyle.OKOnly + MsgBoxStyle.Critical)
 			Exit Sub
 		Finally
-			objFile = Nothing
+			objFSO = Nothing
 		End Try
 	End Sub
 	
