@@ -14,7 +14,7 @@ namespace KB_ZipComponentRCW
 			UCOMIConnectionPoint pcp = null;
 			Guid g = new Guid(new byte[] {169, 84, 139, 90, 162, 234, 116, 73, 180, 135, 47, 114, 93, 25, 24, 244});
 			m_ConnectionPointContainer.FindConnectionPoint(ref g, out pcp);
-			m_ConnectionPoint = (UCOMIConnectionPoint) pcp;
+			m_ConnectionPoint = pcp;
 			m_aEventSinkHelpers = new ArrayList();
 		}
 		public void add_evtBuildStatus(__CGZipFiles_evtBuildStatusEventHandler evtBuildStatusDelegate)
