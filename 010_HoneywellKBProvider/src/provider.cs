@@ -142,7 +142,7 @@ namespace Honeywell.KBProvider
 
                 // The model extender is registered only for the server task model type.
                 // ExtendTaskModel is expected to run for that model.
-                taskManager.RegisterTaskModelExtender(serverModelTypeGuid, (ITaskModelExtender)this);
+                taskManager.RegisterTaskModelExtender(serverModelTypeGuid, this);
 
                 // The collection is created only after every registration succeeds. If an earlier
                 // step throws, it stays null, and CloseAllProcess fails at Count and reports
